@@ -1,0 +1,141 @@
+Option Strict Off
+Option Explicit On
+
+' The program's forms share one UI thread and global state (SYSMOD), so tests run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Test helper: runs test code on one long-lived STA thread with a WinForms message loop, and answers
+''' the program's message boxes and file dialogs as a person would, recording each message box text.
+''' Queue answers with Answer before the action that shows them: a MsgBoxResult for a message box,
+''' a String path for a file dialog, Nothing to cancel a file dialog. An unexpected message box is
+''' answered with its most cautious button (No, Cancel, else OK); an unexpected file dialog is cancelled.
+''' </summary>
+Public NotInheritable Class UiHelper
+    Private Shared UiThread As Threading.Thread
+    Private Shared Marshaller As Control
+    Private Shared WithEvents Watch As Windows.Forms.Timer
+    Private Shared ReadOnly Answers As New Queue(Of Object)
+    Public Shared ReadOnly Messages As New List(Of String)
+
+    ''' <summary>Runs body on the UI thread and rethrows what it throws.</summary>
+    Public Shared Sub Run(ByVal body As Action)
+        EnsureUi()
+        Dim err As Exception = Nothing
+        Marshaller.Invoke(New MethodInvoker(Sub()
+                                                Try
+                                                    body()
+                                                Catch ex As Exception
+                                                    err = ex
+                                                End Try
+                                            End Sub))
+        If err IsNot Nothing Then Throw New Exception(err.GetType().Name & ": " & err.Message, err)
+    End Sub
+
+    ''' <summary>Queues answers for the next dialogs, in order.</summary>
+    Public Shared Sub Answer(ByVal ParamArray items() As Object)
+        SyncLock Answers
+            For Each i As Object In items
+                Answers.Enqueue(i)
+            Next
+        End SyncLock
+    End Sub
+
+    ''' <summary>Clears the queued answers and the recorded messages.</summary>
+    Public Shared Sub Reset()
+        SyncLock Answers
+            Answers.Clear()
+            Messages.Clear()
+        End SyncLock
+    End Sub
+
+    ''' <summary>On the UI thread: lets the message loop run (timers, invokes) for ms milliseconds.</summary>
+    Public Shared Sub Pump(ByVal ms As Integer)
+        Dim until As Date = Now.AddMilliseconds(ms)
+        Do
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop While Now < until
+    End Sub
+
+    ''' <summary>On the UI thread: pumps until cond holds or timeoutMs passes; returns cond.</summary>
+    Public Shared Function WaitFor(ByVal cond As Func(Of Boolean), Optional ByVal timeoutMs As Integer = 5000) As Boolean
+        Dim until As Date = Now.AddMilliseconds(timeoutMs)
+        Do
+            If cond() Then Return True
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop While Now < until
+        Return cond()
+    End Function
+
+    Private Shared Sub EnsureUi()
+        If UiThread IsNot Nothing Then Return
+        Dim ready As New Threading.ManualResetEvent(False)
+        UiThread = New Threading.Thread(Sub()
+                                            Marshaller = New Control()
+                                            Marshaller.CreateControl()
+                                            Dim h As IntPtr = Marshaller.Handle
+                                            Watch = New Windows.Forms.Timer With {.Interval = 100}
+                                            Watch.Start()
+                                            ready.Set()
+                                            Application.Run()
+                                        End Sub)
+        UiThread.SetApartmentState(Threading.ApartmentState.STA)
+        UiThread.IsBackground = True
+        UiThread.Start()
+        ready.WaitOne()
+    End Sub
+
+    Private Shared Sub Watch_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Watch.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            Dim kind As String = f.GetType().Name
+            If kind = "MessageBoxForm" Then
+                AnswerMessageBox(f)
+            ElseIf kind = "DialogForm" AndAlso f.Modal Then
+                AnswerFileDialog(f)
+            End If
+        Next
+    End Sub
+
+    Private Shared Function NextAnswer() As Object
+        SyncLock Answers
+            If Answers.Count = 0 Then Return "(none)"
+            Return Answers.Dequeue()
+        End SyncLock
+    End Function
+
+    Private Shared Sub AnswerMessageBox(ByVal f As Form)
+        Dim fi = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        SyncLock Answers
+            Messages.Add(CStr(fi.GetValue(f)))
+        End SyncLock
+        Dim a As Object = NextAnswer()
+        If TypeOf a Is MsgBoxResult OrElse TypeOf a Is DialogResult Then
+            f.DialogResult = CType(CInt(a), DialogResult)
+            Return
+        End If
+        Dim captions = f.Controls.OfType(Of Button)().Select(Function(b) b.Text).ToList()
+        If captions.Contains("No") Then
+            f.DialogResult = DialogResult.No
+        ElseIf captions.Contains("Cancel") Then
+            f.DialogResult = DialogResult.Cancel
+        Else
+            f.DialogResult = DialogResult.OK
+        End If
+    End Sub
+
+    Private Shared Sub AnswerFileDialog(ByVal f As Form)
+        Dim a As Object = NextAnswer()
+        If Not TypeOf a Is String OrElse CStr(a) = "(none)" Then
+            f.DialogResult = DialogResult.Cancel
+            Return
+        End If
+        ' The file name box is the combo box that follows the "File name:" label; the accept button is Open or Save.
+        Dim combos = f.Controls.OfType(Of ComboBox)().Where(Function(c) c.GetType() Is GetType(ComboBox)).ToList()
+        Dim nameBox As ComboBox = combos.Last()
+        nameBox.Text = CStr(a)
+        Dim ok As Button = f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open" OrElse b.Text = "Save")
+        ok.PerformClick()
+    End Sub
+End Class

@@ -286,5 +286,13 @@ namespace IOLib
         [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)]
         [DispId(-552)]
         public virtual extern void AboutBox();
+
+        /// <summary>
+        /// The events of _DIOEvents_Event, supplied by the runtime like the methods above.
+        /// </summary>
+        public virtual extern event _DIOEvents_IOStatusEventEventHandler IOStatusEvent;
+        public virtual extern event _DIOEvents_IOCompleteEventEventHandler IOCompleteEvent;
+        public virtual extern event _DIOEvents_IOQueueEventEventHandler IOQueueEvent;
+        public virtual extern event _DIOEvents_IOPeriodicEventEventHandler IOPeriodicEvent;
     }
 }

@@ -93,7 +93,7 @@ Public Class K4000
         ' second. The loop makes at most 6 attempts.
         For I = 0 To 5
             Response = SendToKerstel_OK("D" & NumSeconds((Today), (TimeOfDay)))
-            If Right(Response, 2) = "ok" Then Exit For
+            If Strings.Right(Response, 2) = "ok" Then Exit For
         Next
         strReturn = Response
         [Continue] = TmpContinue
@@ -111,9 +111,9 @@ Public Class K4000
         ' are left unchanged and the last raw reply is returned.
         For I = 0 To 5
             Response = SendToKerstel("D?")
-            If Left(Response, 2) = "D=" AndAlso IsNumeric(Right(Response, Len(Response) - 2)) Then
+            If Strings.Left(Response, 2) = "D=" AndAlso IsNumeric(Strings.Right(Response, Len(Response) - 2)) Then
                 'Check to see if the data returned is valid
-                SecondsToDateTime(inDate, inTime, Right(Response, Len(Response) - 2))
+                SecondsToDateTime(inDate, inTime, Strings.Right(Response, Len(Response) - 2))
                 'Convert data time string to time and date and fill in inTime and inDate
                 Exit For
             End If
@@ -221,7 +221,7 @@ Public Class K4000
         Dim Response As String
         For I = 0 To 5
             Response = SendToKerstel_OK("A")
-            If LCase(Right(Response, 2)) = "ok" Then Exit For
+            If LCase(Strings.Right(Response, 2)) = "ok" Then Exit For
         Next
         ClearDataLog = Response
         [Continue] = TmpContinue
@@ -335,10 +335,10 @@ Public Class K4000
 
         Response = ConvertFromBin(ConvertFromBin(Axio1.ReadTil(EndMarker, Len(EndMarker), 1000, 5000)))
 
-        Response = Right(Response, Len(Response) - Len(ReturnCrLF))
+        Response = Strings.Right(Response, Len(Response) - Len(ReturnCrLF))
 
-        If Right(Response, Len(KPrompt)) = KPrompt Then
-            Response = Left(Response, Len(Response) - Len(KPrompt))
+        If Strings.Right(Response, Len(KPrompt)) = KPrompt Then
+            Response = Strings.Left(Response, Len(Response) - Len(KPrompt))
         End If
 
         SendToKerstel_OK = Response
@@ -368,10 +368,10 @@ Public Class K4000
         Response = Axio1.ReadTil(EndMarker, Len(EndMarker), 4000, 5000)
         Response = ConvertFromBin(Response)
 
-        Response = Right(Response, Len(Response) - Len(ReturnCrLF))
+        Response = Strings.Right(Response, Len(Response) - Len(ReturnCrLF))
 
-        If Right(Response, Len(KPrompt)) = KPrompt Then
-            Response = Left(Response, Len(Response) - Len(KPrompt))
+        If Strings.Right(Response, Len(KPrompt)) = KPrompt Then
+            Response = Strings.Left(Response, Len(Response) - Len(KPrompt))
         End If
 
         SendToKerstel = Response
@@ -401,10 +401,10 @@ Public Class K4000
         Response = Axio1.ReadTil(EndMarker, Len(EndMarker), 50000, 1500000)
         Response = ConvertFromBin(Response)
 
-        Response = Right(Response, Len(Response) - Len(ReturnCrLF))
+        Response = Strings.Right(Response, Len(Response) - Len(ReturnCrLF))
 
-        If Right(Response, Len(KPrompt)) = KPrompt Then
-            Response = Left(Response, Len(Response) - Len(KPrompt))
+        If Strings.Right(Response, Len(KPrompt)) = KPrompt Then
+            Response = Strings.Left(Response, Len(Response) - Len(KPrompt))
         End If
 
         SendToKerstelDOWN = Response
@@ -421,7 +421,7 @@ Public Class K4000
     ''' Splits a seconds count into a date at midnight and a time of day. A non-numeric count leaves
     ''' both at the default Date value.
     ''' </summary>
-    Private Function SecondsToDateTime(ByRef inDate As Date, ByRef inTime As Date, ByRef inSeconds) As Object
+    Private Function SecondsToDateTime(ByRef inDate As Date, ByRef inTime As Date, ByRef inSeconds As Object) As Object
         'Returns a the date and the time representing the number of seconds from 1/1/2000
         inDate = CDate(Nothing)
         inTime = CDate(Nothing)
@@ -454,7 +454,7 @@ Public Class K4000
                     Do
                         ' Name lookup depends on Symbols having been filled by ReadSymbols. Only
                         ' the first three characters after "<" are compared.
-                        If Left(Symbols(iChar), 3) = Mid(Strng, O + 1, 3) Then
+                        If Strings.Left(Symbols(iChar), 3) = Mid(Strng, O + 1, 3) Then
                             Exit Do
                         End If
                         iChar += 1
@@ -463,7 +463,7 @@ Public Class K4000
                     ' The loop's Next adds one more, so O ends past the closing ">". For <CR>,
                     ' "CR>" already holds the ">", so O moves by 3. For <ESC>, "ESC" does not, so
                     ' O moves by 4.
-                    If Right(Symbols(iChar), 1) = ">" Then
+                    If Strings.Right(Symbols(iChar), 1) = ">" Then
                         O += Len(Symbols(iChar))
                     Else
                         O += Len(Symbols(iChar)) + 1
@@ -507,7 +507,7 @@ Public Class K4000
                 ' form, such as <13><10>. The "<13><10>" splits and the prompt strings elsewhere
                 ' depend on this.
                 If NameMode = 1 Then
-                    If Right(CStr(Symbols(SymbolNumber)), 1) = ">" Then
+                    If Strings.Right(CStr(Symbols(SymbolNumber)), 1) = ">" Then
                         ConvertStr = ConvertStr & "<" + Symbols(SymbolNumber)
                     Else
                         ConvertStr = ConvertStr & "<" + Symbols(SymbolNumber) + ">"

@@ -105,7 +105,7 @@ Partial Public Class DataDBB
         ' format the worksheet
         '--------------------------------------------
         With inWorkSheet
-            varRange = .Range("A1", Chr(65 + lastColumn) & "1")
+            varRange = .Range("A1", Chr(64 + lastColumn) & "1")
             varRange.AutoFormat(Excel.XlRangeAutoFormat.xlRangeAutoFormatClassic1)
             varRange.EntireColumn.AutoFit()
             ' This runs after AutoFormat so the fill colour replaces the format's own.

@@ -82,7 +82,8 @@ Partial Public Class DataDBB
           For i = 0 To inList.Items.Count - 1
             ' A null or empty ID clears Adder, but only while the list has items to loop over.
             If IsDBNull(rs.Fields("CONTACT_ID").Value) = False And rs.Fields("CONTACT_ID").Value <> "" Then
-              If rs.Fields("CONTACT_ID").Value = inList.Items(i) Then
+              ' Compared as text: a sighting ID in the list is a number, a contact ID need not be.
+              If rs.Fields("CONTACT_ID").Value = CStr(inList.Items(i)) Then
                 Adder = False
                 Exit For
               End If

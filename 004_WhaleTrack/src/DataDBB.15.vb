@@ -19,17 +19,6 @@ Partial Public Class DataDBB
     End Structure
 
 
-    Enum ExportType
-        ALL = 0
-        Comments = 1
-        ShipLog = 2
-        Effort = 3
-        Environmental = 4
-        Visual = 5
-        Acoustics = 6
-    End Enum
-
-
     ''' <summary>
     ''' Writes the SHIP_LOG track to a new shapefile at inFile. If inFile already exists, nothing is
     ''' written and no prompt is shown. DATADB must already be open.

@@ -154,7 +154,7 @@ Partial Public Class DataDBB
         aRS.MoveFirst()
         Do Until aRS.EOF
             With Temp_ACOUST(Which)
-                .ContactID = CStr(aRS.Fields("LOCAL_DATE").Value)
+                .ContactDate = aRS.Fields("LOCAL_DATE").Value
                 .ContactID = CStr(aRS.Fields("CONTACT_ID").Value)
                 .ContactType = CStr(aRS.Fields("CONTACT_TYPE").Value)
             End With
@@ -191,7 +191,7 @@ Partial Public Class DataDBB
         aRS.MoveFirst()
         Do Until aRS.EOF
             With Temp_ACOUST(Which)
-                .ContactID = CStr(aRS.Fields("LOCAL_DATE").Value)
+                .ContactDate = aRS.Fields("LOCAL_DATE").Value
                 .ContactID = CStr(aRS.Fields("CONTACT_ID").Value)
                 .ContactType = CStr(aRS.Fields("CONTACT_TYPE").Value)
             End With

@@ -36,7 +36,7 @@ Partial Public Class DataDBB
             DataT.Columns.Add(New DataColumn("Utc Date", GetType(Date)))
             DataT.Columns.Add(New DataColumn("Utc Time", GetType(String)))
             DataT.Columns.Add(New DataColumn("Local Date", GetType(Date)))
-            DataT.Columns.Add(New DataColumn("Local Time", GetType(Date)))
+            DataT.Columns.Add(New DataColumn("Local Time", GetType(String)))
             DataT.Columns.Add(New DataColumn("Type", GetType(String)))
             DataT.Columns.Add(New DataColumn("ID", GetType(String)))
             DataT.Columns.Add(New DataColumn("Call Type", GetType(String)))
@@ -157,8 +157,8 @@ Partial Public Class DataDBB
         POSRecord.Fields("LOCAL_TIME").Value = Format(inESTData.LocalTime, "HH:mm:ss")
         POSRecord.Fields("LATITUDE").Value = inESTData.Latitude
         POSRecord.Fields("LONGITUDE").Value = inESTData.Longitude
-        POSRecord.Fields("SHIP_LATITUDE").Value = inESTData.Ship_Longitude
-        POSRecord.Fields("SHIP_LONGITUDE").Value = inESTData.Ship_Latitude
+        POSRecord.Fields("SHIP_LATITUDE").Value = inESTData.Ship_Latitude
+        POSRecord.Fields("SHIP_LONGITUDE").Value = inESTData.Ship_Longitude
         POSRecord.Fields("SHIP_HEADING").Value = inESTData.Ship_Heading
         POSRecord.Fields("SHIP_DISTANCE").Value = inESTData.Ship_Distance
         POSRecord.Fields("SHIP_TO_POSITION").Value = inESTData.BearingTOShip
@@ -199,8 +199,8 @@ ModifyError:
                     .LocalTime = CDate(POSRecord.Fields("LOCAL_TIME").Value)
                     .Latitude = CDbl(POSRecord.Fields("LATITUDE").Value)
                     .Longitude = CDbl(POSRecord.Fields("LONGITUDE").Value)
-                    .Ship_Longitude = CDbl(POSRecord.Fields("SHIP_LATITUDE").Value)
-                    .Ship_Latitude = CDbl(POSRecord.Fields("SHIP_LONGITUDE").Value)
+                    .Ship_Latitude = CDbl(POSRecord.Fields("SHIP_LATITUDE").Value)
+                    .Ship_Longitude = CDbl(POSRecord.Fields("SHIP_LONGITUDE").Value)
                     .Ship_Heading = CDbl(POSRecord.Fields("SHIP_HEADING").Value)
                     .Ship_Distance = CDbl(POSRecord.Fields("SHIP_DISTANCE").Value)
                     .BearingTOShip = CDbl(POSRecord.Fields("SHIP_TO_POSITION").Value)

@@ -62,7 +62,8 @@ Partial Public Class DataDBB
             For i = 0 To UBound(GetEnv.UserParam, 2)
                 ' Blank names are skipped so no field lookup by an empty name is attempted.
                 If GetEnv.UserParam(0, i) <> "" Then
-                    GetEnv.UserParam(1, i) = Env.Fields(GetEnv.UserParam(0, i)).Value
+                    ' A column added after this row was stored holds Null, which reads as "".
+                    GetEnv.UserParam(1, i) = Env.Fields(GetEnv.UserParam(0, i)).Value & ""
                 End If
             Next i
         Else

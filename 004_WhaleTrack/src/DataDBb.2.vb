@@ -111,37 +111,39 @@ Partial Public Class DataDBB
         If rs.RecordCount Then
             ' The array is sized from RecordCount, which needs the static cursor opened above.
             ReDim Get_VisualData_ALL(rs.RecordCount - 1)
+            ' Get_VisualData_ALL(n) would be a recursive call here; VisRows is the same array.
+            Dim VisRows As Visual_Dataa() = Get_VisualData_ALL
             rs.MoveFirst()
             Do While Not rs.EOF
-                Get_VisualData_ALL(n).UTCDate = rs.Fields("UTC_DATE").Value
-                Get_VisualData_ALL(n).UTCTime = rs.Fields("UTC_TIME").Value
-                Get_VisualData_ALL(n).LocalDate = rs.Fields("LOCAL_DATE").Value
-                Get_VisualData_ALL(n).LocalTime = rs.Fields("LOCAL_TIME").Value
-                Get_VisualData_ALL(n).Latitude_Vessel = rs.Fields("VESSEL_LATITUDE").Value
-                Get_VisualData_ALL(n).Longitude_Vessel = rs.Fields("VESSEL_LONGITUDE").Value
-                Get_VisualData_ALL(n).Bearing_Vessel = rs.Fields("VESSEL_HEADING").Value
-                Get_VisualData_ALL(n).Speed_Vessel = rs.Fields("VESSEL_SPDKMPH").Value
-                Get_VisualData_ALL(n).Status_Effort = rs.Fields("STATUS").Value
-                Get_VisualData_ALL(n).Sighting_ID = rs.Fields("SIGHTING_ID").Value
-                Get_VisualData_ALL(n).ObserverName = rs.Fields("OBSERVER").Value
-                Get_VisualData_ALL(n).ObserverLoc = rs.Fields("OBS_LOCATION").Value
-                Get_VisualData_ALL(n).VisualAid = rs.Fields("VISUAL_AID").Value
-                Get_VisualData_ALL(n).EyeHeight = rs.Fields("EYE_HEIGHT").Value
-                Get_VisualData_ALL(n).Conv_Factor = rs.Fields("CONV_FACTOR").Value
-                Get_VisualData_ALL(n).Species = rs.Fields("SPECIES").Value
-                Get_VisualData_ALL(n).GroupSizeMin = rs.Fields("MIN_GRPSIZE").Value
-                Get_VisualData_ALL(n).GroupSizeBest = rs.Fields("BEST_GRPSIZE").Value
-                Get_VisualData_ALL(n).GroupSizeMax = rs.Fields("MAX_GRPSIZE").Value
-                Get_VisualData_ALL(n).Behavior = rs.Fields("BEHAVIOR").Value
-                Get_VisualData_ALL(n).Travel_Direction = rs.Fields("TRAVEL_DIR").Value
-                Get_VisualData_ALL(n).Reticles = rs.Fields("RETICLE").Value
-                Get_VisualData_ALL(n).Bearing_Relative = rs.Fields("BEARING").Value
-                Get_VisualData_ALL(n).Distance_km = rs.Fields("DISTANCE_KM").Value
-                Get_VisualData_ALL(n).Bearing_True = rs.Fields("TRUE_BEARING").Value
-                Get_VisualData_ALL(n).Latitude_Sighting = rs.Fields("LATITUDE").Value
-                Get_VisualData_ALL(n).Longitude_Sighting = rs.Fields("LONGITUDE").Value
-                Get_VisualData_ALL(n).Temperature = rs.Fields("TEMPERATURE").Value
-                Get_VisualData_ALL(n).Pressure = rs.Fields("PRESSURE").Value
+                VisRows(n).UTCDate = rs.Fields("UTC_DATE").Value
+                VisRows(n).UTCTime = rs.Fields("UTC_TIME").Value
+                VisRows(n).LocalDate = rs.Fields("LOCAL_DATE").Value
+                VisRows(n).LocalTime = rs.Fields("LOCAL_TIME").Value
+                VisRows(n).Latitude_Vessel = rs.Fields("VESSEL_LATITUDE").Value
+                VisRows(n).Longitude_Vessel = rs.Fields("VESSEL_LONGITUDE").Value
+                VisRows(n).Bearing_Vessel = rs.Fields("VESSEL_HEADING").Value
+                VisRows(n).Speed_Vessel = rs.Fields("VESSEL_SPDKMPH").Value
+                VisRows(n).Status_Effort = rs.Fields("STATUS").Value
+                VisRows(n).Sighting_ID = rs.Fields("SIGHTING_ID").Value
+                VisRows(n).ObserverName = rs.Fields("OBSERVER").Value
+                VisRows(n).ObserverLoc = rs.Fields("OBS_LOCATION").Value
+                VisRows(n).VisualAid = rs.Fields("VISUAL_AID").Value
+                VisRows(n).EyeHeight = rs.Fields("EYE_HEIGHT").Value
+                VisRows(n).Conv_Factor = rs.Fields("CONV_FACTOR").Value
+                VisRows(n).Species = rs.Fields("SPECIES").Value
+                VisRows(n).GroupSizeMin = rs.Fields("MIN_GRPSIZE").Value
+                VisRows(n).GroupSizeBest = rs.Fields("BEST_GRPSIZE").Value
+                VisRows(n).GroupSizeMax = rs.Fields("MAX_GRPSIZE").Value
+                VisRows(n).Behavior = rs.Fields("BEHAVIOR").Value
+                VisRows(n).Travel_Direction = rs.Fields("TRAVEL_DIR").Value
+                VisRows(n).Reticles = rs.Fields("RETICLE").Value
+                VisRows(n).Bearing_Relative = rs.Fields("BEARING").Value
+                VisRows(n).Distance_km = rs.Fields("DISTANCE_KM").Value
+                VisRows(n).Bearing_True = rs.Fields("TRUE_BEARING").Value
+                VisRows(n).Latitude_Sighting = rs.Fields("LATITUDE").Value
+                VisRows(n).Longitude_Sighting = rs.Fields("LONGITUDE").Value
+                VisRows(n).Temperature = rs.Fields("TEMPERATURE").Value
+                VisRows(n).Pressure = rs.Fields("PRESSURE").Value
                 n = n + 1
                 rs.MoveNext()
             Loop

@@ -44,6 +44,8 @@ Partial Public Class Distance_Util
         Dim typed As String
         For il As Integer = ilc To dt.Rows.Count - 1
 
+            ' Each row is read afresh; an empty cell must not keep the row above's value.
+            b1 = Nothing : l1 = Nothing : b2 = Nothing : l2 = Nothing : bg = Nothing : ld = Nothing
             If Not (IsDBNull(DataGrid1.Item(il, 0))) Then
                 b1 = DataGrid1.Item(il, 0)
             End If

@@ -1190,6 +1190,27 @@ Partial Public Class SysDBB
     RST.Close()
   End Function
   ''' <summary>
+  ''' Adds to an older settings file each column CreateSysDB makes that it lacks, as a nullable
+  ''' column of the same kind (a Yes/No column reads False on existing rows).
+  ''' </summary>
+  Private Sub CheckSysFields()
+    Dim Tables() As String = {"PARAMETERSS", "PREFS", "MAPS"}
+    Dim Columns() As String = {"CATEGORY TEXT,NAME TEXT,SINGLE_PARA SINGLE,SEND_ACOUSTICS YESNO,SEND_VISUAL YESNO,SEND_ENV YESNO,SEND_EFFORT YESNO,SEND_COMMENT YESNO,SEND_CHAT YESNO,SEND_ESTPOS YESNO,SEND_GPS YESNO",
+      "DATAFILE TEXT,MAP_SCALE SINGLE,MAP_MOVEABLE YESNO,MAP_BACKGROUND LONG,GPS_PORT TEXT,SHIP_LOG YESNO,SHIP_LOG_TIME LONG,SHOW_ARRAY YESNO,ARRAY_DISTANCE SINGLE,CONTACT_DISTANCE SINGLE,ISHMAEL_PORT TEXT,AVG_HEADING LONG,SHIP_HEIGHT SINGLE,SHIP_PLOT_MS SINGLE,REFRACTION YESNO,AUTO_OUTPUT YESNO,SYNC_TIME YESNO,ENV_TIME TEXT,KESTREL_PORT LONG,SERVER_PORT TEXT,ACOUSTIC_LINES YESNO,START_GPS YESNO,AVG_HEAD_METHOD YESNO,LINE_TIME LONG,PT_SIZE LONG,DO_BOTH_COLOR YESNO,BOTH_COLOR LONG,AUTOTRACK YESNO",
+      "MAP_LOCATIONS MEMO,MAP_SELECTED YESNO,LINE_COLOR LONG,FILL_COLOR LONG,LABEL_FEATURE LONG,COLOR_SCHEME LONG,START_COLOR LONG,END_COLOR LONG"}
+    Dim i As Integer
+    ' A column that cannot be added is skipped, as in DataDBB.CheckAndAddFields.
+    On Error Resume Next
+    For i = 0 To 2
+      For Each Col As String In Split(Columns(i), ",")
+        If Not DoesSysFieldExist(Tables(i), Split(Col, " ")(0)) Then
+          SysDB.Execute("ALTER TABLE " & Tables(i) & " ADD COLUMN " & Col)
+        End If
+      Next
+    Next
+  End Sub
+
+  ''' <summary>
   ''' The parameters are passed ByRef but never changed.
   ''' </summary>
   Public Function DoesSysFieldExist(ByRef inTableName As String, ByRef inFieldName As String) As Boolean

@@ -80,8 +80,8 @@ Public Class View_Sightings
                     CScheme = New MapWinGIS.ShapefileColorScheme
                     Dim tempmax, tempmin As Double
                     Dim strDispValue As String
-                    tempmax = shpA.CellValue(0, 0)
-                    tempmin = shpA.CellValue(0, 0)
+                    tempmax = shpA.CellValue(ColorScheme, 0)
+                    tempmin = shpA.CellValue(ColorScheme, 0)
                     For p = 0 To shpA.NumShapes - 1
                         If shpA.CellValue(ColorScheme, p) < tempmax Then
                             tempmax = shpA.CellValue(ColorScheme, p)
@@ -127,7 +127,7 @@ L0:
 
     End Sub
     Private Sub ListBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBox2.SelectedIndexChanged
-        DataDB.List_All_IDS(ListBox3, ListBox2.SelectedItem, sender.text)
+        DataDB.List_All_IDS(ListBox3, ListBox1.SelectedItem, sender.text)
 
         UpdatePlots()
     End Sub

@@ -213,21 +213,21 @@ Public Class Editt_Visuall
         Me.Show()
 
     End Sub
-    Private Sub TextBox41_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TextBox41_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox41.TextChanged
         If IsNumeric(TextBox41.Text) = False And TextBox41.Text <> "" Then
             TextBox41.Text = strText1
         End If
         strText1 = TextBox41.Text
     End Sub
 
-    Private Sub TextBox40_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TextBox40_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox40.TextChanged
         If IsNumeric(sender.Text) = False And sender.Text <> "" Then
             sender.Text = strText2
         End If
         strText2 = sender.Text
     End Sub
 
-    Private Sub TextBox39_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TextBox39_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox39.TextChanged
         If IsNumeric(sender.Text) = False And sender.Text <> "" Then
             sender.Text = strText3
         End If
@@ -246,14 +246,14 @@ Public Class Editt_Visuall
         strSightID = sender.Text
     End Sub
 
-    Private Sub TextBox38_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TextBox38_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox38.TextChanged
         If IsNumeric(TextBox38.Text) = False And TextBox38.Text <> "" Then
             TextBox38.Text = strRet
         End If
         strRet = TextBox38.Text
     End Sub
 
-    Private Sub TextBox37_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TextBox37_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox37.TextChanged
         If IsNumeric(TextBox37.Text) = False And TextBox37.Text <> "" Then
             TextBox37.Text = strBear
         End If

@@ -93,7 +93,7 @@ Public Class View_Data
 
 #Region "Controls"
 
-    Private Sub ReSize1_PreResize(ByVal ControlName As String, ByVal ControlType As String, ByRef NewTop As Integer, ByRef NewLeft As Integer, ByRef NewWidth As Integer, ByRef NewHeight As Integer, ByRef NewFontSize As Single, ByRef IgnoreControl As Boolean, ByVal CurrentControl As System.Windows.Forms.Control)
+    Private Sub ReSize1_PreResize(ByVal ControlName As String, ByVal ControlType As String, ByRef NewTop As Integer, ByRef NewLeft As Integer, ByRef NewWidth As Integer, ByRef NewHeight As Integer, ByRef NewFontSize As Single, ByRef IgnoreControl As Boolean, ByVal CurrentControl As System.Windows.Forms.Control) Handles ReSize1.PreResize
         ' Caps the font at 11 while the form grows, so enlarged text does not outgrow the
         ' controls.
         If NewFontSize > 11 Then NewFontSize = 11
@@ -110,7 +110,7 @@ Public Class View_Data
     End Sub
 
     Private Sub ListBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBox2.SelectedIndexChanged
-        SYSMOD.DataDB.List_All_IDS(ListBox3, CStr(ListBox2.SelectedItem), sender.text)
+        SYSMOD.DataDB.List_All_IDS(ListBox3, CStr(ListBox1.SelectedItem), sender.text)
         UpdateTables()
 
     End Sub

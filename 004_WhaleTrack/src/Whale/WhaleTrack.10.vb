@@ -393,7 +393,7 @@ Partial Public Class WhaleTrack
         DataGrid4.DataSource = DataDB.Effort_Table(Today)
     End Sub
 
-    Private Sub TextBox41_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TextBox41_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox41.TextChanged
         With TextBox41
             If Not IsNumeric(.Text) And Not .Text = "" Then
                 .Text = strText1
@@ -402,7 +402,7 @@ Partial Public Class WhaleTrack
         End With
     End Sub
 
-    Private Sub TextBox40_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TextBox40_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox40.TextChanged
         With sender
             If Not IsNumeric(.Text) And Not .Text = "" Then
                 .Text = strText2
@@ -411,7 +411,7 @@ Partial Public Class WhaleTrack
         End With
     End Sub
 
-    Private Sub TextBox39_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TextBox39_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox39.TextChanged
         With sender
             If Not IsNumeric(.Text) And Not .Text = "" Then
                 .Text = strText3

@@ -80,9 +80,8 @@ Partial Public Class WhaleTrack
                     End If
                 End If
 
-                ' Eye height is ship plus observer height. The result is handled as metres: it is
-                ' divided by 1000 for the km label and by 1852 for Destination, so 3704 gives
-                ' 3.704 km and 2 nautical miles.
+                ' Eye height is ship plus observer height. The result is in metres: it is divided
+                ' by 1000 for the km label and for Destination, which takes km.
                 DistTo = RetDistToStation(CSng(TextBox38.Text), (ShipEyeHeight + ObsEyeHeight), VisualAid_Correction, Refraction, Temperature, Pressure)
 
                 Label64.Text = "Distance: " & Format(DistTo / 1000, "0.000") & " km"
@@ -107,8 +106,8 @@ Partial Public Class WhaleTrack
                     End If
 
                     Label86.Text = "Bearing: " & Format(BearTo, "000.0")
-                    ' Destination takes its distance in nautical miles.
-                    Dest_Obj = Destination(GpsReceiver.Position.Latitude.DecimalDegrees, GpsReceiver.Position.Longitude.DecimalDegrees, BearTo, (DistTo / 1852))
+                    ' Destination takes its distance in km.
+                    Dest_Obj = Destination(GpsReceiver.Position.Latitude.DecimalDegrees, GpsReceiver.Position.Longitude.DecimalDegrees, BearTo, (DistTo / 1000))
 
                     Label83.Text = "Latitude: " & Dest_Obj.Latitude
                     Label84.Text = "Longitude: " & Dest_Obj.Longitude
@@ -241,23 +240,23 @@ Partial Public Class WhaleTrack
     ''' CheckBox3 and CheckBox4 act as a pair. Checking one fills the observer from its text and
     ''' unchecks the other.
     ''' </summary>
-    Private Sub CheckBox3_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub CheckBox3_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox3.CheckedChanged
         If sender.checked = True Then
             ComboBox2.Text = GetBeobactName(sender.Text)
             CheckBox4.Checked = False
         End If
     End Sub
-    Private Sub CheckBox4_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub CheckBox4_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox4.CheckedChanged
         If sender.checked = True Then
             ComboBox2.Text = GetBeobactName(sender.Text)
             CheckBox3.Checked = False
         End If
     End Sub
-    Private Sub MenuItem54_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem54_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem54.Click
         Call Edit_Visual_Grid()
     End Sub
 
-    Private Sub MenuItem55_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem55_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem55.Click
         Call Delete_Visual_Grid()
     End Sub
 
@@ -338,18 +337,18 @@ Partial Public Class WhaleTrack
     End Sub
 
 
-    Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button9.Click
         ComboBox8.Text = "Sperm Whales"
         Button3_Click_1(sender, e)
     End Sub
-    Private Sub Button10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button10.Click
         ' The ID is forced to 1 because CalcTempPositions looks up vessel positions under ID 1.
         ComboBox8.Text = "Tagging Vessel"
         TextBox36.Text = CStr(1)
         Button3_Click_1(sender, e)
     End Sub
 
-    Private Sub Button11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button11.Click
         ComboBox8.Text = "Photo ID"
         TextBox36.Text = CStr(1)
         Button3_Click_1(sender, e)
@@ -631,8 +630,9 @@ Partial Public Class WhaleTrack
         xrow = DataGrid3.CurrentRowIndex
         VDataTable = DataDB.Visual_DataTable(Today, "", "")
         DataGrid3.DataSource = VDataTable.DefaultView
-        ' The selection moves to the previous row only when the earlier index was 5 or less.
-        If xrow <= 5 Then
+        ' The selection moves to the previous row only when the earlier index was 1 to 5 (a
+        ' negative row is a no-op in .NET's DataGrid but throws in Mono's).
+        If xrow <= 5 And xrow >= 1 Then
             DataGrid3.CurrentRowIndex = xrow - 1
         End If
     End Sub

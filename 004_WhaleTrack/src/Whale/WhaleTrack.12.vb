@@ -137,7 +137,7 @@ Partial Public Class WhaleTrack
     End Sub
 
 
-    Private Sub MenuItem51_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem51_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem51.Click
         Delete_Grid_Comment()
     End Sub
 
@@ -180,7 +180,7 @@ Partial Public Class WhaleTrack
         Edit_Grid_Comment()
     End Sub
 
-    Private Sub MenuItem50_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem50_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem50.Click
         Edit_Grid_Comment()
     End Sub
 
@@ -188,7 +188,7 @@ Partial Public Class WhaleTrack
     ''' The array is placed at the ship's own earlier fix: the GPSBUFF entry nearest in time to
     ''' ARRAY_DISTANCE / speed seconds ago.
     ''' </summary>
-    Private Sub Timer1_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs)
+    Private Sub Timer1_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles Timer1.Elapsed
 
         Dim i As Integer
         Dim Position As New Position

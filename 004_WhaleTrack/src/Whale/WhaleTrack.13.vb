@@ -511,7 +511,7 @@ Partial Public Class WhaleTrack
             EditAc.Set_ACTIVEWHALE(Me)
         End If
     End Sub
-    Private Sub CheckBox11_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CheckBox11_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox11.CheckedChanged
         ' When one of these three is checked, the other two are cleared, so at most one stays
         ' checked.
         If CheckBox11.Checked Then
@@ -519,19 +519,19 @@ Partial Public Class WhaleTrack
             CheckBox13.Checked = False
         End If
     End Sub
-    Private Sub CheckBox12_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CheckBox12_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox12.CheckedChanged
         If CheckBox12.Checked Then
             CheckBox11.Checked = False
             CheckBox13.Checked = False
         End If
     End Sub
-    Private Sub CheckBox13_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CheckBox13_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox13.CheckedChanged
         If CheckBox13.Checked Then
             CheckBox11.Checked = False
             CheckBox12.Checked = False
         End If
     End Sub
-    Private Sub AxIO2_IOQueueEvent(ByVal sender As Object, ByVal e As AxIOLib._DIOEvents_IOQueueEventEvent)
+    Private Sub AxIO2_IOQueueEvent(ByVal sender As Object, ByVal e As AxIOLib._DIOEvents_IOQueueEventEvent) Handles AxIO2.IOQueueEvent
 
         If e.numCharsInputQue > 0 Then
             Me.GroupBox14.Text = "Ishmael: " & "Reading"
@@ -583,7 +583,7 @@ CheckF:
         AxIO2.Close()
     End Sub
 
-    Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button12.Click
         OpenDepth()
     End Sub
     Private Sub OpenDepth()
@@ -611,7 +611,7 @@ CheckF:
         MsgBox(Err.Description)
 
     End Sub
-    Private Sub AxIO3_IOQueueEvent(ByVal sender As Object, ByVal e As AxIOLib._DIOEvents_IOQueueEventEvent)
+    Private Sub AxIO3_IOQueueEvent(ByVal sender As Object, ByVal e As AxIOLib._DIOEvents_IOQueueEventEvent) Handles AxIO3.IOQueueEvent
         On Error Resume Next
         If e.numCharsInputQue > 0 Then
             ' Only the first comma-separated field is used, and only if it is numeric. Errors are

@@ -262,7 +262,7 @@ Partial Public Class WhaleTrack
             Device_Info.SoftwareVersion = GpsReceiver.Device.SoftwareVersion
             Device_Info.Protocol = GpsReceiver.Device.Protocol.ToString
             Device_Info.BatteryLife = GpsReceiver.Device.BatteryLife.ToString
-            Device_Info.SupportsWaypointCity = GpsReceiver.Device.SupportsWaypointAddress
+            Device_Info.SupportsWayPointAddress = GpsReceiver.Device.SupportsWaypointAddress
             Device_Info.SupportsWayAltitude = GpsReceiver.Device.SupportsWaypointAltitude
             Device_Info.SupportsWaypointCity = GpsReceiver.Device.SupportsWaypointCity
             Device_Info.SupportsWaypointColor = GpsReceiver.Device.SupportsWaypointColor
@@ -515,7 +515,7 @@ Partial Public Class WhaleTrack
             KestrelOpen = True
         End If
         'get date and time
-
+        K40001.GetDateTime(d, t)
         MsgBox("Date: " & d & vbCrLf & "Time: " & t)
 
     End Sub

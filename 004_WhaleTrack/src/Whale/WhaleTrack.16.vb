@@ -41,7 +41,7 @@ Partial Public Class WhaleTrack
     ''' two, and clicking the checked item stops output and leaves none checked. sender is
     ''' late-bound, so it must be a MenuItem.
     ''' </summary>
-    Private Sub MenuItem61_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem61_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem61.Click, MenuItem62.Click, MenuItem63.Click
         ' Same start-up rule as the calibration handler: no mode is sent unless the meter could be
         ' opened.
         If KestrelOpen = False Then If StartKestrel() = False Then Exit Sub Else KestrelOpen = True
@@ -52,15 +52,15 @@ Partial Public Class WhaleTrack
             ' mode is started.
             Select Case sender.text
                 Case "Polled"
-                    K40001.START_OUTPUT_CONTINOUS(K4000.Continue_Option.Polled)
+                    K40001.START_OUTPUT_CONTINOUS(K4000.Continue_Option.Output_Polled)
                     MenuItem62.Checked = False
                     MenuItem63.Checked = False
                 Case "Continuous"
-                    K40001.START_OUTPUT_CONTINOUS(K4000.Continue_Option.Continuous)
+                    K40001.START_OUTPUT_CONTINOUS(K4000.Continue_Option.Output_Continuous)
                     MenuItem61.Checked = False
                     MenuItem63.Checked = False
                 Case "Service Continuous"
-                    K40001.START_OUTPUT_CONTINOUS(K4000.Continue_Option.ServiceConinuous)
+                    K40001.START_OUTPUT_CONTINOUS(K4000.Continue_Option.Service_Continuous)
                     MenuItem61.Checked = False
                     MenuItem62.Checked = False
                 Case Else
@@ -74,7 +74,7 @@ Partial Public Class WhaleTrack
     ''' <summary>
     ''' Only the check mark changes here; nothing is sent to the meter.
     ''' </summary>
-    Private Sub MenuItem59_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem59_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem58.Click, MenuItem59.Click, MenuItem60.Click
         sender.checked = Not sender.checked
     End Sub
 #End Region
@@ -83,7 +83,7 @@ Partial Public Class WhaleTrack
     ''' Keeps CheckedListBox1 single-choice. Checking an item unchecks all others, while unchecking
     ''' changes nothing else.
     ''' </summary>
-    Private Sub CheckedListBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CheckedListBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckedListBox1.SelectedIndexChanged
         Dim i As Integer
 
         If CheckedListBox1.GetItemChecked(CheckedListBox1.SelectedIndex) = False Then Exit Sub
@@ -97,7 +97,7 @@ Partial Public Class WhaleTrack
     ''' <summary>
     ''' Same single-choice rule as SelectedIndexChanged, for a double click.
     ''' </summary>
-    Private Sub CheckedListBox1_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CheckedListBox1_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckedListBox1.DoubleClick
         Dim i As Integer
 
         If CheckedListBox1.GetItemChecked(CheckedListBox1.SelectedIndex) = False Then Exit Sub
@@ -112,7 +112,7 @@ Partial Public Class WhaleTrack
     ''' <summary>
     ''' Logs one effort row per checked item. Each row is stored locally and sent to the clients.
     ''' </summary>
-    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
         Dim i As Integer
         Dim Msg As String
         Dim EffData As DataDBB.Effort_Data
@@ -168,13 +168,13 @@ Partial Public Class WhaleTrack
 
         DataGrid4.DataSource = DataDB.Effort_Table(CStr(Today))
     End Sub
-    Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         AddCurrentEffort("START EFFORT")
     End Sub
-    Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
         AddCurrentEffort("END EFFORT")
     End Sub
-    Private Sub MenuItem49_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem49_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem49.Click
 
         Dim index As Integer = DataGrid4.CurrentRowIndex
 
@@ -190,7 +190,7 @@ Partial Public Class WhaleTrack
     ''' KeyData includes modifier keys, so only a bare Delete removes the row. Shift+Delete or
     ''' Ctrl+Delete does nothing.
     ''' </summary>
-    Private Sub DataGrid4_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub DataGrid4_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DataGrid4.KeyDown
 
         Dim index As Integer = DataGrid4.CurrentRowIndex
 
@@ -208,7 +208,7 @@ Partial Public Class WhaleTrack
     ''' position. Unchecking the observer first clears their stored position, so no position stays
     ''' checked.
     ''' </summary>
-    Private Sub CheckedListBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CheckedListBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckedListBox2.SelectedIndexChanged
         Dim position As String
         Dim i As Integer
 
@@ -234,7 +234,7 @@ Partial Public Class WhaleTrack
     ''' Checking a position assigns it to the observer selected in CheckedListBox2, and unchecking
     ''' clears it. Another observer already holding the same position keeps it.
     ''' </summary>
-    Private Sub CheckedListBox3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CheckedListBox3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckedListBox3.SelectedIndexChanged
         Dim i As Integer
 
         If CheckedListBox3.GetItemChecked(CheckedListBox3.SelectedIndex) = False Then
@@ -272,17 +272,17 @@ Partial Public Class WhaleTrack
             EEff.Show()
         End If
     End Sub
-    Private Sub MenuItem48_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem48_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem48.Click
         Edit_Effort()
     End Sub
-    Private Sub DataGrid4_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DataGrid4_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGrid4.DoubleClick
         Edit_Effort()
     End Sub
     ''' <summary>
     ''' Logs one line per checked observer, e.g. "Observer: &lt;name&gt; at &lt;position&gt;". An
     ''' observer without a position gives a line ending in "at ".
     ''' </summary>
-    Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
 
         Dim i As Integer
         Dim message As String

@@ -93,15 +93,15 @@ Partial Public Class WhaleTrack
         End If
     End Sub
 
-    Private Sub MenuItem110_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem110_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem110.Click
         tpt = True
     End Sub
 
-    Private Sub MenuItem111_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem111_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem111.Click
         Call Clear_All_Tracks()
     End Sub
 
-    Private Sub MenuItem112_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem112_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem112.Click
         CColor = True
     End Sub
 
@@ -111,7 +111,7 @@ Partial Public Class WhaleTrack
 
     Private Sub ReSize1_PreResize(ByVal ControlName As String, ByVal ControlType As String, ByRef NewTop As Integer, _
         ByRef NewLeft As Integer, ByRef NewWidth As Integer, ByRef NewHeight As Integer, ByRef NewFontSize As Single, _
-        ByRef IgnoreControl As Boolean, ByVal CurrentControl As System.Windows.Forms.Control)
+        ByRef IgnoreControl As Boolean, ByVal CurrentControl As System.Windows.Forms.Control) Handles ReSize1.PreResize
         ' Caps scaled fonts at 12 points, however far the form is enlarged.
         If NewFontSize > 12 Then NewFontSize = 12
     End Sub

@@ -242,7 +242,7 @@ ErrHandle:
 ' values.
 ErrHandle:
     End Sub
-    Private Sub ReSize1_PreResize1(ByVal ControlName As String, ByVal ControlType As String, ByRef NewTop As Integer, ByRef NewLeft As Integer, ByRef NewWidth As Integer, ByRef NewHeight As Integer, ByRef NewFontSize As Single, ByRef IgnoreControl As Boolean, ByVal CurrentControl As System.Windows.Forms.Control)
+    Private Sub ReSize1_PreResize1(ByVal ControlName As String, ByVal ControlType As String, ByRef NewTop As Integer, ByRef NewLeft As Integer, ByRef NewWidth As Integer, ByRef NewHeight As Integer, ByRef NewFontSize As Single, ByRef IgnoreControl As Boolean, ByVal CurrentControl As System.Windows.Forms.Control) Handles ReSize1.PreResize
         Select Case ControlName
             Case "GroupBox8", "GroupBox7", "GroupBox12", "GroupBox13"
                 ' Group boxes are capped at 8 pt and all other controls at 11 pt, so growing the
@@ -316,7 +316,7 @@ TheError:
             End If
         End If
     End Sub
-    Private Sub MenuItem108_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem108_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem108.Click
         PTSizeChange = True
     End Sub
 
@@ -431,10 +431,10 @@ ErrHandle:
 
     Private Sub ADD1_Ship_Point()
     End Sub
-    Private Sub MenuItem109_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem109_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem109.Click
         IDPoint = True
     End Sub
-    Private Sub AxMap1_SelectBoxFinal(ByVal sender As Object, ByVal e As AxMapWinGIS._DMapEvents_SelectBoxFinalEvent)
+    Private Sub AxMap1_SelectBoxFinal(ByVal sender As Object, ByVal e As AxMapWinGIS._DMapEvents_SelectBoxFinalEvent) Handles AxMap1.SelectBoxFinal
         Dim distKM As Double
         If AxMap1.CursorMode = MapWinGIS.tkCursorMode.cmZoomIn Or AxMap1.CursorMode = MapWinGIS.tkCursorMode.cmZoomOut Then
             Dim MapExtents As MapWinGIS.Extents
@@ -445,7 +445,7 @@ ErrHandle:
         End If
     End Sub
 
-    Private Sub AxMap1_MouseDownEvent(ByVal sender As Object, ByVal e As AxMapWinGIS._DMapEvents_MouseDownEvent)
+    Private Sub AxMap1_MouseDownEvent(ByVal sender As Object, ByVal e As AxMapWinGIS._DMapEvents_MouseDownEvent) Handles AxMap1.MouseDownEvent
         'allow them to click on the map and get the distance and bearing
         If e.button = 2 Then
             If AxMap1.CursorMode <> MapWinGIS.tkCursorMode.cmZoomIn And AxMap1.CursorMode <> MapWinGIS.tkCursorMode.cmZoomOut Then

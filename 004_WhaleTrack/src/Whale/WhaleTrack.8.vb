@@ -13,7 +13,7 @@ Partial Public Class WhaleTrack
     ''' Zoom clicks store the map height in km as the map scale, and every click tool below acts on
     ''' the one click that follows its flag being set.
     ''' </summary>
-    Private Sub AxMap1_MouseUpEvent(ByVal sender As Object, ByVal e As AxMapWinGIS._DMapEvents_MouseUpEvent)
+    Private Sub AxMap1_MouseUpEvent(ByVal sender As Object, ByVal e As AxMapWinGIS._DMapEvents_MouseUpEvent) Handles AxMap1.MouseUpEvent
         Dim ExtentX As Double
         Dim CXt As MapWinGIS.Extents
         Dim SpSelect, i As Integer

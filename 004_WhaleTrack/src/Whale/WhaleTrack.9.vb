@@ -8,10 +8,10 @@ Imports System.IO
 Imports MapWinGIS
 Imports AxMapWinGIS
 Imports System.Runtime.InteropServices
-Imports SysDBB
+Imports WhaleTrack.SysDBB
 Imports SysDBFile
 Imports System
-Imports DataDBB
+Imports WhaleTrack.DataDBB
 Imports WhaleTrack.Whale.SYSMOD
 Imports System.IO.File
 Imports WhaleTrack.Whale.GPSMod
@@ -33,7 +33,6 @@ Partial Public Class WhaleTrack
         Dim TmpDate As Date
         Dim AcoustTime As Date
 
-        Dim U As UpdateAcousticPanel
         Dim U_ID As Acoustic_UniIDs()
         Dim J As Integer
         Dim Clr As UInteger
@@ -151,7 +150,6 @@ Partial Public Class WhaleTrack
         Dim TmpDate As Date
         Dim AcoustTime As Date
 
-        Dim U As UpdateAcousticPanel
 
         Dim Clr As UInteger
         Clr = Convert.ToUInt32(ColorTranslator.ToWin32(ActiveColor))
@@ -389,7 +387,7 @@ L1:
 
 
 
-    Private Sub MenuItem107_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem107_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem107.Click
         On Error GoTo L1
         OpenFileDialog1.Filter = "ACCESS DATA (*.mdb)|*.mdb"
         OpenFileDialog1.ShowDialog()
@@ -414,7 +412,7 @@ L1:
 
     End Sub
 
-    Private Sub MenuItem106_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem106_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem106.Click
         Dim SnapPic As MapWinGIS.Image = New MapWinGIS.Image
         Dim Ext As MapWinGIS.Extents
         Ext = AxMap1.Extents
@@ -502,7 +500,7 @@ L1:
     End Sub
 
 
-    Private Sub MenuItem64_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem64_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem64.Click
         Dim LayerHand As Integer
         Dim ctr As Integer
         AxMap1.ClearDrawings()
@@ -524,7 +522,7 @@ L1:
 
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim VSight As Visual_Sight = New Visual_Sight
+        Dim VSight As View_Sightings = New View_Sightings
         VSight.Show()
     End Sub
 
@@ -584,24 +582,24 @@ L1:
         TextBox14.Text() = sender.text()
     End Sub
 
-    Private Sub MenuItem98_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem98_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem98.Click, MenuItem99.Click, MenuItem100.Click
         TextBox16.Text() = sender.text()
     End Sub
 
-    Private Sub MenuItem101_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem101_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem101.Click, MenuItem102.Click, MenuItem103.Click, MenuItem104.Click
         TextBox11.Text() = sender.text()
     End Sub
 
 
-    Private Sub MenuItem52_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem52_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem52.Click
         Edit_Env_Grid()
     End Sub
 
-    Private Sub MenuItem53_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem53_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem53.Click
         Delete_Env_Grid()
     End Sub
 
-    Private Sub DataGrid5_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub DataGrid5_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DataGrid5.KeyDown
         Dim selRow As Integer = DataGrid5.CurrentRowIndex()
         ' -1 means no row is selected.
         If selRow < 0 Then

@@ -1,0 +1,168 @@
+Option Strict Off
+Option Explicit On
+Imports WhaleTrack.Whale
+
+''' <summary>
+''' The settings window Optfrm (J1) and the view and edit data jobs (J56 to J61), driven through
+''' the real windows on a settings file and a data file in a temp folder, opened as SYSMOD's
+''' SysDB and DataDB.
+''' </summary>
+Public Class SettingsAndEditTests
+
+    Private Shared ReadOnly D As Date = #6/1/2024#
+
+    ''' <summary>SYSMOD is a Friend module: its globals are reached by name.</summary>
+    Private Shared ReadOnly SysMod As Type = GetType(SysDBB).Assembly.GetType("WhaleTrack.SYSMOD")
+
+    Private Shared Function Glob(ByVal name As String) As Object
+        Return SysMod.GetField(name).GetValue(Nothing)
+    End Function
+
+    Private Shared Sub SetGlob(ByVal name As String, ByVal value As Object)
+        SysMod.GetField(name).SetValue(Nothing, value)
+    End Sub
+
+    Private Shared Function SysDB() As SysDBB
+        Return Glob("SysDB")
+    End Function
+
+    Private Shared Function DataDB() As DataDBB
+        Return Glob("DataDB")
+    End Function
+
+    Private Shared Function Ctl(Of T As Control)(ByVal f As Control, ByVal name As String) As T
+        Return CType(f.Controls.Find(name, True)(0), T)
+    End Function
+
+    Private Shared Function Rows(ByVal g As DataGrid) As Integer
+        Return CType(g.BindingContext(g.DataSource), CurrencyManager).Count
+    End Function
+
+    Private Shared Function Opened(Of T As Form)() As T
+        Return Application.OpenForms.OfType(Of T)().Single()
+    End Function
+
+    ''' <summary>Creates and opens SYSMOD's settings and data files in dir.</summary>
+    Private Shared Sub OpenFiles(ByVal dir As String)
+        SysDB.CreateSysDB(IO.Path.Combine(dir, "SYSDB.mdb"))
+        SysDB.OpenSysDB(IO.Path.Combine(dir, "SYSDB.mdb"))
+        DataDB.CreateDataDB(IO.Path.Combine(dir, "data.mdb"))
+        DataDB.OpenDataDB(IO.Path.Combine(dir, "data.mdb"))
+    End Sub
+
+    ''' <summary>One record of each kind on D: comment, effort, environmental, sighting 1 and contact 7.</summary>
+    Private Shared Sub Seed()
+        With DataDB()
+            .ADD_COMMENT(D, #8:00:00 AM#, D, #10:00:00 AM#, "first")
+            .ADD_Effort_Status(D, #8:01:00 AM#, D, #10:01:00 AM#, "START EFFORT")
+            .Add_Environmental(D, #8:02:00 AM#, D, #10:02:00 AM#, 10, 20, "None", "Blue", "Good", "Clear", 50, 3, 20, "N", 1, "S", 15, 1010, New String(,) {{""}, {""}})
+            .Add_Sighting(1, D, #8:03:00 AM#, D, #10:03:00 AM#, 10.0, -20.0, 30.0, 12.0, True, "Obs", "Bridge", 10.0F, "Binoculars", 0.1F, "Sperm Whales", "N", 1, 2, 3, "Travel", 1.0F, 60.0F, False, 20.0F, 1000.0F)
+            Dim a As DataDBB.ACOUST_PARAM
+            a.DateUTC = D : a.TimeUTC = #8:04:00 AM# : a.DateNow = D : a.TimeNow = #10:04:00 AM#
+            a.ContactID = "7" : a.ContactType = "Sperm" : a.CallType = "Click" : a.Bearing_Direction = "Both"
+            a.ContactBearing = 45 : a.ContactDistance = 2 : a.ArrayLat = 10 : a.ArrayLong = -20 : a.ArrayBearing = 30
+            a.ShipLat = 10 : a.ShipLong = -20 : a.ShipBear = 30
+            .ADD_ACOUSTICS(a)
+        End With
+    End Sub
+
+    Private Shared Sub InTemp(ByVal body As Action(Of String))
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "wt_opt_" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(dir)
+        UiHelper.Reset()
+        Try
+            UiHelper.Run(Sub()
+                             Try
+                                 OpenFiles(dir)
+                                 body(dir)
+                             Finally
+                                 For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                     If f.Visible AndAlso Not TypeOf f Is WhaleTrack.Whale.WhaleTrack Then f.Close()
+                                 Next
+                                 DataDB.CloseDataDB()
+                                 SysDB.CloseSysDB()
+                             End Try
+                         End Sub)
+        Finally
+            IO.Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ViewData_ListsDatesTypesAndIds_AndShowsEachGrid()
+        InTemp(Sub(dir)
+                   Seed()
+                   ' The same contact type on the next day, which a type filter must not list for D.
+                   Dim a As DataDBB.ACOUST_PARAM = DataDB.Get_Acoustics(D, #10:04:00 AM#, "7", "Sperm")
+                   a.DateNow = D.AddDays(1) : a.ContactID = "8"
+                   DataDB.ADD_ACOUSTICS(a)
+                   Dim f As New View_Data
+                   f.Show()
+                   Dim dates As ListBox = Ctl(Of ListBox)(f, "ListBox1")
+                   Assert.Equal(New String() {D.ToShortDateString, D.AddDays(1).ToShortDateString}, dates.Items.Cast(Of Object).Select(Function(o) CStr(o)).ToArray())
+                   Assert.Equal(New String() {"Sperm Whales", "Sperm"}, Ctl(Of ListBox)(f, "ListBox2").Items.Cast(Of Object).Select(Function(o) CStr(o)).ToArray())
+                   Assert.Equal(New String() {"1", "7", "8"}, Ctl(Of ListBox)(f, "ListBox3").Items.Cast(Of Object).Select(Function(o) CStr(o)).ToArray())
+                   dates.SelectedIndex = 0
+                   ' Picking a type narrows the IDs to that type on the chosen date.
+                   Ctl(Of ListBox)(f, "ListBox2").SelectedIndex = 1
+                   Assert.Equal(New String() {"7"}, Ctl(Of ListBox)(f, "ListBox3").Items.Cast(Of Object).Select(Function(o) CStr(o)).ToArray())
+                   Ctl(Of ListBox)(f, "ListBox2").SelectedIndex = -1
+                   For i As Integer = 1 To 6
+                       Ctl(Of CheckBox)(f, "CheckBox" & i).Checked = True
+                   Next
+                   ' Acoustics, visual, comments, environmental, ship log (none logged), effort.
+                   Dim expect() As Integer = {1, 1, 1, 1, 0, 1}
+                   For i As Integer = 1 To 6
+                       Dim g As DataGrid = Ctl(Of DataGrid)(f, "DataGrid" & i)
+                       Assert.True(g.Visible)
+                       Assert.Equal(expect(i - 1), Rows(g))
+                   Next
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' J56: each grid's context menu edits its record through the edit window, which saves to the
+    ''' data file and refreshes View_Data, and deletes it after asking.
+    ''' </summary>
+    <Fact>
+    Public Sub ViewData_EditsAndDeletesEachKind()
+        InTemp(Sub(dir)
+                   Seed()
+                   Dim f As New View_Data
+                   f.Show()
+                   Ctl(Of ListBox)(f, "ListBox1").SelectedIndex = 0
+                   For i As Integer = 1 To 6
+                       Ctl(Of CheckBox)(f, "CheckBox" & i).Checked = True
+                   Next
+                   ' Grid, edit window, box to change, new text, grid column showing it.
+                   Dim cases As Object()() = {
+                       New Object() {"DataGrid3", GetType(Editt_Commentt), "TextBox5", "edited", 4},
+                       New Object() {"DataGrid6", GetType(Editt_Effort), "TextBox5", "END EFFORT", 4},
+                       New Object() {"DataGrid4", GetType(Editt_Environ), "TextBox16", "Rain", -1},
+                       New Object() {"DataGrid2", GetType(Editt_Visuall), "ComboBox8", "Fin Whales", 3},
+                       New Object() {"DataGrid1", GetType(Editt_Acousticss), "ComboBox1", "Whistle", 6}}
+                   For Each c As Object() In cases
+                       Dim g As DataGrid = Ctl(Of DataGrid)(f, c(0))
+                       g.CurrentRowIndex = 0
+                       g.ContextMenu.MenuItems(0).PerformClick()
+                       Dim ed As Form = Application.OpenForms.Cast(Of Form)().Single(Function(x) x.GetType() Is c(1))
+                       Ctl(Of Control)(ed, c(2)).Text = c(3)
+                       Ctl(Of Button)(ed, "Button1").PerformClick()
+                       Assert.False(ed.Visible, c(1).Name)
+                       If c(4) >= 0 Then Assert.Equal(c(3), CStr(g.Item(0, c(4))))
+                   Next
+                   Assert.Equal("Rain", DataDB.Get_Environmental(D, #10:02:00 AM#, New String() {}).Weather)
+                   Assert.Equal("Whistle", DataDB.Get_Acoustics(D, #10:04:00 AM#, "7", "Sperm").CallType)
+                   UiHelper.Answer(MsgBoxResult.Yes, MsgBoxResult.Yes, MsgBoxResult.Yes, MsgBoxResult.Yes, MsgBoxResult.Yes)
+                   For Each c As Object() In cases
+                       Dim g As DataGrid = Ctl(Of DataGrid)(f, c(0))
+                       g.CurrentRowIndex = 0
+                       g.ContextMenu.MenuItems(1).PerformClick()
+                       Assert.True(Rows(g) = 0, c(0) & ": " & String.Join("|", UiHelper.Messages))
+                   Next
+                   Assert.Equal(5, UiHelper.Messages.Count)
+                   Assert.All(UiHelper.Messages, Sub(m) Assert.StartsWith("Are you sure you want to delete", m))
+               End Sub)
+    End Sub
+
+End Class

@@ -151,8 +151,8 @@ namespace ADODB
         {
             if (rows != null) throw new InvalidOperationException("Operation is not allowed when the object is open.");
             List<object> pars = null;
-            string sql;
-            Connection c;
+            string sql = Convert.ToString(Source);
+            Connection c = null;
             bool own = false;
             var cmd = Source as Command;
             if (cmd != null)
@@ -161,15 +161,13 @@ namespace ADODB
                 c = cmd.ActiveConnection;
                 pars = cmd.Parameters.List.ConvertAll(p => p.Value);
             }
-            else sql = Convert.ToString(Source);
             if (ActiveConnection is string)
             {
                 c = new Connection();
                 c.Open((string)ActiveConnection);
                 own = true;
             }
-            else if (ActiveConnection != null || cmd == null) c = (Connection)ActiveConnection;
-            else c = cmd.ActiveConnection;
+            else if (ActiveConnection != null) c = (Connection)ActiveConnection;
             if (c == null) throw new InvalidOperationException("The connection cannot be used to perform this operation.");
             string tab = null;
             try

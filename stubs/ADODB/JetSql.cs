@@ -56,7 +56,7 @@ namespace ADODB
                 {
                     int j = sql.IndexOf('#', i + 1);
                     if (j < 0) throw new FormatException("Syntax error in date in query expression.");
-                    sb.Append(ParseDate(sql.Substring(i + 1, j - i - 1), true).ToString("R", Inv));
+                    sb.Append(ParseDate(sql.Substring(i + 1, j - i - 1)).ToString("R", Inv));
                     i = j;
                 }
                 else if (ch == '[')
@@ -108,7 +108,7 @@ namespace ADODB
         }
 
         static readonly Regex PlainSelect = new Regex(
-            @"^\s*SELECT\s+(?:ALL\s+)?(?!DISTINCT\s)(?<cols>.*?)\s+FROM\s+(?<tab>""[^""]+""|[A-Za-z_]\w*)(?<rest>(?:\s+(?:WHERE|ORDER)\b.*)?)\s*$",
+            @"^\s*SELECT\s+(?:ALL\s+)?(?!\s*DISTINCT\b)(?<cols>.*?)\s+FROM\s+(?<tab>""[^""]+""|[A-Za-z_]\w*)(?<rest>(?:\s+(?:WHERE|ORDER)\b.*)?)\s*$",
             RegexOptions.IgnoreCase | RegexOptions.Singleline);
 
         /// <summary>A plain one-table SELECT gets the rowid as its first column, so its rows can be edited.</summary>
@@ -174,14 +174,14 @@ namespace ADODB
             return JetType.Other;
         }
 
-        /// <summary>Text to an OLE Automation date; a time alone lands on 1899-12-30 as in Jet.
-        /// A #literal# is read month first (Jet), a stored string in the current culture first.</summary>
-        internal static double ParseDate(string s, bool literal)
+        /// <summary>Text to an OLE Automation date; a time alone lands on 1899-12-30 as in Jet. The text
+        /// comes from VB's Date to String (current culture), so that culture is tried first, then
+        /// month first (Jet's own reading of #literals#).</summary>
+        internal static double ParseDate(string s)
         {
             const DateTimeStyles st = DateTimeStyles.AllowWhiteSpaces | DateTimeStyles.NoCurrentDateDefault;
             DateTime d;
-            if (DateTime.TryParse(s, literal ? Inv : CultureInfo.CurrentCulture, st, out d) ||
-                DateTime.TryParse(s, literal ? CultureInfo.CurrentCulture : Inv, st, out d))
+            if (DateTime.TryParse(s, CultureInfo.CurrentCulture, st, out d) || DateTime.TryParse(s, Inv, st, out d))
                 return d.ToOADate();
             throw new InvalidCastException("Data type mismatch: '" + s + "' is not a date.");
         }
@@ -215,7 +215,7 @@ namespace ADODB
                 case JetType.Date:
                     if (v == null) return 0.0;
                     if (v is DateTime) return ((DateTime)v).ToOADate();
-                    if (v is string) return ParseDate((string)v, false);
+                    if (v is string) return ParseDate((string)v);
                     return Convert.ToDouble(v, cur);
                 case JetType.Boolean:
                     if (v == null) return 0L;
@@ -238,7 +238,7 @@ namespace ADODB
                 case JetType.Integer: return Convert.ToInt32(raw, Inv);
                 case JetType.Single: return (float)Convert.ToDouble(raw, Inv);
                 case JetType.Double: return Convert.ToDouble(raw, Inv);
-                case JetType.Date: return DateTime.FromOADate(raw is string ? ParseDate((string)raw, false) : Convert.ToDouble(raw, Inv));
+                case JetType.Date: return DateTime.FromOADate(raw is string ? ParseDate((string)raw) : Convert.ToDouble(raw, Inv));
                 case JetType.Boolean: return Convert.ToDouble(raw, Inv) != 0;
             }
             return raw;

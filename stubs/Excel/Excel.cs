@@ -102,8 +102,6 @@ namespace Microsoft.Office.Interop.Excel
 
         internal Sheets(Workbook wb) { this.wb = wb; }
 
-        public int Count { get { return wb.book.NumberOfSheets; } }
-
         /// <summary>Adds an empty sheet named SheetN, N one more than the sheets made so far.</summary>
         public Worksheet Add()
         {
@@ -134,7 +132,6 @@ namespace Microsoft.Office.Interop.Excel
         /// <summary>Renaming to a name another sheet has raises an error.</summary>
         public string Name
         {
-            get { return sheet.SheetName; }
             set { wb.book.SetSheetName(wb.book.GetSheetIndex(sheet), value); }
         }
 
@@ -188,25 +185,12 @@ namespace Microsoft.Office.Interop.Excel
         }
 
         /// <summary>
-        /// The top-left cell's value (Nothing when empty; a date-formatted number as Date). Setting
-        /// stores the value in every cell: Date as a date serial with a date, time (day 1899-12-30
-        /// or 0001-01-01) or date-and-time format; numbers as numbers; Boolean; Null, DBNull or "" empties the cell.
+        /// Stores the value in every cell of the range: Date as a date serial with a date, time (day
+        /// 1899-12-30 or 0001-01-01) or date-and-time format; numbers as numbers; Boolean; text;
+        /// Null, DBNull or "" empties the cell.
         /// </summary>
         public object Value
         {
-            get
-            {
-                var cell = Cell(r1, c1, false);
-                if (cell == null) return null;
-                switch (cell.CellType)
-                {
-                    case CellType.Numeric:
-                        return DateUtil.IsCellDateFormatted(cell) ? (object)DateTime.FromOADate(cell.NumericCellValue) : cell.NumericCellValue;
-                    case CellType.String: return cell.StringCellValue;
-                    case CellType.Boolean: return cell.BooleanCellValue;
-                    default: return null;
-                }
-            }
             set
             {
                 foreach (var cell in Each(true))
@@ -268,17 +252,14 @@ namespace Microsoft.Office.Interop.Excel
     public class Interior
     {
         readonly Range range;
-        object colorIndex;
 
         internal Interior(Range range) { this.range = range; }
 
         /// <summary>Solid fill from the 56-colour palette (ColorIndex n is palette entry n + 7).</summary>
         public object ColorIndex
         {
-            get { return colorIndex; }
             set
             {
-                colorIndex = value;
                 short fill = (short)(Convert.ToInt32(value) + 7);
                 foreach (var cell in range.Each(false))
                     cell.CellStyle = range.Book.Style(null, cell.CellStyle, fill);

@@ -228,14 +228,17 @@ Public Class ExcelTests
                End Sub)
     End Sub
 
-    ''' <summary>Columns after the 18 fixed ones are user parameters: each becomes a column of ENVIRONMENTAL.</summary>
+    ''' <summary>A user parameter of ENVIRONMENTAL is exported after the 18 fixed columns, and imported back as a column.</summary>
     <Fact>
-    Public Sub ImportEnvironmental_AddsUserColumns()
+    Public Sub EnvironmentalUserParameter_ExportsAndImportsAsAColumn()
         InTemp(Sub(dir)
-                   Dim file As String = Path.Combine(dir, "in.xls")
-                   Dim row As Object() = {D, #8:00:00 AM#, D, #10:00:00 AM#, 3, "Good", "Clear", "Blue", 50, "None", 10, 20, 15, "N", 1, "S", 15, 1010, "calm"}
-                   WriteWorkbook(file, row.Select(Function(v, c) CObj(If(c = 18, "SEA_STATE", "COL" & c))).ToArray(), row)
-                   ImportSheet(file, XLS_TABLESS.DType.Environmental, "Sheet1")
+                   Dim file As String = Path.Combine(dir, "env.xls")
+                   SYSMOD.SysDB.Add_PARAMETERS(SysDBB.PARA_TYPE.ENVIRONMENTAL, "SEA_STATE")
+                   SYSMOD.DataDB.Add_Environmental(D, #8:02:00 AM#, D, #10:02:00 AM#, 10, 20, "None", "Blue", "Good", "Clear", 50, 3, 20, "N", 1, "S", 15, 1010, New String(,) {{"SEA_STATE"}, {"calm"}})
+                   SYSMOD.DataDB.Export_Data_Excel(file, ExportType.Environmental)
+                   Assert.EndsWith("|ATM_PRESSURE|SEA_STATE|", Sheet(file, "ENVIRONMENTAL")(0))
+                   NewDataFile(Path.Combine(dir, "empty.mdb"))
+                   ImportSheet(file, XLS_TABLESS.DType.Environmental, "ENVIRONMENTAL")
                    Dim rs As New ADODB.Recordset
                    rs.Open("SELECT * FROM ENVIRONMENTAL", SYSMOD.DataDB.DATADB, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
                    Assert.Equal("calm", rs.Fields("SEA_STATE").Value)

@@ -199,7 +199,7 @@ Public Class MapTests
                    Dim f As New View_Sightings
                    f.Show()
                    Assert.Equal(New String() {D.ToShortDateString}, Items(Ctl(Of ListBox)(f, "ListBox1")))
-                   Assert.Equal(New String() {"Sperm Whales"}, Items(Ctl(Of ListBox)(f, "ListBox2")))
+                   Assert.Equal(New String() {"Sperm Whales", "Sperm"}, Items(Ctl(Of ListBox)(f, "ListBox2")))
                    Assert.Equal(New String() {"1", "7"}, Items(Ctl(Of ListBox)(f, "ListBox3")))
                    Ctl(Of ListBox)(f, "ListBox1").SelectedIndex = 0
                    Ctl(Of CheckBox)(f, "CheckBox3").Checked = True

@@ -1,0 +1,176 @@
+Option Strict Off
+Option Explicit On
+
+Imports System.IO
+Imports System.Reflection
+Imports StormSource.Gps
+Imports WhaleTrack.SysDBB
+
+''' <summary>
+''' The GPS jobs of the main window (J29-J34) driven through the real form, its receiver on the port
+''' of the GPS_PORT preference fed by the GPS stand-in of the device program (a ship leaving 47.5 N
+''' 52.7 W at course 45°, 10 kn). The settings file SYSDB.mdb beside WhaleTrack.exe is made before the
+''' start (and removed after) with the GPS preferences and a data file in a temp folder.
+''' </summary>
+Public Class GpsTests
+
+    Private Const Knots As Double = 10.0
+    Private Const Course As Double = 45.0
+    Private Shared Ship As Devices.GpsShip
+    Private Shared ReadOnly SysFile As String = Path.Combine(Path.GetDirectoryName(GetType(Whale.WhaleTrack).Assembly.Location), "SYSDB.mdb")
+
+    ''' <summary>A global of SYSMOD (a Friend module), reached by name.</summary>
+    Private Shared Function Glob(ByVal name As String) As Object
+        Return GetType(SysDBB).Assembly.GetType("WhaleTrack.SYSMOD").GetField(name).GetValue(Nothing)
+    End Function
+
+    ''' <summary>A Friend control, component or menu item of the form, reached by name.</summary>
+    Private Shared Function Member(ByVal o As Object, ByVal name As String) As Object
+        Return o.GetType().GetProperty(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(o, Nothing)
+    End Function
+
+    Private Shared Function Ctl(ByVal f As Control, ByVal name As String) As Control
+        Return f.Controls.Find(name, True)(0)
+    End Function
+
+    Private Shared Function Log(ByVal f As Form) As String()
+        Return CType(Ctl(f, "ListBox1"), ListBox).Items.Cast(Of Object).Select(Function(o) CStr(o)).ToArray()
+    End Function
+
+    Private Shared Sub Click(ByVal f As Form, ByVal item As String)
+        CType(Member(f, item), MenuItem).PerformClick()
+    End Sub
+
+    ''' <summary>Runs body on the UI thread with the main window open, the GPS stand-in on COM47.</summary>
+    Private Shared Sub WithMainWindow(ByVal body As Action(Of Whale.WhaleTrack))
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "wt_gps_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        Ship = New Devices.GpsShip(47.5, -52.7, Course, Knots)
+        Dim server As Devices.LineServer = Devices.Gps.Start(0, Ship, 200)
+        Environment.SetEnvironmentVariable("WHALETRACK_COM47", "127.0.0.1:" & server.Port)
+        File.Delete(SysFile)
+        UiHelper.Reset()
+        Dim f As Whale.WhaleTrack = Nothing
+        Try
+            UiHelper.Run(Sub()
+                             Dim data As New DataDBB
+                             data.CreateDataDB(Path.Combine(dir, "data.mdb"))
+                             Dim sys As New SysDBB
+                             sys.CreateSysDB(SysFile)
+                             sys.OpenSysDB(SysFile)
+                             sys.Edit_PREFS_STRING(PREFS_TYPE_STRING.DATAFILE, Path.Combine(dir, "data.mdb"))
+                             sys.Edit_PREFS_STRING(PREFS_TYPE_STRING.GPS_PORT, "COM47:")
+                             sys.Edit_PREFS_INTEGER(PREFS_TYPE_INTEGER.SHIP_LOG_TIME, 1)
+                             sys.Edit_PREFS_SINGLE(PREFS_TYPE_SINGLE.SHIP_PLOT_MS, 0.5)
+                             sys.Edit_PREFS_BOOLEAN(PREFS_TYPE_BOOLEAN.SYNC_TIME, True)
+                             sys.CloseSysDB()
+                             f = New Whale.WhaleTrack
+                             f.Show()
+                             body(f)
+                         End Sub)
+        Finally
+            UiHelper.Run(Sub() If f IsNot Nothing AndAlso Not f.IsDisposed Then f.Close())
+            server.Dispose()
+            Environment.SetEnvironmentVariable("WHALETRACK_COM47", Nothing)
+            File.Delete(SysFile)
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    ''' <summary>J29/J30: Start GPS shows the ship's position, speed (km/h and knots) and bearing; Stop GPS disconnects.</summary>
+    <Fact>
+    Public Sub StartGps_ShowsTheShipsValues_StopDisconnects()
+        WithMainWindow(Sub(f)
+                           Click(f, "MenuItem23")
+                           Dim status As Control = Ctl(f, "Label88")
+                           Assert.True(UiHelper.WaitFor(Function() status.Text.Contains("Bearing: 045.0°"), 8000), status.Text)
+                           Assert.Contains("Speed: 10.0 kts", status.Text)
+                           Assert.Equal((Knots * 1.852).ToString("0.0") & " km/h", Ctl(f, "Speed").Text)
+                           Assert.Equal("Northeast", Ctl(f, "Direction").Text)
+                           Dim buff As ListView = CType(Ctl(f, "GPSBUFF"), ListView)
+                           Dim row As ListViewItem = buff.Items(buff.Items.Count - 1)
+                           Dim lat, lon As Double
+                           Ship.PositionAt(Date.UtcNow, lat, lon)
+                           Assert.InRange(CDbl(row.SubItems(1).Text), lat - 0.001, lat + 0.001)
+                           Assert.InRange(CDbl(row.SubItems(2).Text), lon - 0.001, lon + 0.001)
+                           Assert.Equal(Course, CDbl(row.SubItems(4).Text))
+                           Assert.StartsWith("47°30'", Ctl(f, "Latitude").Text)
+
+                           Click(f, "MenuItem24")
+                           Assert.True(UiHelper.WaitFor(Function() Ctl(f, "Label25").Text = "Status: Disconnected from GPS device."), Ctl(f, "Label25").Text)
+                           Assert.True(CType(Member(f, "MenuItem23"), MenuItem).Enabled)
+                       End Sub)
+    End Sub
+
+    ''' <summary>J33: with a fix, ShipTimer (SHIP_LOG_TIME 1 s) writes the receiver's position, km/h and heading to SHIP_LOG.</summary>
+    <Fact>
+    Public Sub ShipTimer_LogsTheShipsTrack()
+        WithMainWindow(Sub(f)
+                           Click(f, "MenuItem23")
+                           Dim count As Func(Of Integer) = Function()
+                                                               Dim rs As New ADODB.Recordset
+                                                               rs.Open("SELECT * FROM SHIP_LOG", Glob("DataDB").DATADB, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
+                                                               Dim n As Integer = rs.RecordCount
+                                                               rs.Close()
+                                                               Return n
+                                                           End Function
+                           Assert.True(UiHelper.WaitFor(Function() count() >= 2, 10000))
+                           Dim r As New ADODB.Recordset
+                           r.Open("SELECT * FROM SHIP_LOG ORDER BY LEG_ID, LOCAL_TIME", Glob("DataDB").DATADB, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
+                           r.MoveFirst()
+                           Assert.Equal(0, CInt(r.Fields("LEG_ID").Value))
+                           Assert.InRange(CDbl(r.Fields("LATITUDE").Value), 47.4999, 47.51)
+                           Assert.InRange(CDbl(r.Fields("LONGITUDE").Value), -52.7001, -52.69)
+                           Assert.Equal(Knots * 1.852, CDbl(r.Fields("SPEED_KMPH").Value), 2)
+                           Assert.Equal(Course, CDbl(r.Fields("BEARING").Value), 2)
+                           r.Close()
+                           Assert.Empty(UiHelper.Messages)
+                       End Sub)
+    End Sub
+
+    ''' <summary>J29 GPS log: every sentence goes to ListBox1, unrecognized ones marked, cut back to 50 lines.</summary>
+    <Fact>
+    Public Sub SentenceLog_ListsSentences_KeepsFifty()
+        WithMainWindow(Sub(f)
+                           For i As Integer = 0 To 59
+                               f.Incoming_GPS_Sentence(Devices.GpsShip.Line("GPVTG," & i & ".0,T,,M,5.0,N,9.3,K,A").TrimEnd())
+                           Next
+                           f.Incoming_GPS_Sentence("$PSRF,1")
+                           Dim lines As String() = Log(f)
+                           Assert.Equal(50, lines.Length)
+                           Assert.Equal("Unrecognized sentence: $PSRF,1", lines(49))
+                           Assert.StartsWith("$GPVTG,59.0,T", lines(48))
+                       End Sub)
+    End Sub
+
+    ''' <summary>J31/J32: the device window shows the NMEA protocol; powering off an NMEA device is refused.</summary>
+    <Fact>
+    Public Sub DeviceInfo_ShowsProtocol_PowerOffRefused()
+        WithMainWindow(Sub(f)
+                           Click(f, "MenuItem23")
+                           Assert.True(UiHelper.WaitFor(Function() Glob("Device_Info").Protocol = "Nmea", 8000))
+                           Click(f, "MenuItem45")
+                           Dim info As Form = Application.OpenForms.OfType(Of GPS_Device_Info)().Single()
+                           Try
+                               Assert.Equal("Nmea", Ctl(info, "Protocol").Text)
+                           Finally
+                               info.Close()
+                           End Try
+                           UiHelper.Answer(MsgBoxResult.Yes, MsgBoxResult.Ok)
+                           Click(f, "MenuItem46")
+                           Assert.Contains(UiHelper.Messages, Function(m) m.StartsWith("The device must be set to the Garmin® protocol"))
+                       End Sub)
+    End Sub
+
+    ''' <summary>J34: at minute 5 the clock sync runs; the clock setter's failure reaches the log through ErrorOccurred.</summary>
+    <Fact>
+    Public Sub UtcChange_AtSyncMinute_ReportsTheClockSetterError()
+        WithMainWindow(Sub(f)
+                           f.Incoming_GPS_Sentence(Devices.GpsShip.Line("GPRMC,100600.00,A,4730.0000,N,05242.0000,W,10.0,45.0,151226,,,A").TrimEnd())
+                           Assert.DoesNotContain(Log(f), Function(l) l.StartsWith("ERROR:"))
+                           f.Incoming_GPS_Sentence(Devices.GpsShip.Line("GPRMC,101100.00,A,4730.0000,N,05242.0000,W,10.0,45.0,151226,,,A").TrimEnd())
+                           Assert.Contains(Log(f), Function(l) l.StartsWith("ERROR:") AndAlso l.Contains("PlatformNotSupportedException"))
+                       End Sub)
+    End Sub
+
+End Class

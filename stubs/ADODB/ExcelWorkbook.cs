@@ -28,7 +28,9 @@ namespace ADODB
             {
                 ISheet sheet = book.GetSheetAt(s);
                 IRow head = sheet.GetRow(sheet.FirstRowNum);
-                int ncol = head == null ? 0 : Math.Max((int)head.LastCellNum, 0);
+                int ncol = 0;   // the used width: the widest row
+                for (int r = sheet.FirstRowNum; head != null && r <= sheet.LastRowNum; r++)
+                    if (sheet.GetRow(r) != null) ncol = Math.Max(ncol, (int)sheet.GetRow(r).LastCellNum);
                 var names = new List<string>();
                 for (int c = 0; c < Math.Max(ncol, 1); c++)
                 {

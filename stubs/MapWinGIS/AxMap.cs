@@ -88,7 +88,7 @@ namespace AxMapWinGIS
         readonly List<int> drawings = new List<int>();
         readonly List<MapLabel> labels = new List<MapLabel>();
         int nextHandle, currentDrawing = -1;
-        double xMin = -180, yMin = -90, xMax = 180, yMax = 90;
+        double rx0 = -180, ry0 = -90, rx1 = 180, ry1 = 90;   // the bounds asked for
         bool extentsSet;
         System.Drawing.Point dragStart;
         bool dragging;
@@ -155,18 +155,16 @@ namespace AxMapWinGIS
         {
             if (x1 - x0 <= 0) { x0 -= 0.5; x1 += 0.5; }
             if (y1 - y0 <= 0) { y0 -= 0.5; y1 += 0.5; }
-            if (Width > 0 && Height > 0)
-            {
-                double scale = Math.Max((x1 - x0) / Width, (y1 - y0) / Height);
-                double cx = (x0 + x1) / 2, cy = (y0 + y1) / 2;
-                x0 = cx - scale * Width / 2; x1 = cx + scale * Width / 2;
-                y0 = cy - scale * Height / 2; y1 = cy + scale * Height / 2;
-            }
-            xMin = x0; yMin = y0; xMax = x1; yMax = y1;
+            rx0 = x0; ry0 = y0; rx1 = x1; ry1 = y1;
             Redraw();
         }
 
-        double UnitsPerPixel => Math.Max((xMax - xMin) / Math.Max(1, Width), (yMax - yMin) / Math.Max(1, Height));
+        // The visible bounds: those asked for, widened about their centre to the control's shape.
+        double UnitsPerPixel => Math.Max((rx1 - rx0) / Math.Max(1, Width), (ry1 - ry0) / Math.Max(1, Height));
+        double xMin => (rx0 + rx1) / 2 - UnitsPerPixel * Math.Max(1, Width) / 2;
+        double xMax => (rx0 + rx1) / 2 + UnitsPerPixel * Math.Max(1, Width) / 2;
+        double yMin => (ry0 + ry1) / 2 - UnitsPerPixel * Math.Max(1, Height) / 2;
+        double yMax => (ry0 + ry1) / 2 + UnitsPerPixel * Math.Max(1, Height) / 2;
 
         public void PixelToProj(double pixelX, double pixelY, ref double projX, ref double projY)
         {
@@ -316,11 +314,11 @@ namespace AxMapWinGIS
         /// <summary>Renders the map at the control's size over BoundBox (the view when Nothing).</summary>
         public MapWinGIS.Image SnapShot(object BoundBox)
         {
-            double[] keep = { xMin, yMin, xMax, yMax };
+            double[] keep = { rx0, ry0, rx1, ry1 };
             var bmp = new Bitmap(Math.Max(1, Width), Math.Max(1, Height));
             if (BoundBox is MapWinGIS.Extents e) SetView(e.xMin, e.yMin, e.xMax, e.yMax);
             using (var g = Graphics.FromImage(bmp)) Render(g);
-            xMin = keep[0]; yMin = keep[1]; xMax = keep[2]; yMax = keep[3];
+            rx0 = keep[0]; ry0 = keep[1]; rx1 = keep[2]; ry1 = keep[3];
             return new MapWinGIS.Image { Picture = bmp };
         }
 
@@ -402,7 +400,8 @@ namespace AxMapWinGIS
                     case 0: PaintPoint(g, l, p1, it.Size, it.Color); break;
                     case 1:
                         var p2 = Px(it.X2, it.Y2);
-                        if (p1 == p2) using (var b = new SolidBrush(it.Color)) g.FillEllipse(b, p1.X - it.Size / 2, p1.Y - it.Size / 2, it.Size, it.Size);
+                        if (p1 == p2 && l.UserPoint && l.PointImage != null) PaintPoint(g, l, p1, it.Size, it.Color);
+                        else if (p1 == p2) using (var b = new SolidBrush(it.Color)) g.FillEllipse(b, p1.X - it.Size / 2, p1.Y - it.Size / 2, it.Size, it.Size);
                         else using (var pen = new Pen(it.Color, it.Size) { DashStyle = l.Dotted ? DashStyle.Dot : DashStyle.Solid }) g.DrawLine(pen, p1, p2);
                         break;
                     default:
@@ -438,7 +437,7 @@ namespace AxMapWinGIS
             if (CursorMode == tkCursorMode.cmPan)
             {
                 double dx = (e.X - dragStart.X) * UnitsPerPixel, dy = (e.Y - dragStart.Y) * UnitsPerPixel;
-                xMin -= dx; xMax -= dx; yMin += dy; yMax += dy;
+                rx0 -= dx; rx1 -= dx; ry0 += dy; ry1 += dy;
                 dragStart = e.Location; extentsSet = true;
             }
             Redraw();
@@ -482,12 +481,6 @@ namespace AxMapWinGIS
 
         static short Shift() =>
             (short)(((ModifierKeys & Keys.Shift) != 0 ? 1 : 0) | ((ModifierKeys & Keys.Control) != 0 ? 2 : 0) | ((ModifierKeys & Keys.Alt) != 0 ? 4 : 0));
-
-        protected override void OnResize(EventArgs e)
-        {
-            base.OnResize(e);
-            if (Width > 0 && Height > 0) SetView(xMin, yMin, xMax, yMax);
-        }
 
         // ---- helpers ----
         Layer Get(int h) { lock (sync) return objects.TryGetValue(h, out var l) ? l : null; }

@@ -66,6 +66,9 @@ Public Class GpsTests
                              sys.CloseSysDB()
                              f = New Whale.WhaleTrack
                              f.Show()
+                             f.Activate()
+                             UiHelper.Pump(300)
+                             Console.WriteLine("SYNCGPS=" & f.GetType().GetField("SYNCGPS", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f))
                              body(f)
                          End Sub)
         Finally

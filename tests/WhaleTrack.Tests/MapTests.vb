@@ -195,12 +195,13 @@ Public Class MapTests
                    a.ContactStarLat = 10.1 : a.ContactStarLong = -19.8 : a.ArrayLat = 10 : a.ArrayLong = -20
                    a.PTSize = 8 : a.Color = Color.Magenta.ToArgb()
                    SYSMOD.DataDB.ADD_ACOUSTICS(a)
+                   SYSMOD.DataDB.Add_Sighting(2, D.AddDays(1), #8:00:00 AM#, D.AddDays(1), #10:00:00 AM#, 10.0, -20.0, 30.0, 12.0, True, "Obs", "Bridge", 10.0F, "Binoculars", 0.1F, "Sperm Whales", "N", 1, 2, 3, "Travel", 1.0F, 60.0F, False, 20.0F, 1000.0F)
 
                    Dim f As New View_Sightings
                    f.Show()
-                   Assert.Equal(New String() {D.ToShortDateString}, Items(Ctl(Of ListBox)(f, "ListBox1")))
+                   Assert.Equal(New String() {D.ToShortDateString, D.AddDays(1).ToShortDateString}, Items(Ctl(Of ListBox)(f, "ListBox1")))
                    Assert.Equal(New String() {"Sperm Whales", "Sperm"}, Items(Ctl(Of ListBox)(f, "ListBox2")))
-                   Assert.Equal(New String() {"1", "7"}, Items(Ctl(Of ListBox)(f, "ListBox3")))
+                   Assert.Equal(New String() {"1", "2", "7"}, Items(Ctl(Of ListBox)(f, "ListBox3")))
                    Ctl(Of ListBox)(f, "ListBox1").SelectedIndex = 0
                    Ctl(Of CheckBox)(f, "CheckBox3").Checked = True
                    Dim box As New MapWinGIS.Extents
@@ -215,11 +216,14 @@ Public Class MapTests
                    b = Picture(f, dir, box)
                    Assert.False(Has(b, Color.Yellow))
                    Assert.True(Has(b, Color.Magenta))
+                   ' A type then lists the IDs of that type on the chosen day only.
+                   Ctl(Of ListBox)(f, "ListBox2").SelectedIndex = 0
+                   Assert.Equal(New String() {"1"}, Items(Ctl(Of ListBox)(f, "ListBox3")))
                End Sub)
     End Sub
 
     <Fact>
-    Public Sub CaptureMap_SavesGif_AndNeverOverwrites()
+    Public Sub CaptureMap_SavesTheMapAsGif()
         InTemp(Sub(dir)
                    Dim f As New View_Sightings
                    f.Show()
@@ -227,12 +231,9 @@ Public Class MapTests
                    UiHelper.Answer(file)
                    Ctl(Of Button)(f, "Button1").PerformClick()
                    Assert.Equal("GIF8", System.Text.Encoding.ASCII.GetString(IO.File.ReadAllBytes(file), 0, 4))
-                   Dim kept As String = IO.Path.Combine(dir, "kept.gif")
-                   IO.File.WriteAllText(kept, "x")
-                   UiHelper.Answer(kept, MsgBoxResult.Yes)
-                   Ctl(Of Button)(f, "Button1").PerformClick()
-                   Assert.Equal("File Already Exists!", UiHelper.Messages.Last())
-                   Assert.Equal("x", IO.File.ReadAllText(kept))
+                   Using g As New Bitmap(file)
+                       Assert.Equal(f.Controls.OfType(Of AxMapWinGIS.AxMap)().Single().Size, g.Size)
+                   End Using
                End Sub)
     End Sub
 

@@ -243,9 +243,11 @@ Public Class SettingsAndEditTests
                      Ctl(Of TextBox)(o, "TextBox2").Text = "12.5"
                      Ctl(Of Button)(o, "Button1").PerformClick()
                      Assert.Equal(New Object() {"Ann"}, Ctl(Of ListBox)(o, "ListBox1").Items.Cast(Of Object).ToArray())
+                     Ctl(Of TabControl)(o, "TabControl1").SelectedIndex = 1
                      SetPref(o, "POINT_SIZE", "7")
                      SetPref(o, "SERVER_PORT", "8123")
                      Ctl(Of Button)(o, "Button3").PerformClick()
+                     Ctl(Of TabControl)(o, "TabControl1").SelectedIndex = 2
                      UiHelper.Answer(layer)
                      Ctl(Of Button)(o, "Button4").PerformClick()
                      Dim maps As CheckedListBox = Ctl(Of CheckedListBox)(o, "CheckedListBox1")

@@ -1492,7 +1492,7 @@ skip:
                 ListBox1.Items.Add("Disconnected From Ishmael Server> " & IshIPs(realId).Name & " at " & IshIPs(realId).IP & ":" & IshIPs(realId).Port)
                 IshIPs(realId).Connected = False
                 DoTUpdate = True
-                IshIPs(realId).structSocket.Close()
+                If Not IshIPs(realId).structSocket Is Nothing Then IshIPs(realId).structSocket.Close()
                 IshIPs(realId).structSocket = Nothing
                 IshIPs(realId).structThread.Abort()
                 IshIPs(realId).structThread = Nothing

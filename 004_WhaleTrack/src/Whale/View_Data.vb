@@ -333,12 +333,12 @@ Public Class View_Data
         WTII = formOne
     End Sub
     Private Sub MenuItem11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem11.Click
-        Dim CurrRow As Integer = DataGrid6.CurrentRowIndex
+        Dim CurrRow As Integer = DataGrid1.CurrentRowIndex
         If CurrRow < 0 Then Exit Sub
 
         Dim Find_Acoustic As DataDBB.ACOUST_PARAM
-        Find_Acoustic = SYSMOD.DataDB.Get_Acoustics(CDate(DataGrid6.Item(CurrRow, 0)), CDate(DataGrid6.Item(CurrRow, 1)), _
-                                CStr(DataGrid6.Item(CurrRow, 3)), CStr(DataGrid6.Item(CurrRow, 2)))
+        Find_Acoustic = SYSMOD.DataDB.Get_Acoustics(CDate(DataGrid1.Item(CurrRow, 2)), CDate(DataGrid1.Item(CurrRow, 3)), _
+                                CStr(DataGrid1.Item(CurrRow, 5)), CStr(DataGrid1.Item(CurrRow, 4)))
         ' WTII is only assigned in Set_ACTIVEWHALE, so that must run before this menu item is
         ' used.
         WTII.SClient.Send_Show_Loc_To_ISHMAEL(Find_Acoustic)

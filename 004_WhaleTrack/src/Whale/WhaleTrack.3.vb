@@ -2151,6 +2151,10 @@ Partial Public Class WhaleTrack
         Me.AxMap1.Name = "AxMap1"
         Me.AxMap1.Size = New System.Drawing.Size(573, 694)
         '
+        'SaveFileDialog1
+        '
+        Me.SaveFileDialog1.OverwritePrompt = False
+        '
         'LocalTimeTimer
         '
         Me.LocalTimeTimer.Enabled = True

@@ -11,7 +11,6 @@ using System.IO;
 using System.Linq;
 using System.Net.Sockets;
 using System.Text;
-using System.Threading;
 
 namespace Devices
 {
@@ -63,23 +62,6 @@ namespace Devices
 
         /// <summary>The lines received so far (without CRLF).</summary>
         public string[] Log { get { lock (log) return log.ToArray(); } }
-
-        /// <summary>Waits for a received line starting with prefix (case-blind); returns it, or null on timeout.</summary>
-        public string WaitFor(string prefix, int timeoutMs = 10000)
-        {
-            DateTime end = DateTime.Now.AddMilliseconds(timeoutMs);
-            lock (log)
-            {
-                while (true)
-                {
-                    string hit = log.FirstOrDefault(l => l.StartsWith(prefix, StringComparison.OrdinalIgnoreCase));
-                    if (hit != null) return hit;
-                    int left = (int)(end - DateTime.Now).TotalMilliseconds;
-                    if (left <= 0) return null;
-                    Monitor.Wait(log, left);
-                }
-            }
-        }
 
         /// <summary>Sends a message (fields joined by ';', each followed by ';', and CRLF) to every client.</summary>
         public void Send(params object[] fields)
@@ -148,7 +130,7 @@ namespace Devices
                 {
                     line = line.Trim('\0', '\r');
                     if (line.Length == 0) continue;
-                    lock (log) { log.Add(line); Monitor.PulseAll(log); }
+                    lock (log) log.Add(line);
                     Received?.Invoke(line);
                     string[] f = line.Split(';');
                     switch (f[0].ToLowerInvariant())

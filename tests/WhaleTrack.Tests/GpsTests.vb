@@ -66,9 +66,8 @@ Public Class GpsTests
                              sys.CloseSysDB()
                              f = New Whale.WhaleTrack
                              f.Show()
-                             f.Activate()
-                             UiHelper.Pump(300)
-                             Console.WriteLine("SYNCGPS=" & f.GetType().GetField("SYNCGPS", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f))
+                             ' Without a window manager (Xvfb) Mono raises no Activated: raise it as activation does.
+                             GetType(Form).GetMethod("OnActivated", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, New Object() {EventArgs.Empty})
                              body(f)
                          End Sub)
         Finally

@@ -1494,7 +1494,7 @@ skip:
                 DoTUpdate = True
                 If Not IshIPs(realId).structSocket Is Nothing Then IshIPs(realId).structSocket.Close()
                 IshIPs(realId).structSocket = Nothing
-                IshIPs(realId).structThread.Abort()
+                If Not IshIPs(realId).structThread Is Nothing Then IshIPs(realId).structThread.Abort()
                 IshIPs(realId).structThread = Nothing
             End SyncLock
         End Try

@@ -492,7 +492,7 @@ Partial Public Class WhaleTrack
 #Region "Kestrel Form Events"
 
     Private Sub MenuItem27_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem27.Click
-        Dim a As Boolean
+        Dim a As String
 
         ' The port is opened on first use. KestrelOpen is set only after a successful start, so a
         ' failed start is tried again on the next click.
@@ -521,7 +521,7 @@ Partial Public Class WhaleTrack
     End Sub
 
     Private Sub MenuItem30_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem30.Click
-        Dim a As Boolean
+        Dim a As String
         If Not KestrelOpen Then
             If Not StartKestrel() Then Exit Sub
             KestrelOpen = True
@@ -533,7 +533,7 @@ Partial Public Class WhaleTrack
     End Sub
 
     Private Sub MenuItem31_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem31.Click
-        Dim a As Boolean
+        Dim a As String
         If Not KestrelOpen Then
             If Not StartKestrel() Then Exit Sub
             KestrelOpen = True
@@ -601,7 +601,7 @@ Partial Public Class WhaleTrack
     End Sub
 
     Private Sub MenuItem37_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem37.Click
-        Dim res As Boolean
+        Dim res As String
         If Not KestrelOpen Then
             If Not StartKestrel() Then Exit Sub
             KestrelOpen = True
@@ -615,7 +615,7 @@ Partial Public Class WhaleTrack
     End Sub
 
     Private Sub MenuItem38_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem38.Click
-        Dim res As Boolean
+        Dim res As String
 
         If Not KestrelOpen Then
             If Not StartKestrel() Then Exit Sub
@@ -630,7 +630,7 @@ Partial Public Class WhaleTrack
     End Sub
 
     Private Sub MenuItem39_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem39.Click
-        Dim res As Boolean
+        Dim res As String
         If Not KestrelOpen Then
             If Not StartKestrel() Then Exit Sub
             KestrelOpen = True

@@ -31,7 +31,7 @@ Public Class MainWindowTests
     ''' Opens the window on fresh settings, answering the first-start prompt with a new data file
     ''' dir/first.mdb, runs body on the UI thread and closes the window.
     ''' </summary>
-    Private Shared Sub WithWindow(ByVal body As Action(Of WhaleTrack.Whale.WhaleTrack, String))
+    Friend Shared Sub WithWindow(ByVal body As Action(Of WhaleTrack.Whale.WhaleTrack, String))
         Dim dir As String = Path.Combine(Path.GetTempPath(), "wt-main-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(dir)
         File.Delete(SysFile)

@@ -260,8 +260,9 @@ Public Class SettingsAndEditTests
                      Assert.True(Glob("DoUpdate"), "DoUpdate")
                      Assert.True(Glob("UPDATESERVER"), "UPDATESERVER")
                      o.Close()
-                     m.Activate()
-                     Assert.True(UiHelper.WaitFor(Function() Not Glob("DoUpdate") AndAlso Not Glob("UPDATESERVER")), "activated")
+                     ' Xvfb has no window manager to activate the window, so its Activated is raised directly.
+                     GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(m, New Object() {EventArgs.Empty})
+                     Assert.False(Glob("DoUpdate") OrElse Glob("UPDATESERVER"))
                      Assert.Contains("Orca", Ctl(Of ComboBox)(m, "ComboBox8").Items.Cast(Of Object))
                      Assert.Contains("Ann", Ctl(Of ComboBox)(m, "ComboBox2").Items.Cast(Of Object))
                      Assert.Equal("7", Ctl(Of TextBox)(m, "TextBox66").Text)

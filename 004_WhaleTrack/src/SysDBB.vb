@@ -902,12 +902,12 @@ Partial Public Class SysDBB
       .AddNew()
       RST.Fields("MAP_LOCATIONS").Value = inFilename
       RST.Fields("MAP_SELECTED").Value = True
-      ' RGB packs R + G*256 + B*65536, so white is 16777215, red is 255 and blue is 16711680.
+      ' The colours are read back with Color.FromArgb, so red and blue are stored as ARGB values; white is 16777215.
       ' CreateSysDB leaves these four colour columns non-nullable, so all four must be set here.
       RST.Fields("LINE_COLOR").Value = RGB(255, 255, 255)
       RST.Fields("FILL_COLOR").Value = RGB(255, 255, 255)
-      RST.Fields("START_COLOR").Value = RGB(255, 0, 0)
-      RST.Fields("END_COLOR").Value = RGB(0, 0, 255)
+      RST.Fields("START_COLOR").Value = Color.Red.ToArgb
+      RST.Fields("END_COLOR").Value = Color.Blue.ToArgb
       .Update()
     End With
     RST.Close()

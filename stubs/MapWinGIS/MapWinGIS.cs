@@ -48,13 +48,11 @@ namespace MapWinGIS
         public double yMin { get; private set; }
         public double xMax { get; private set; }
         public double yMax { get; private set; }
-        internal double zMin, zMax;
 
         public void SetBounds(double xMin, double yMin, double zMin, double xMax, double yMax, double zMax)
         {
             this.xMin = Math.Min(xMin, xMax); this.xMax = Math.Max(xMin, xMax);
             this.yMin = Math.Min(yMin, yMax); this.yMax = Math.Max(yMin, yMax);
-            this.zMin = zMin; this.zMax = zMax;
         }
 
         internal static Extents Of(double x0, double y0, double x1, double y1)
@@ -80,7 +78,6 @@ namespace MapWinGIS
 
         public int LastErrorCode => lastError;
         public string ErrorMsg(int ErrorCode) => Errors.Text(ErrorCode);
-        public string get_ErrorMsg(int ErrorCode) => Errors.Text(ErrorCode);
 
         public bool Create(ShpfileType ShpType)
         {
@@ -158,7 +155,7 @@ namespace MapWinGIS
             return rows[ShapeIndex][FieldIndex];
         }
 
-        public Extents Extents
+        internal Extents Extents
         {
             get
             {
@@ -404,10 +401,6 @@ namespace MapWinGIS
     public class Image
     {
         internal System.Drawing.Bitmap Picture;
-        int lastError;
-
-        public int LastErrorCode => lastError;
-        public string ErrorMsg(int ErrorCode) => Errors.Text(ErrorCode);
 
         public bool Open(string ImageFileName, object fileType = null, bool InRam = true, object cBack = null)
         {
@@ -416,19 +409,19 @@ namespace MapWinGIS
                 using (var img = System.Drawing.Image.FromFile(ImageFileName)) Picture = new System.Drawing.Bitmap(img);
                 return true;
             }
-            catch (Exception) { lastError = File.Exists(ImageFileName) ? Errors.InvalidFile : Errors.FileNotFound; return false; }
+            catch (Exception) { return false; }
         }
 
         /// <summary>Writes the picture as a GIF or BMP file (no world file is written).</summary>
         public bool Save(string ImageFileName, bool WriteWorldFile, ImageType FileType, object cBack)
         {
-            if (Picture == null || string.IsNullOrEmpty(ImageFileName)) { lastError = Errors.NoFileName; return false; }
+            if (Picture == null || string.IsNullOrEmpty(ImageFileName)) return false;
             try
             {
                 Picture.Save(ImageFileName, FileType == ImageType.GIF_FILE ? ImageFormat.Gif : ImageFormat.Bmp);
                 return true;
             }
-            catch (Exception) { lastError = Errors.WriteFailed; return false; }
+            catch (Exception) { return false; }
         }
     }
 

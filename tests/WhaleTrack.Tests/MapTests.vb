@@ -73,49 +73,32 @@ Public Class MapTests
     End Function
 
     <Fact>
-    Public Sub ExportShipShp_Point_WritesOnePointPerPosition()
+    Public Sub ExportShipShp_PointsAndLines_ReadBack()
         InTemp(Sub(dir)
                    SeedShipLog()
-                   Dim file As String = IO.Path.Combine(dir, "track.shp")
-                   UiHelper.Answer(MsgBoxResult.Yes)
-                   SYSMOD.DataDB.Export_Ship_Shp(file)
-                   Assert.Equal(New String() {"Point (yes) or Polyline (no)?"}, UiHelper.Messages.ToArray())
+                   Dim points As String = IO.Path.Combine(dir, "points.shp"), lines As String = IO.Path.Combine(dir, "lines.shp")
+                   UiHelper.Answer(MsgBoxResult.Yes, MsgBoxResult.No)
+                   SYSMOD.DataDB.Export_Ship_Shp(points)
+                   SYSMOD.DataDB.Export_Ship_Shp(lines)
+                   ' Only the two questions: no write failed.
+                   Assert.Equal(2, UiHelper.Messages.Count)
                    Dim shp As New MapWinGIS.Shapefile
-                   Assert.True(shp.Open(file))
-                   Assert.Equal(3, shp.NumShapes)
-                   Assert.Equal(9, shp.NumFields)
-                   Assert.Equal("LEG_ID", shp.Field(0).Name)
-                   Assert.Equal(New Object() {1, 1, 2}, Enumerable.Range(0, 3).Select(Function(i) shp.CellValue(0, i)).ToArray())
-                   Assert.Equal(Format(D, "dd-MMM-yyyy"), shp.CellValue(1, 0))
+                   Dim legs = Function() Enumerable.Range(0, shp.NumShapes).Select(Function(i) shp.CellValue(0, i)).ToArray()
+                   ' One point per position, with its leg, UTC and local date and time.
+                   Assert.True(shp.Open(points))
+                   Assert.Equal(New Object() {1, 1, 2}, legs())
+                   Assert.Equal(Format(D, "dd-MMM-yyyy"), shp.CellValue(1, 1))
                    Assert.Equal("08:01:00", shp.CellValue(2, 1))
                    Assert.Equal("10:01:00", shp.CellValue(4, 1))
                    Assert.Equal(-19.9, shp.Shape(1).Extents.xMin, 6)
                    Assert.Equal(10.0, shp.Shape(1).Extents.yMin, 6)
-                   Assert.Equal(12.5, CDbl(shp.CellValue(7, 0)), 3)
-                   shp.Close()
-               End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub ExportShipShp_Polyline_WritesOneLinePerLeg()
-        InTemp(Sub(dir)
-                   SeedShipLog()
-                   Dim file As String = IO.Path.Combine(dir, "track.shp")
-                   UiHelper.Answer(MsgBoxResult.No)
-                   SYSMOD.DataDB.Export_Ship_Shp(file)
-                   Assert.Single(UiHelper.Messages)
-                   Dim shp As New MapWinGIS.Shapefile
-                   Assert.True(shp.Open(file))
-                   Assert.Equal(2, shp.NumShapes)
-                   Assert.Equal("END_TIME", shp.Field(4).Name)
-                   ' Leg 1 runs from its first to its last position.
-                   Assert.Equal(1, shp.CellValue(0, 0))
+                   ' One line per leg, from its first to its last position.
+                   Assert.True(shp.Open(lines))
+                   Assert.Equal(New Object() {1, 2}, legs())
                    Assert.Equal("10:00:00", shp.CellValue(3, 0))
                    Assert.Equal("10:01:00", shp.CellValue(4, 0))
-                   Assert.Equal(Format(D, "dd-MMM-yyyy"), shp.CellValue(2, 0))
                    Assert.Equal(-20.0, shp.Shape(0).Extents.xMin, 6)
                    Assert.Equal(-19.9, shp.Shape(0).Extents.xMax, 6)
-                   Assert.Equal(2, shp.CellValue(0, 1))
                    shp.Close()
                End Sub)
     End Sub

@@ -16,6 +16,7 @@ Public NotInheritable Class UiHelper
     Private Shared Marshaller As Control
     Private Shared WithEvents Watch As Windows.Forms.Timer
     Private Shared ReadOnly Answers As New Queue(Of Object)
+    Private Shared PendingFileDialog As Form
     Public Shared ReadOnly Messages As New List(Of String)
 
     ''' <summary>Runs body on the UI thread and rethrows what it throws.</summary>
@@ -92,7 +93,7 @@ Public NotInheritable Class UiHelper
             Dim kind As String = f.GetType().Name
             If kind = "MessageBoxForm" Then
                 AnswerMessageBox(f)
-            ElseIf kind = "DialogForm" AndAlso f.Modal Then
+            ElseIf kind = "DialogForm" AndAlso f.Modal AndAlso f IsNot PendingFileDialog Then
                 AnswerFileDialog(f)
             End If
         Next
@@ -136,6 +137,16 @@ Public NotInheritable Class UiHelper
         Dim nameBox As ComboBox = combos.Last()
         nameBox.Text = CStr(a)
         Dim ok As Button = f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open" OrElse b.Text = "Save")
-        ok.PerformClick()
+        ' Clicked after this tick returns, so a question the dialog asks (overwrite?) is answered too;
+        ' until the dialog closes it is not answered again.
+        PendingFileDialog = f
+        AddHandler f.VisibleChanged, AddressOf FileDialogClosed
+        f.BeginInvoke(New MethodInvoker(AddressOf ok.PerformClick))
+    End Sub
+
+    Private Shared Sub FileDialogClosed(ByVal sender As Object, ByVal e As EventArgs)
+        If CType(sender, Form).Visible Then Return
+        RemoveHandler CType(sender, Form).VisibleChanged, AddressOf FileDialogClosed
+        PendingFileDialog = Nothing
     End Sub
 End Class

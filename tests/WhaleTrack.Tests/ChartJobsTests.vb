@@ -80,31 +80,183 @@ Public Class ChartJobsTests
         Return CSng(SYSMOD.Geo_Dist_Between(e.xMax, e.yMax, e.xMax, e.yMin, "km"))
     End Function
 
-    <Fact>
-    Public Sub Probe()
-        Dim acts As New List(Of String)
-        Open(Sub(f, dir)
-                 acts.Add("focus " & f.AxMap1.Focus() & " " & f.AxMap1.Focused & " size " & f.AxMap1.Size.ToString)
-                 Dim t As New Windows.Forms.Timer With {.Interval = 300}
-                 AddHandler t.Tick, Sub()
-                                        For Each o As Form In Application.OpenForms
-                                            acts.Add("form " & o.GetType().FullName & " " & o.Text)
-                                        Next
-                                        t.Stop()
-                                        For Each o As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                            If o.GetType().Name.Contains("Input") Then
-                                                For Each c As Control In o.Controls
-                                                    acts.Add(" ctl " & c.GetType().Name & " " & c.Name & " " & c.Text)
-                                                Next
-                                                o.Close()
-                                            End If
-                                        Next
-                                    End Sub
-                 t.Start()
-                 acts.Add("input " & InputBox("Input new point size:", "Change point size", "3"))
-             End Sub, Sub(dir)
-                          acts.Add("seed")
-                      End Sub)
-        IO.File.WriteAllLines("/tmp/chartprobe.txt", acts)
+    Private Shared Sub Activate(ByVal f As Whale.WhaleTrack)
+        GetType(Form).GetMethod("OnActivated", NonPublic).Invoke(f, New Object() {EventArgs.Empty})
     End Sub
+
+    ''' <summary>Answers the next input box titled title with text and OK; the timer stays enabled till then.</summary>
+    Private Shared Function AnswerInput(ByVal title As String, ByVal text As String) As Windows.Forms.Timer
+        Dim t As New Windows.Forms.Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               Dim box As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(o) o.Text = title)
+                               If box Is Nothing Then Return
+                               t.Stop()
+                               box.Controls.OfType(Of TextBox).Single().Text = text
+                               box.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
+                           End Sub
+        t.Start()
+        Return t
+    End Function
+
+    ''' <summary>The values of column col in the data file's rows that sql selects.</summary>
+    Private Shared Function Values(ByVal sql As String, ByVal col As String) As List(Of Object)
+        Dim rs As New ADODB.Recordset, l As New List(Of Object)
+        rs.Open(sql, SYSMOD.DataDB.DATADB, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
+        Do While rs.RecordCount > 0 AndAlso Not rs.EOF
+            l.Add(rs.Fields(col).Value)
+            rs.MoveNext()
+        Loop
+        rs.Close()
+        Return l
+    End Function
+
+    ''' <summary>A starboard detection of contact Click id, minutes ago today, drawn magenta at size 6.</summary>
+    Private Shared Sub Detection(ByVal id As String, ByVal minutes As Integer, ByVal lat As Double, ByVal lon As Double, ByVal track As Boolean)
+        Dim a As DataDBB.ACOUST_PARAM
+        a.DateUTC = Today : a.DateNow = Today
+        a.TimeUTC = Date.FromOADate(TimeOfDay.ToOADate - minutes / 1440.0) : a.TimeNow = a.TimeUTC
+        a.ContactID = id : a.ContactType = "Click" : a.Bearing_Direction = "Starboard"
+        a.ContactStarLat = lat : a.ContactStarLong = lon : a.ArrayLat = 47.5 : a.ArrayLong = -52.7
+        a.PTSize = 6 : a.Color = Color.Magenta.ToArgb() : a.Track = track
+        SYSMOD.DataDB.ADD_ACOUSTICS(a)
+    End Sub
+
+    ''' <summary>Contact A: two tracked detections 20 and 15 minutes ago; contact B: one a minute ago.</summary>
+    Private Shared Sub Contacts(ByVal dir As String)
+        Detection("A", 20, 47.6, -52.6, True)
+        Detection("A", 15, 47.61, -52.58, True)
+        Detection("B", 1, 47.55, -52.5, False)
+    End Sub
+
+    <Fact>
+    Public Sub J22_Layers_LoadOnActivationWithLabels_AFileThatFailsStopsTheRest()
+        Open(Sub(f, dir)
+                 Dim chart As String = Path.Combine(dir, "chart.shp"), gone As String = Path.Combine(dir, "gone.shp")
+                 SYSMOD.DataDB.ADD_SHIP_POINT(4, #6/1/2024#, #8:00:00 AM#, #6/1/2024#, #10:00:00 AM#, 47.5, -52.7, 10, 90)
+                 UiHelper.Answer(MsgBoxResult.Yes)
+                 SYSMOD.DataDB.Export_Ship_Shp(chart)
+                 SYSMOD.SysDB.ADD_MAP(chart)
+                 SYSMOD.SysDB.EDIT_MAP_FEATURE(chart, 0)
+                 SYSMOD.SysDB.ADD_MAP(gone)
+                 SYSMOD.DoUpdate = True
+                 UiHelper.Messages.Clear()
+                 Activate(f)
+                 Assert.False(SYSMOD.DoUpdate)
+                 Assert.NotEqual(-1, f.AxMap1.get_LayerHandle(0))
+                 Assert.Equal(-1, f.AxMap1.get_LayerHandle(1))
+                 Assert.Equal(New String() {"4"}, Labels(f))
+                 Assert.StartsWith("The file, " & gone & " failed to open", UiHelper.Messages.Single())
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub J23_ZoomPanSelect_FromMenusClicksAndWheel_KeepTheViewHeightAsScale()
+        Open(Sub(f, dir)
+                 Dim scale As Func(Of Double) = Function() SYSMOD.SysDB.Get_PREFS_SINGLE(PREFS_TYPE_SINGLE.MAP_SCALE)
+                 View(f, -53, 47, -52, 48)
+                 Dim km As Double = ViewKm(f)
+                 f.MenuItem5.PerformClick()
+                 Assert.Equal(MapWinGIS.tkCursorMode.cmZoomIn, f.AxMap1.CursorMode)
+                 Assert.Equal(New Boolean() {True, False, False, False, False}, {f.MenuItem5.Checked, f.MenuItem6.Checked, f.MenuItem7.Checked, f.MenuItem8.Checked, f.MenuItem9.Checked})
+                 Click(f, MouseButtons.Left, -52.5, 47.5)
+                 Assert.Equal(km * 0.7, ViewKm(f), 1)
+                 Assert.Equal(ViewKm(f), scale(), 2)
+                 ' The wheel zooms the map it is over; the scale is kept only in a zoom mode.
+                 f.MenuItem7.PerformClick()
+                 Assert.Equal(MapWinGIS.tkCursorMode.cmPan, f.AxMap1.CursorMode)
+                 Dim kept As Double = scale()
+                 f.AxMap1.Focus()
+                 GetType(Control).GetMethod("OnMouseWheel", NonPublic).Invoke(f, New Object() {New MouseEventArgs(MouseButtons.None, 0, 10, 10, 120)})
+                 Assert.Equal(km * 0.49, ViewKm(f), 1)
+                 Assert.Equal(kept, scale())
+                 f.MenuItem6.PerformClick()
+                 GetType(Control).GetMethod("OnMouseWheel", NonPublic).Invoke(f, New Object() {New MouseEventArgs(MouseButtons.None, 0, 10, 10, -120)})
+                 Assert.Equal(km * 0.637, ViewKm(f), 1)
+                 Assert.Equal(ViewKm(f), scale(), 2)
+                 f.MenuItem8.PerformClick()
+                 Assert.Equal(MapWinGIS.tkCursorMode.cmSelection, f.AxMap1.CursorMode)
+                 f.MenuItem9.PerformClick()
+                 Assert.Equal(MapWinGIS.tkCursorMode.cmNone, f.AxMap1.CursorMode)
+                 Assert.False(f.MenuItem8.Checked)
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub J24_ShipTrack_TodaysLegsAtLoad_ThenLiveFixesDrawnAndTheFirstCentresTheMap()
+        Dim ship As New Devices.GpsShip(47.5, -52.7, 90, 10)
+        Dim server As Devices.LineServer = Devices.Gps.Start(0, ship, 200)
+        Environment.SetEnvironmentVariable("WHALETRACK_COM48", "127.0.0.1:" & server.Port)
+        Try
+            Open(Sub(f, dir)
+                     Dim d As List(Of String) = Drawn(f)
+                     Assert.Contains(Item(0, Color.Yellow, 5, -52.7, 47.5), d)
+                     Assert.Contains(Item(0, Color.Yellow, 5, -52.69, 47.51), d)
+                     Assert.Contains(Item(1, Color.Red, 3, -52.7, 47.5), d)
+                     Assert.DoesNotContain(Item(0, Color.Yellow, 5, -52.68, 47.52), d)
+                     f.MenuItem23.PerformClick()
+                     Dim lat, lon As Double
+                     Assert.True(UiHelper.WaitFor(Function() Drawn(f).Count > d.Count, 10000))
+                     ship.PositionAt(Date.UtcNow, lat, lon)
+                     Dim live As String() = Drawn(f).Skip(d.Count).ToArray()
+                     Assert.StartsWith("0 " & Hex(Color.Yellow.ToArgb And &HFFFFFF) & " 5 " & Format(lon, "0.00"), live(0))
+                     Dim e As MapWinGIS.Extents = f.AxMap1.Extents
+                     Assert.Equal(lat, (e.yMin + e.yMax) / 2, 2)
+                     Assert.Equal(10.0 / 60, e.yMax - e.yMin, 2)
+                     Assert.True(UiHelper.WaitFor(Function() Drawn(f).Skip(d.Count).Any(Function(i) i.StartsWith("1 " & Hex(Color.Red.ToArgb And &HFFFFFF) & " 3 ")), 10000))
+                     f.MenuItem24.PerformClick()
+                 End Sub,
+                 Sub(dir)
+                     With SYSMOD.DataDB
+                         .ADD_SHIP_POINT(1, Today, #8:00:00 AM#, Today, #10:00:00 AM#, 47.5, -52.7, 10, 90)
+                         .ADD_SHIP_POINT(1, Today, #8:01:00 AM#, Today, #10:01:00 AM#, 47.51, -52.69, 10, 90)
+                         .ADD_SHIP_POINT(2, Today, #8:02:00 AM#, Today, #10:02:00 AM#, 47.52, -52.68, 10, 90)
+                     End With
+                     With SYSMOD.SysDB
+                         .Edit_PREFS_INTEGER(PREFS_TYPE_INTEGER.SHIP_LOG_TIME, 60)
+                         .Edit_PREFS_STRING(PREFS_TYPE_STRING.GPS_PORT, "COM48:")
+                         .Edit_PREFS_SINGLE(PREFS_TYPE_SINGLE.SHIP_PLOT_MS, 0.3)
+                         .Edit_PREFS_SINGLE(PREFS_TYPE_SINGLE.MAP_SCALE, 10)
+                     End With
+                 End Sub)
+        Finally
+            server.Dispose()
+            Environment.SetEnvironmentVariable("WHALETRACK_COM48", Nothing)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub J25_Load_DrawsTodaysSightingsEstimatesAndContacts_TheClockAgesOutOldContacts()
+        Dim g As DataDBB.GeoRtn
+        Open(Sub(f, dir)
+                 Dim d As List(Of String) = Drawn(f)
+                 Assert.Contains(Item(2, Color.Blue, 4, g.Longitude, g.Latitude), d)
+                 Assert.Equal(1, d.Where(Function(i) i.StartsWith("2 ")).Count)
+                 Assert.Contains(Item(0, Color.Purple, 5, -52.6, 47.6), d)
+                 Assert.Equal(1, d.Where(Function(i) i.StartsWith("0 ")).Count)
+                 Assert.Equal(New String() {"1 ", "E1"}, Labels(f))
+                 Assert.Contains(Item(1, Color.Magenta, 6, -52.6, 47.6), d)
+                 Assert.Contains(Item(1, Color.Magenta, 2, -52.6, 47.6), d)
+                 Assert.Contains(Item(1, Color.Magenta, 6, -52.5, 47.55), d)
+                 ' LINE_TIME 10 min: at the next tick of the clock contact A and its track, older, go.
+                 UiHelper.Pump(1500)
+                 d = Drawn(f)
+                 Assert.DoesNotContain(Item(1, Color.Magenta, 6, -52.6, 47.6), d)
+                 Assert.DoesNotContain(Item(1, Color.Magenta, 2, -52.6, 47.6), d)
+                 Assert.Contains(Item(1, Color.Magenta, 6, -52.5, 47.55), d)
+                 Assert.Contains(Item(2, Color.Blue, 4, g.Longitude, g.Latitude), d)
+             End Sub,
+             Sub(dir)
+                 SYSMOD.SysDB.Add_PARAMETERS(PARA_TYPE.SPECIES, "Fin Whale")
+                 SYSMOD.SysDB.Add_PARAMETERS(PARA_TYPE.SPECIES, "Fin Whale", Color.Blue.ToArgb())
+                 SYSMOD.SysDB.Edit_PREFS_INTEGER(PREFS_TYPE_INTEGER.LINE_TIME, 600)
+                 ' The second sighting, from eye height 0, is at distance 0.
+                 g = SYSMOD.DataDB.Add_Sighting(1, Today, #8:00:00 AM#, Today, #10:00:00 AM#, 47.5, -52.7, 90, 18, True, "Anna", "Bridge", 10, "Fujinon", 0.28, "Fin Whale", "", 1, 1, 1, "", 0.5, 20, False, 20, 1000)
+                 SYSMOD.DataDB.Add_Sighting(2, Today, #8:01:00 AM#, Today, #10:01:00 AM#, 47.5, -52.7, 90, 18, True, "Anna", "Bridge", 0, "Fujinon", 0.28, "Fin Whale", "", 1, 1, 1, "", 0.5, 20, False, 20, 1000)
+                 For Each p As Double() In {New Double() {47.6, -52.6}, New Double() {0, -52.6}}
+                     SYSMOD.DataDB.ADD_ESTIMATED_POSITIONS(New DataDBB.EstPos With {.UTCDate = Today, .LocalDate = Today, .UTCTime = Now, .LocalTime = Now, .Latitude = p(0), .Longitude = p(1)})
+                 Next
+                 Contacts(dir)
+             End Sub)
+    End Sub
+
 End Class

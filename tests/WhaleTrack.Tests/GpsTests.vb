@@ -3,7 +3,6 @@ Option Explicit On
 
 Imports System.IO
 Imports System.Reflection
-Imports StormSource.Gps
 Imports WhaleTrack.SysDBB
 
 ''' <summary>
@@ -164,7 +163,7 @@ Public Class GpsTests
                        End Sub)
     End Sub
 
-    ''' <summary>J34: at minute 5 the clock sync runs; the clock setter's failure reaches the log through ErrorOccurred.</summary>
+    ''' <summary>J34: at a sync minute (11, not 06) the clock is set; the setter's failure reaches the log through ErrorOccurred.</summary>
     <Fact>
     Public Sub UtcChange_AtSyncMinute_ReportsTheClockSetterError()
         WithMainWindow(Sub(f)

@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On
 Imports System.IO
-Imports System.Reflection
 Imports WhaleTrack.Whale
 
 ''' <summary>
@@ -16,15 +15,9 @@ Public Class MainWindowTests
     Private Const Prompt As String = "Data file does not exist!" & vbCrLf & "Would you like to create one?"
     Private Const UseDefault As String = "Do you want to use this database as your default database?"
 
-    ''' <summary>A Friend control or menu item of the form, reached by name.</summary>
-    Private Shared Function Ctl(ByVal f As Form, ByVal name As String) As Object
-        Return f.GetType().GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f, Nothing)
-    End Function
-
-    ''' <summary>The data file the settings name as default (SYSMOD is a Friend module).</summary>
+    ''' <summary>The data file the settings name as default.</summary>
     Private Shared Function DefaultDataFile() As String
-        Dim sys As SysDBB = GetType(SysDBB).Assembly.GetType("WhaleTrack.SYSMOD").GetField("SysDB").GetValue(Nothing)
-        Return sys.Get_PREFS_STRING(SysDBB.PREFS_TYPE_STRING.DATAFILE)
+        Return SYSMOD.SysDB.Get_PREFS_STRING(SysDBB.PREFS_TYPE_STRING.DATAFILE)
     End Function
 
     ''' <summary>
@@ -72,7 +65,7 @@ Public Class MainWindowTests
         WithWindow(Sub(f, dir)
                        Dim second As String = Path.Combine(dir, "second.mdb")
                        UiHelper.Answer(second, MsgBoxResult.Yes)
-                       Ctl(f, "MenuItem14").PerformClick()
+                       f.MenuItem14.PerformClick()
                        Assert.True(File.Exists(second))
                        Assert.Contains(UseDefault, UiHelper.Messages)
                        Assert.Equal(second, DefaultDataFile())
@@ -85,7 +78,7 @@ Public Class MainWindowTests
                        Dim first As String = Path.Combine(dir, "first.mdb")
                        Dim size As Long = New FileInfo(first).Length
                        UiHelper.Answer(first)
-                       Ctl(f, "MenuItem14").PerformClick()
+                       f.MenuItem14.PerformClick()
                        Assert.Equal("File Already Exists!", UiHelper.Messages.Last())
                        Assert.Equal(size, New FileInfo(first).Length)
                    End Sub)
@@ -96,10 +89,10 @@ Public Class MainWindowTests
         WithWindow(Sub(f, dir)
                        Dim other As String = Path.Combine(dir, "other.mdb")
                        UiHelper.Answer(other, MsgBoxResult.No)
-                       Ctl(f, "MenuItem14").PerformClick()
+                       f.MenuItem14.PerformClick()
                        Assert.Equal(Path.Combine(dir, "first.mdb"), DefaultDataFile())
                        UiHelper.Answer(other, MsgBoxResult.Yes)
-                       Ctl(f, "MenuItem107").PerformClick()
+                       f.MenuItem107.PerformClick()
                        Assert.Equal(other, DefaultDataFile())
                    End Sub)
     End Sub

@@ -168,7 +168,9 @@ Public Class NetworkTests
         Station(47020, Sub(f)
                            ShowTab(f.DataGrid2)
                            f.DataGrid2.CurrentCell = New DataGridCell(0, 6)
+                           Console.WriteLine("DBG cell " & f.DataGrid2.CurrentCell.ToString & " " & CStr(f.DataGrid2.Item(0, 1)) & "|" & CStr(f.DataGrid2.Item(0, 2)) & "|" & CStr(f.DataGrid2.Item(0, 6)) & " before " & SYSMOD.SysDB.GET_BOOLEAN_PARA(PARA_TYPE.OUTPUT_IP, "127.0.0.1:47021", PARA_TYPE_BOOLEAN.SEND_COMMENT))
                            Raise(f.DataGrid2, "OnClick", EventArgs.Empty)
+                           Console.WriteLine("DBG after " & CStr(f.DataGrid2.Item(0, 6)))
                            Assert.False(SYSMOD.SysDB.GET_BOOLEAN_PARA(PARA_TYPE.OUTPUT_IP, "127.0.0.1:47021", PARA_TYPE_BOOLEAN.SEND_COMMENT))
                            Assert.Equal(False, f.DataGrid2.Item(0, 6))
                            Assert.True(SYSMOD.SysDB.GET_BOOLEAN_PARA(PARA_TYPE.OUTPUT_IP, "127.0.0.1:47021", PARA_TYPE_BOOLEAN.SEND_VISUAL))
@@ -340,6 +342,7 @@ Public Class NetworkTests
                                f.MenuItem16.PerformClick()
                                Dim vd As View_Data = Application.OpenForms.OfType(Of View_Data)().Single()
                                Try
+                                   vd.CheckBox4.Checked = True
                                    vd.DataGrid1.CurrentRowIndex = 0
                                    vd.MenuItem11.PerformClick()
                                    Assert.True(UiHelper.WaitFor(Function() ish.Log.Count(Function(l) l = show) = 2))

@@ -29,6 +29,9 @@ Partial Public Class WhaleTrack
     Public Shared Sub Main()
         ' Blocks until this form closes, and then the process exits.
         System.Windows.Forms.Application.Run(New WhaleTrack)
+        ' Mono, unlike .NET, aborts and then waits for the background threads at exit, and the
+        ' Update_Objects loop resumes past every abort, so the process is ended here.
+        End
     End Sub
 
     Public Sub New()

@@ -1,6 +1,6 @@
 // Stand-in for the StormSource GPS library: SatelliteViewer, here a plain control keeping its receiver
-// and bearing. Given a receiver with no SynchronizingObject, it becomes that receiver's
-// SynchronizingObject, so the receiver's events reach the window's thread.
+// and bearing. Given a receiver with no SynchronizingObject, its form (or itself) becomes that
+// receiver's SynchronizingObject, so the receiver's events reach the window's thread.
 using System.Windows.Forms;
 
 namespace StormSource.Gps.Controls
@@ -15,7 +15,7 @@ namespace StormSource.Gps.Controls
             set
             {
                 receiver = value;
-                if (value != null && value.SynchronizingObject == null) value.SynchronizingObject = this;
+                if (value != null && value.SynchronizingObject == null) value.SynchronizingObject = (Control)FindForm() ?? this;
             }
         }
 

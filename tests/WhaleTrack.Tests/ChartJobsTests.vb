@@ -198,7 +198,10 @@ Public Class ChartJobsTests
                      Assert.True(UiHelper.WaitFor(Function() Drawn(f).Count > d.Count, 10000))
                      ship.PositionAt(Date.UtcNow, lat, lon)
                      Dim live As String() = Drawn(f).Skip(d.Count).ToArray()
-                     Assert.StartsWith("0 " & Hex(Color.Yellow.ToArgb And &HFFFFFF) & " 5 " & Format(lon, "0.00"), live(0))
+                     Dim p As String() = live(0).Split(" "c)
+                     Assert.Equal(Item(0, Color.Yellow, 5, 0, 0).Remove(10), live(0).Remove(10))
+                     Assert.Equal(lon, CDbl(p(3)), 3)
+                     Assert.Equal(lat, CDbl(p(4)), 3)
                      Dim e As MapWinGIS.Extents = f.AxMap1.Extents
                      Assert.Equal(lat, (e.yMin + e.yMax) / 2, 2)
                      Assert.Equal(10.0 / 60, e.yMax - e.yMin, 2)
@@ -212,7 +215,6 @@ Public Class ChartJobsTests
                          .ADD_SHIP_POINT(2, Today, #8:02:00 AM#, Today, #10:02:00 AM#, 47.52, -52.68, 10, 90)
                      End With
                      With SYSMOD.SysDB
-                         .Edit_PREFS_INTEGER(PREFS_TYPE_INTEGER.SHIP_LOG_TIME, 60)
                          .Edit_PREFS_STRING(PREFS_TYPE_STRING.GPS_PORT, "COM48:")
                          .Edit_PREFS_SINGLE(PREFS_TYPE_SINGLE.SHIP_PLOT_MS, 0.3)
                          .Edit_PREFS_SINGLE(PREFS_TYPE_SINGLE.MAP_SCALE, 10)
@@ -259,4 +261,164 @@ Public Class ChartJobsTests
              End Sub)
     End Sub
 
+    <Fact>
+    Public Sub J26_RightClick_SavesTheEstimatedPositionWithDistanceAndBearingFromTheShip()
+        Open(Sub(f, dir)
+                 For Each s As String In New Devices.GpsShip(47.5, -52.7, 90, 10).Sentences(Date.UtcNow)
+                     f.GpsReceiver.Parse(s.TrimEnd())
+                 Next
+                 View(f, -53, 47, -52, 48)
+                 UiHelper.Answer(MsgBoxResult.Yes)
+                 Click(f, MouseButtons.Right, -52.6, 47.55)
+                 Assert.Matches("^Latitude: 47\.5[0-9]*\r?\nLongitude: -52\.[56][0-9]*\r?\nDistance: [0-9]+\.[0-9]{3} km\r?\nBearing: 0[45][0-9]°\r?\n\r?\n\r?\nWould you like to save this position\?$", UiHelper.Messages.Single())
+                 Dim lat As Double = Values("SELECT * FROM POSITIONS", "LATITUDE").Single(), lon As Double = Values("SELECT * FROM POSITIONS", "LONGITUDE").Single()
+                 Assert.Equal(47.55, lat, 2)
+                 Assert.Equal(-52.6, lon, 2)
+                 Assert.Equal(SYSMOD.Geo_Dist_Between(-52.7, 47.5, lon, lat, "km"), CDbl(Values("SELECT * FROM POSITIONS", "SHIP_DISTANCE").Single()), 1)
+                 Assert.InRange(CDbl(Values("SELECT * FROM POSITIONS", "SHIP_TO_POSITION").Single()), 45, 60)
+                 Assert.Equal(47.5, CDbl(Values("SELECT * FROM POSITIONS", "SHIP_LATITUDE").Single()), 4)
+                 Assert.Contains(Item(0, Color.Purple, 5, lon, lat), Drawn(f))
+                 Assert.Equal(New String() {"E1"}, Labels(f))
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub J27_ClickTools_IdentifyAndEdit_PointSize_Track_Colour_ActOnTheNearestContact()
+        Open(Sub(f, dir)
+                 View(f, -52.7, 47.45, -52.4, 47.75)
+                 Dim rows As Func(Of String, List(Of Object)) = Function(col) Values("SELECT * FROM ACOUSTICS ORDER BY LOCAL_TIME", col)
+                 ' Identify opens ContactInfo on contact B; an ID typed there is saved at once.
+                 f.MenuItem109.PerformClick()
+                 Click(f, MouseButtons.Left, -52.51, 47.56)
+                 Dim info As Whale.ContactInfo5 = Application.OpenForms.OfType(Of Whale.ContactInfo5).Single()
+                 Assert.Equal("ContactInfo", info.Text)
+                 Assert.Equal("B", info.TextBox24.Text)
+                 info.TextBox24.Text = "B2"
+                 info.Close()
+                 Assert.Equal(New Object() {"A", "A", "B2"}, rows("CONTACT_ID").ToArray())
+                 Dim size As Windows.Forms.Timer = AnswerInput("Change point size", "12")
+                 f.MenuItem108.PerformClick()
+                 Click(f, MouseButtons.Left, -52.51, 47.56)
+                 Assert.False(size.Enabled)
+                 Assert.Equal(New Object() {6, 6, 12}, rows("PT_SIZE").ToArray())
+                 Assert.Contains(Item(1, Color.Magenta, 12, -52.5, 47.55), Drawn(f))
+                 ' Toggle Track on A's later detection takes it off the track and the dotted segment goes; again puts it back.
+                 For Each tracked As Boolean In {False, True}
+                     f.MenuItem110.PerformClick()
+                     Click(f, MouseButtons.Left, -52.58, 47.61)
+                     Assert.Equal(New Object() {True, tracked, False}, rows("TRACK").ToArray())
+                     Assert.Equal(tracked, Drawn(f).Contains(Item(1, Color.Magenta, 2, -52.6, 47.6)))
+                 Next
+                 ' Change Color gives B2 the colour the colour dialog holds (closed unchanged).
+                 f.ColorDialog1.Color = Color.Green
+                 f.MenuItem112.PerformClick()
+                 Click(f, MouseButtons.Left, -52.51, 47.56)
+                 Assert.Equal(Color.Green.ToArgb(), CInt(rows("DRAW_COLOR")(2)))
+                 Assert.Contains(Item(1, Color.Green, 12, -52.5, 47.55), Drawn(f))
+             End Sub, AddressOf Contacts)
+    End Sub
+
+    <Fact>
+    Public Sub J28_ClearTracksThenDrawings_SaveTheMapImage_ViewSightings()
+        Open(Sub(f, dir)
+                 f.MenuItem111.PerformClick()
+                 Assert.DoesNotContain(Item(1, Color.Magenta, 2, -52.6, 47.6), Drawn(f))
+                 Assert.Contains(Item(1, Color.Magenta, 6, -52.6, 47.6), Drawn(f))
+                 Dim file As String = Path.Combine(dir, "map.gif")
+                 UiHelper.Answer(file)
+                 f.MenuItem106.PerformClick()
+                 Assert.Equal("GIF8", Text.Encoding.ASCII.GetString(IO.File.ReadAllBytes(file), 0, 4))
+                 UiHelper.Answer(file)
+                 f.MenuItem106.PerformClick()
+                 Assert.Equal("File Already Exists!", UiHelper.Messages.Single())
+                 Assert.Equal(New String() {"1 "}, Labels(f))
+                 f.MenuItem64.PerformClick()
+                 Assert.Empty(Drawn(f))
+                 Assert.Empty(Labels(f))
+                 f.MenuItem17.PerformClick()
+                 Dim vs As View_Sightings = Application.OpenForms.OfType(Of View_Sightings).Single()
+                 Assert.Equal("Sightings", vs.Text)
+                 Assert.Contains(Today.ToShortDateString, CType(vs.Controls.Find("ListBox1", True)(0), ListBox).Items.Cast(Of Object).Select(Function(o) CStr(o)))
+                 vs.Close()
+             End Sub,
+             Sub(dir)
+                 Contacts(dir)
+                 SYSMOD.DataDB.Add_Sighting(1, Today, #8:00:00 AM#, Today, #10:00:00 AM#, 47.5, -52.7, 90, 18, True, "Anna", "Bridge", 10, "Fujinon", 0.28, "Fin Whale", "", 1, 1, 1, "", 0.5, 20, False, 20, 1000)
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub J63_CtrlKeysSetTheMapCursor_AltDigitsSelectTheTabs()
+        Open(Sub(f, dir)
+                 For Each k As Object() In {New Object() {Keys.Z, MapWinGIS.tkCursorMode.cmZoomIn}, New Object() {Keys.X, MapWinGIS.tkCursorMode.cmZoomOut},
+                                            New Object() {Keys.C, MapWinGIS.tkCursorMode.cmSelection}, New Object() {Keys.V, MapWinGIS.tkCursorMode.cmPan}, New Object() {Keys.B, MapWinGIS.tkCursorMode.cmNone}}
+                     Key(f, Keys.Control Or k(0))
+                     Assert.Equal(k(1), f.AxMap1.CursorMode)
+                 Next
+                 For i As Integer = 7 To 0 Step -1
+                     Key(f, Keys.Alt Or (Keys.D1 + i))
+                     Assert.Equal(i, f.TabControl2.SelectedIndex)
+                 Next
+             End Sub)
+    End Sub
+
+    ' ---- the rules the jobs rest on ----
+
+    <Fact>
+    Public Sub EstimatedPosition_NoneInAZoomMode_WithoutAFixMinus999IsStored()
+        Open(Sub(f, dir)
+                 View(f, -53, 47, -52, 48)
+                 f.MenuItem5.PerformClick()
+                 Click(f, MouseButtons.Right, -52.6, 47.55)
+                 Assert.Empty(UiHelper.Messages)
+                 f.MenuItem9.PerformClick()
+                 UiHelper.Answer(MsgBoxResult.No, MsgBoxResult.Yes)
+                 Click(f, MouseButtons.Right, -52.6, 47.55)
+                 Click(f, MouseButtons.Right, -52.6, 47.55)
+                 Assert.DoesNotContain("Distance", UiHelper.Messages(0))
+                 For Each col As String In {"SHIP_DISTANCE", "SHIP_TO_POSITION", "SHIP_LATITUDE", "SHIP_HEADING"}
+                     Assert.Equal(-999.0, CDbl(Values("SELECT * FROM POSITIONS", col).Single()))
+                 Next
+                 Assert.Equal(0.0, CDbl(Values("SELECT * FROM POSITIONS", "SHIP_SPEED_KMPH").Single()))
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ClickTools_PointSizeMustBeNumeric_NothingWithoutAShownContact()
+        Open(Sub(f, dir)
+                 View(f, -52.7, 47.45, -52.4, 47.75)
+                 Dim size As Windows.Forms.Timer = AnswerInput("Change point size", "big")
+                 f.MenuItem108.PerformClick()
+                 Click(f, MouseButtons.Left, -52.51, 47.56)
+                 Assert.False(size.Enabled)
+                 Assert.Equal(New Object() {6, 6, 6}, Values("SELECT * FROM ACOUSTICS", "PT_SIZE").ToArray())
+                 ' LINE_TIME 0: the next tick hides every contact; then no tool asks.
+                 SYSMOD.SysDB.Edit_PREFS_INTEGER(PREFS_TYPE_INTEGER.LINE_TIME, 0)
+                 Activate(f)
+                 UiHelper.Pump(1500)
+                 size = AnswerInput("Change point size", "12")
+                 f.MenuItem108.PerformClick()
+                 Click(f, MouseButtons.Left, -52.51, 47.56)
+                 UiHelper.Pump(300)
+                 Assert.True(size.Enabled)
+                 size.Dispose()
+                 Assert.Empty(Drawn(f))
+             End Sub, AddressOf Contacts)
+    End Sub
+
+    <Fact>
+    Public Sub ShipTrack_JoinsFixesOfOneLeg_OnlyWithinOneAndAHalfLogTimes()
+        Open(Sub(f, dir)
+                 Dim lines As String() = Drawn(f).Where(Function(i) i.StartsWith("1 ")).ToArray()
+                 Assert.Equal(New String() {Item(1, Color.Red, 3, -52.7, 47.5), Item(1, Color.Red, 3, -52.6, 47.6)}, lines)
+             End Sub,
+             Sub(dir)
+                 With SYSMOD.DataDB
+                     .ADD_SHIP_POINT(1, Today, #8:00:00 AM#, Today, #10:00:00 AM#, 47.5, -52.7, 10, 90)
+                     .ADD_SHIP_POINT(1, Today, #8:01:00 AM#, Today, #10:01:00 AM#, 47.51, -52.69, 10, 90)
+                     .ADD_SHIP_POINT(1, Today, #10:00:00 AM#, Today, #12:00:00 PM#, 47.6, -52.6, 10, 90)
+                     .ADD_SHIP_POINT(1, Today, #10:01:00 AM#, Today, #12:01:00 PM#, 47.61, -52.59, 10, 90)
+                 End With
+             End Sub)
+    End Sub
 End Class

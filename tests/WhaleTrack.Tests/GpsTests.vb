@@ -18,27 +18,9 @@ Public Class GpsTests
     Private Shared Ship As Devices.GpsShip
     Private Shared ReadOnly SysFile As String = Path.Combine(Path.GetDirectoryName(GetType(Whale.WhaleTrack).Assembly.Location), "SYSDB.mdb")
 
-    ''' <summary>A global of SYSMOD (a Friend module), reached by name.</summary>
-    Private Shared Function Glob(ByVal name As String) As Object
-        Return GetType(SysDBB).Assembly.GetType("WhaleTrack.SYSMOD").GetField(name).GetValue(Nothing)
+    Private Shared Function Log(ByVal f As Whale.WhaleTrack) As String()
+        Return f.ListBox1.Items.Cast(Of Object).Select(Function(o) CStr(o)).ToArray()
     End Function
-
-    ''' <summary>A Friend control, component or menu item of the form, reached by name.</summary>
-    Private Shared Function Member(ByVal o As Object, ByVal name As String) As Object
-        Return o.GetType().GetProperty(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(o, Nothing)
-    End Function
-
-    Private Shared Function Ctl(ByVal f As Control, ByVal name As String) As Control
-        Return f.Controls.Find(name, True)(0)
-    End Function
-
-    Private Shared Function Log(ByVal f As Form) As String()
-        Return CType(Ctl(f, "ListBox1"), ListBox).Items.Cast(Of Object).Select(Function(o) CStr(o)).ToArray()
-    End Function
-
-    Private Shared Sub Click(ByVal f As Form, ByVal item As String)
-        CType(Member(f, item), MenuItem).PerformClick()
-    End Sub
 
     ''' <summary>Runs body on the UI thread with the main window open, the GPS stand-in on COM47.</summary>
     Private Shared Sub WithMainWindow(ByVal body As Action(Of Whale.WhaleTrack))
@@ -82,24 +64,23 @@ Public Class GpsTests
     <Fact>
     Public Sub StartGps_ShowsTheShipsValues_StopDisconnects()
         WithMainWindow(Sub(f)
-                           Click(f, "MenuItem23")
-                           Dim status As Control = Ctl(f, "Label88")
-                           Assert.True(UiHelper.WaitFor(Function() status.Text.Contains("Bearing: 045.0°"), 8000), status.Text)
-                           Assert.Contains("Speed: 10.0 kts", status.Text)
-                           Assert.Equal((Knots * 1.852).ToString("0.0") & " km/h", Ctl(f, "Speed").Text)
-                           Assert.Equal("Northeast", Ctl(f, "Direction").Text)
-                           Dim buff As ListView = CType(Ctl(f, "GPSBUFF"), ListView)
+                           f.MenuItem23.PerformClick()
+                           Assert.True(UiHelper.WaitFor(Function() f.Label88.Text.Contains("Bearing: 045.0°"), 8000), f.Label88.Text)
+                           Assert.Contains("Speed: 10.0 kts", f.Label88.Text)
+                           Assert.Equal((Knots * 1.852).ToString("0.0") & " km/h", f.Speed.Text)
+                           Assert.Equal("Northeast", f.Direction.Text)
+                           Dim buff As ListView = CType(f.GPSBUFF, ListView)
                            Dim row As ListViewItem = buff.Items(buff.Items.Count - 1)
                            Dim lat, lon As Double
                            Ship.PositionAt(Date.UtcNow, lat, lon)
                            Assert.InRange(CDbl(row.SubItems(1).Text), lat - 0.001, lat + 0.001)
                            Assert.InRange(CDbl(row.SubItems(2).Text), lon - 0.001, lon + 0.001)
                            Assert.Equal(Course, CDbl(row.SubItems(4).Text))
-                           Assert.StartsWith("47°30'", Ctl(f, "Latitude").Text)
+                           Assert.StartsWith("47°30'", f.Latitude.Text)
 
-                           Click(f, "MenuItem24")
-                           Assert.True(UiHelper.WaitFor(Function() Ctl(f, "Label25").Text = "Status: Disconnected from GPS device."), Ctl(f, "Label25").Text)
-                           Assert.True(CType(Member(f, "MenuItem23"), MenuItem).Enabled)
+                           f.MenuItem24.PerformClick()
+                           Assert.True(UiHelper.WaitFor(Function() f.Label25.Text = "Status: Disconnected from GPS device."), f.Label25.Text)
+                           Assert.True(f.MenuItem23.Enabled)
                        End Sub)
     End Sub
 
@@ -107,17 +88,17 @@ Public Class GpsTests
     <Fact>
     Public Sub ShipTimer_LogsTheShipsTrack()
         WithMainWindow(Sub(f)
-                           Click(f, "MenuItem23")
+                           f.MenuItem23.PerformClick()
                            Dim count As Func(Of Integer) = Function()
                                                                Dim rs As New ADODB.Recordset
-                                                               rs.Open("SELECT * FROM SHIP_LOG", Glob("DataDB").DATADB, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
+                                                               rs.Open("SELECT * FROM SHIP_LOG", SYSMOD.DataDB.DATADB, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
                                                                Dim n As Integer = rs.RecordCount
                                                                rs.Close()
                                                                Return n
                                                            End Function
                            Assert.True(UiHelper.WaitFor(Function() count() >= 2, 10000))
                            Dim r As New ADODB.Recordset
-                           r.Open("SELECT * FROM SHIP_LOG ORDER BY LEG_ID, LOCAL_TIME", Glob("DataDB").DATADB, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
+                           r.Open("SELECT * FROM SHIP_LOG ORDER BY LEG_ID, LOCAL_TIME", SYSMOD.DataDB.DATADB, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
                            r.MoveFirst()
                            Assert.Equal(0, CInt(r.Fields("LEG_ID").Value))
                            Assert.InRange(CDbl(r.Fields("LATITUDE").Value), 47.4999, 47.51)
@@ -148,17 +129,17 @@ Public Class GpsTests
     <Fact>
     Public Sub DeviceInfo_ShowsProtocol_PowerOffRefused()
         WithMainWindow(Sub(f)
-                           Click(f, "MenuItem23")
-                           Assert.True(UiHelper.WaitFor(Function() Glob("Device_Info").Protocol = "Nmea", 8000))
-                           Click(f, "MenuItem45")
-                           Dim info As Form = Application.OpenForms.OfType(Of GPS_Device_Info)().Single()
+                           f.MenuItem23.PerformClick()
+                           Assert.True(UiHelper.WaitFor(Function() SYSMOD.Device_Info.Protocol = "Nmea", 8000))
+                           f.MenuItem45.PerformClick()
+                           Dim info As GPS_Device_Info = Application.OpenForms.OfType(Of GPS_Device_Info)().Single()
                            Try
-                               Assert.Equal("Nmea", Ctl(info, "Protocol").Text)
+                               Assert.Equal("Nmea", info.Protocol.Text)
                            Finally
                                info.Close()
                            End Try
                            UiHelper.Answer(MsgBoxResult.Yes, MsgBoxResult.Ok)
-                           Click(f, "MenuItem46")
+                           f.MenuItem46.PerformClick()
                            Assert.Contains(UiHelper.Messages, Function(m) m.StartsWith("The device must be set to the Garmin® protocol"))
                        End Sub)
     End Sub

@@ -168,6 +168,7 @@ Public Class NetworkTests
         Station(47020, Sub(f)
                            ShowTab(f.DataGrid2)
                            f.DataGrid2.CurrentCell = New DataGridCell(0, 6)
+                           Console.WriteLine("DBG row " & String.Join("|", Enumerable.Range(0, 12).Select(Function(i) CStr(f.DataGrid2.Item(0, i)))) & " servs " & SYSMOD.Servs(0).Comment & SYSMOD.Servs(0).Visual)
                            Console.WriteLine("DBG cell " & f.DataGrid2.CurrentCell.ToString & " " & CStr(f.DataGrid2.Item(0, 1)) & "|" & CStr(f.DataGrid2.Item(0, 2)) & "|" & CStr(f.DataGrid2.Item(0, 6)) & " before " & SYSMOD.SysDB.GET_BOOLEAN_PARA(PARA_TYPE.OUTPUT_IP, "127.0.0.1:47021", PARA_TYPE_BOOLEAN.SEND_COMMENT))
                            Raise(f.DataGrid2, "OnClick", EventArgs.Empty)
                            Console.WriteLine("DBG after " & CStr(f.DataGrid2.Item(0, 6)))
@@ -239,7 +240,9 @@ Public Class NetworkTests
                                    env.LocalDate = Today : env.LocalTime = at : env.Beaufort = 3 : env.Weather = "Fog" : env.Pressure = 1013
                                    env.UserParam = New String(1, 0) {{""}, {""}}
                                    f.SClient.Send_Environmental_To_Clients(env)
-                                   Assert.True(relay(Function() Has(SYSMOD.DataDB.Environmental_Table(Today), "Fog")))
+                                   Dim ok As Boolean = relay(Function() Has(SYSMOD.DataDB.Environmental_Table(Today), "Fog"))
+                                   Console.WriteLine("DBG msgs " & String.Join(" // ", UiHelper.Messages) & " log " & String.Join(" // ", f.SClient.ListBox1.Items.Cast(Of Object).Select(Function(o) CStr(o).Replace(ChrW(0), ""))))
+                                   Assert.True(ok)
                                    Dim p As DataDBB.EstPos
                                    p.LocalDate = Today : p.LocalTime = at : p.Latitude = 47.6 : p.Longitude = -52.6
                                    f.SClient.Send_EstPos_To_Clients(p)

@@ -541,10 +541,9 @@ skip:
                         UpdateServerStatus("Reading Data")
                         Dim tcr As String = vbCrLf
                         'Read in from TCP/IP
-                        Dim operbuf As String = System.Text.Encoding.ASCII.GetString(ibytes)
-                        ' The whole decoded buffer goes to ReadIncoming as one string. That
-                        ' includes any further messages and the NUL padding of the 10001-byte
-                        ' buffer. strlist(0) alone picks the message type.
+                        Dim operbuf As String = System.Text.Encoding.ASCII.GetString(ibytes, 0, Readed)
+                        ' The bytes received go to ReadIncoming as one string. That includes any
+                        ' further messages. strlist(0) alone picks the message type.
                         Dim outString As String = ReadIncoming(operbuf, realId)
                         If outString <> "" Then
                             Dim tstr As String = outString

@@ -343,7 +343,7 @@ Partial Public Class WhaleTrack
                 ' coordinates and a gap no larger than SlipTime.
                 If ShipPOS(i - 1).LEGID = ShipPOS(i).LEGID Then
                     If ShipPOS(i - 1).Latitude <> 0 And ShipPOS(i).Longitude <> 0 Then
-                        If (ShipPOS(i).LocalTime.Hour + ShipPOS(i).LocalTime.Minute + ShipPOS(i).LocalTime.Second) - (ShipPOS(i - 1).LocalTime.Hour + ShipPOS(i - 1).LocalTime.Minute + ShipPOS(i - 1).LocalTime.Second) <= SlipTime Then
+                        If (ShipPOS(i).LocalTime.Hour * 3600 + ShipPOS(i).LocalTime.Minute * 60 + ShipPOS(i).LocalTime.Second) - (ShipPOS(i - 1).LocalTime.Hour * 3600 + ShipPOS(i - 1).LocalTime.Minute * 60 + ShipPOS(i - 1).LocalTime.Second) <= SlipTime Then
                             AxMap1.DrawPoint(ShipPOS(i - 1).Longitude, ShipPOS(i - 1).Latitude, 5, ShipCL)
                             AxMap1.DrawPoint(ShipPOS(i).Longitude, ShipPOS(i).Latitude, 5, ShipCL)
                             AxMap1.DrawLine(ShipPOS(i - 1).Longitude, ShipPOS(i - 1).Latitude, ShipPOS(i).Longitude, ShipPOS(i).Latitude, 3, LineCL)

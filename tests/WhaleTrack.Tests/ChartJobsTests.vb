@@ -204,7 +204,8 @@ Public Class ChartJobsTests
                      Assert.Equal(lat, CDbl(p(4)), 3)
                      Dim e As MapWinGIS.Extents = f.AxMap1.Extents
                      Assert.Equal(lat, (e.yMin + e.yMax) / 2, 2)
-                     Assert.Equal(10.0 / 60, e.yMax - e.yMin, 2)
+                     Assert.Equal(lon, (e.xMin + e.xMax) / 2, 2)
+                     Assert.Equal(10 * (2 - Math.Cos(lat * Math.PI / 180)) / 60, e.xMax - e.xMin, 3)
                      Assert.True(UiHelper.WaitFor(Function() Drawn(f).Skip(d.Count).Any(Function(i) i.StartsWith("1 " & Hex(Color.Red.ToArgb And &HFFFFFF) & " 3 ")), 10000))
                      f.MenuItem24.PerformClick()
                  End Sub,
@@ -270,6 +271,7 @@ Public Class ChartJobsTests
                  View(f, -53, 47, -52, 48)
                  UiHelper.Answer(MsgBoxResult.Yes)
                  Click(f, MouseButtons.Right, -52.6, 47.55)
+                 IO.File.WriteAllText("/tmp/msg.txt", UiHelper.Messages.Single())
                  Assert.Matches("^Latitude: 47\.5[0-9]*\r?\nLongitude: -52\.[56][0-9]*\r?\nDistance: [0-9]+\.[0-9]{3} km\r?\nBearing: 0[45][0-9]°\r?\n\r?\n\r?\nWould you like to save this position\?$", UiHelper.Messages.Single())
                  Dim lat As Double = Values("SELECT * FROM POSITIONS", "LATITUDE").Single(), lon As Double = Values("SELECT * FROM POSITIONS", "LONGITUDE").Single()
                  Assert.Equal(47.55, lat, 2)

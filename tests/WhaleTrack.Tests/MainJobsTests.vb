@@ -421,4 +421,27 @@ Public Class MainJobsTests
                  Assert.Empty(Rows("SELECT * FROM COMMENTS", "COMMENT"))
              End Sub)
     End Sub
+
+    <Fact>
+    Public Sub ZZ_Probe()
+        Open(Sub(f)
+                 Console.WriteLine("PROBE cur=" & f.DataGrid3.CurrentRowIndex & " tab=" & f.TabControl2.SelectedTab.Name)
+                 f.AxMap1.NewDrawing(MapWinGIS.tkDrawReferenceList.dlSpatiallyReferencedList)
+                 f.AxMap1.DrawPoint(1, 2, 3, 255)
+                 Try
+                     Console.WriteLine("PROBE map=" & String.Join("|", Map(f, False)))
+                 Catch ex As Exception
+                     Console.WriteLine("PROBE " & ex.ToString())
+                 End Try
+                 Fill(f)
+                 f.TextBox36.Text = "1"
+                 f.ComboBox8.Text = "Fin Whale"
+                 Try
+                     f.Button3.PerformClick()
+                 Catch ex As Exception
+                     Console.WriteLine("PROBE " & ex.ToString())
+                 End Try
+                 Console.WriteLine("PROBE cur=" & f.DataGrid3.CurrentRowIndex & " n=" & GridRows(f.DataGrid3))
+             End Sub)
+    End Sub
 End Class

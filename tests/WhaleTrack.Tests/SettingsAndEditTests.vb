@@ -263,8 +263,8 @@ Public Class SettingsAndEditTests
                      ' Xvfb has no window manager to activate the window, so its Activated is raised directly.
                      GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(m, New Object() {EventArgs.Empty})
                      Assert.False(CBool(Glob("DoUpdate")) OrElse CBool(Glob("UPDATESERVER")))
-                     Assert.Contains("Orca", Ctl(Of ComboBox)(m, "ComboBox8").Items.Cast(Of Object))
-                     Assert.Contains("Ann", Ctl(Of ComboBox)(m, "ComboBox2").Items.Cast(Of Object))
+                     Assert.Contains("Orca", Ctl(Of ComboBox)(m, "ComboBox8").Items.Cast(Of String))
+                     Assert.Contains("Ann", Ctl(Of ComboBox)(m, "ComboBox2").Items.Cast(Of String))
                      Assert.Equal("7", Ctl(Of TextBox)(m, "TextBox66").Text)
                      Dim map As AxMapWinGIS.AxMap = Ctl(Of AxMapWinGIS.AxMap)(m, "AxMap1")
                      Assert.True(map.get_LayerHandle(0) >= 0 And map.get_LayerHandle(1) = -1)

@@ -70,8 +70,17 @@ Public NotInheritable Class UiHelper
         Return cond()
     End Function
 
+    ''' <summary>
+    ''' The main form's Update_Objects loop resumes past a thread abort under Mono, so the runtime
+    ''' would wait for it forever at exit: the test process ends itself once the runner is done.
+    ''' </summary>
+    <Runtime.InteropServices.DllImport("libc", EntryPoint:="_exit")>
+    Private Shared Sub ExitNow(ByVal code As Integer)
+    End Sub
+
     Private Shared Sub EnsureUi()
         If UiThread IsNot Nothing Then Return
+        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() ExitNow(Environment.ExitCode)
         Dim ready As New Threading.ManualResetEvent(False)
         UiThread = New Threading.Thread(Sub()
                                             Marshaller = New Control()

@@ -76,14 +76,26 @@ Public Class MainJobsTests
         Return g.BindingContext(g.DataSource, g.DataMember).Count
     End Function
 
+    Private Shared Function Field(ByVal o As Object, ByVal name As String) As Object
+        Return o.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(o)
+    End Function
+
     ''' <summary>What AxMap1 holds: its label texts, or its drawn items as "kind x y argb" (0 point, 1 line, 2 circle).</summary>
-    Private Shared Function Map(ByVal f As Whale.WhaleTrack, ByVal labels As Boolean) As String()
-        Dim m As Object = f.AxMap1, flags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
-        Dim fld = Function(o As Object, n As String) o.GetType().GetField(n, flags).GetValue(o)
-        If labels Then Return CType(fld(m, "labels"), IEnumerable).Cast(Of Object).Select(Function(l) CStr(fld(l, "Text"))).ToArray()
-        Dim objects As IDictionary = fld(m, "objects")
-        Return CType(fld(m, "drawings"), IEnumerable(Of Integer)).SelectMany(Function(h) CType(fld(objects(h), "Items"), IEnumerable).Cast(Of Object)) _
-            .Select(Function(i) fld(i, "Kind") & " " & Format(fld(i, "X1"), "0.0000") & " " & Format(fld(i, "Y1"), "0.0000") & " " & CType(fld(i, "Color"), Color).ToArgb).ToArray()
+    Private Shared Function Map(ByVal f As Whale.WhaleTrack, ByVal labels As Boolean) As List(Of String)
+        Dim l As New List(Of String)
+        If labels Then
+            For Each x As Object In Field(f.AxMap1, "labels")
+                l.Add(Field(x, "Text"))
+            Next
+            Return l
+        End If
+        Dim objects As Object = Field(f.AxMap1, "objects")
+        For Each h As Integer In Field(f.AxMap1, "drawings")
+            For Each i As Object In Field(objects(h), "Items")
+                l.Add(Field(i, "Kind") & " " & Format(Field(i, "X1"), "0.0000") & " " & Format(Field(i, "Y1"), "0.0000") & " " & Field(i, "Color").ToArgb)
+            Next
+        Next
+        Return l
     End Function
 
     ''' <summary>The GPS stand-in's sentences for the ship at utc, handed to the window as received.</summary>

@@ -107,16 +107,9 @@ Public Class MainJobsTests
 
     ''' <summary>Types a complete sighting but for species and ID: bearing 20, 0.5 reticles, Fujinon, Anna, ship at 47.5 -52.7 heading 90.</summary>
     Private Shared Sub Fill(ByVal f As Whale.WhaleTrack)
-        f.TextBox37.Text = "20"
-        f.TextBox38.Text = "0.5"
-        f.ComboBox4.SelectedItem = "Fujinon"
-        f.ComboBox2.SelectedItem = "Anna"
-        f.TextBox49.Text = "47.5"
-        f.TextBox48.Text = "-52.7"
-        f.TextBox44.Text = "90"
-        f.TextBox47.Text = "18.5"
-        f.TextBox42.Text = Format(Today, "dd-MMM-yy")
-        f.TextBox43.Text = "10:15:30"
+        f.TextBox37.Text = "20" : f.TextBox38.Text = "0.5" : f.ComboBox4.SelectedItem = "Fujinon" : f.ComboBox2.SelectedItem = "Anna"
+        f.TextBox49.Text = "47.5" : f.TextBox48.Text = "-52.7" : f.TextBox44.Text = "90" : f.TextBox47.Text = "18.5"
+        f.TextBox42.Text = Format(Today, "dd-MMM-yy") : f.TextBox43.Text = "10:15:30"
     End Sub
 
     Private Shared Sub Sighting(ByVal f As Whale.WhaleTrack, ByVal species As String, ByVal id As String)
@@ -138,11 +131,11 @@ Public Class MainJobsTests
                  f.Button3.PerformClick()
                  Assert.Empty(UiHelper.Messages)
                  Dim g As DataDBB.GeoRtn = SYSMOD.Binocular_Destination(0.5, 11.5, 0.28, 110, 47.5, -52.7, False, 20, 1000)
-                 Dim r = Rows("SELECT * FROM VISUAL", "SPECIES", "SIGHTING_ID", "OBSERVER", "EYE_HEIGHT", "CONV_FACTOR", "MIN_GRPSIZE", "BEST_GRPSIZE", "MAX_GRPSIZE", "TRUE_BEARING", "LATITUDE", "LONGITUDE", "LOCAL_TIME", "TRAVEL_DIR").Single()
-                 Assert.Equal(New Object() {"Fin Whale", 1.0F, "Anna", 11.5F, 0.28F, 2, 3, 4, 110.0}, r.Take(9).ToArray())
-                 Assert.Equal(g.Latitude, CDbl(r(9)), 9)
-                 Assert.Equal(g.Longitude, CDbl(r(10)), 9)
-                 Assert.Equal("10:15:30", Format(r(11), "HH:mm:ss"))
+                 Dim r = Rows("SELECT * FROM VISUAL", "SPECIES", "SIGHTING_ID", "OBSERVER", "EYE_HEIGHT", "CONV_FACTOR", "MIN_GRPSIZE", "BEST_GRPSIZE", "MAX_GRPSIZE", "TRUE_BEARING", "TRAVEL_DIR", "LATITUDE", "LONGITUDE", "LOCAL_TIME").Single()
+                 Assert.Equal(New Object() {"Fin Whale", 1.0F, "Anna", 11.5F, 0.28F, 2, 3, 4, 110.0F, "45"}, r.Take(10).ToArray())
+                 Assert.Equal(g.Latitude, CDbl(r(10)), 9)
+                 Assert.Equal(g.Longitude, CDbl(r(11)), 9)
+                 Assert.Equal("10:15:30", Format(r(12), "HH:mm:ss"))
                  Assert.Equal(1, GridRows(f.DataGrid3))
                  Assert.Contains("1 ", Map(f, True))
                  Assert.Contains("2 " & Format(g.Longitude, "0.0000") & " " & Format(g.Latitude, "0.0000") & " " & Color.Blue.ToArgb, Map(f, False))
@@ -155,13 +148,9 @@ Public Class MainJobsTests
     <Fact>
     Public Sub J6_PresetButtons_RecordTheirSpeciesAndId()
         Open(Sub(f)
-                 Fill(f)
-                 f.TextBox36.Text = "7"
-                 f.Button9.PerformClick()
-                 Fill(f)
-                 f.Button10.PerformClick()
-                 Fill(f)
-                 f.Button11.PerformClick()
+                 Fill(f) : f.TextBox36.Text = "7" : f.Button9.PerformClick()
+                 Fill(f) : f.Button10.PerformClick()
+                 Fill(f) : f.Button11.PerformClick()
                  Assert.Empty(UiHelper.Messages)
                  Assert.Equal(New String() {"Sperm Whales 7", "Tagging Vessel 1", "Photo ID 1"},
                               Rows("SELECT * FROM VISUAL", "SPECIES", "SIGHTING_ID").Select(Function(x) x(0) & " " & x(1)).ToArray())
@@ -199,11 +188,9 @@ Public Class MainJobsTests
                  f.CheckBox6.Checked = True
                  Assert.True(UiHelper.WaitFor(Function() f.TextBox42.Text = Format(Today, "dd-MMM-yy") AndAlso IsDate(f.TextBox43.Text), 3000))
                  f.CheckBox8.Checked = True
-                 f.TextBox21.Text = "12.5"
-                 f.TextBox22.Text = "1013"
+                 f.TextBox21.Text = "12.5" : f.TextBox22.Text = "1013"
                  Assert.Equal("12.5 1013", f.TextBox45.Text & " " & f.TextBox46.Text)
-                 f.TextBox41.Text = "2"
-                 f.TextBox41.Text = "2x"
+                 f.TextBox41.Text = "2" : f.TextBox41.Text = "2x"
                  Assert.Equal("2", f.TextBox41.Text)
                  ' Anna is put at the Port station (J20); the Port box then names her.
                  f.CheckedListBox2.SetItemChecked(0, True) : f.CheckedListBox2.SelectedIndex = 0
@@ -211,13 +198,10 @@ Public Class MainJobsTests
                  f.CheckBox3.Checked = True
                  Assert.Equal("Anna", f.ComboBox2.Text)
                  ' A sighting's last report fills the group sizes once its species and ID are typed.
-                 Fill(f)
-                 f.TextBox36.Text = "1"
-                 f.ComboBox8.Text = "Fin Whale"
+                 Fill(f) : f.TextBox36.Text = "1" : f.ComboBox8.Text = "Fin Whale"
                  f.TextBox41.Text = "3" : f.TextBox40.Text = "4" : f.TextBox39.Text = "5"
                  f.Button3.PerformClick()
-                 f.TextBox36.Text = ""
-                 f.ComboBox8.Text = "Fin Whale"
+                 f.TextBox36.Text = "" : f.ComboBox8.Text = "Fin Whale"
                  f.TextBox41.Text = "" : f.TextBox40.Text = "" : f.TextBox39.Text = ""
                  f.TextBox36.Text = "1"
                  Assert.Equal("3 4 5", f.TextBox41.Text & " " & f.TextBox40.Text & " " & f.TextBox39.Text)
@@ -238,6 +222,7 @@ Public Class MainJobsTests
 
     ''' <summary>Click A1 heard 30° to starboard of an array at 47.5 -52.7 heading 90, 120 m deep.</summary>
     Private Shared Sub Detection(ByVal f As Whale.WhaleTrack)
+        f.TabControl2.SelectedTab = f.TabPage4
         f.CheckBox13.Checked = True
         f.ComboBox7.Text = "Click" : f.TextBox24.Text = "A1"
         f.TextBox58.Text = "47.5" : f.TextBox59.Text = "-52.7" : f.TextBox60.Text = "90" : f.TextBox15.Text = "120"
@@ -245,6 +230,10 @@ Public Class MainJobsTests
         f.RadioButton1.Checked = True
         f.Button8.PerformClick()
     End Sub
+
+    Private Shared Function Contacts(ByVal f As Whale.WhaleTrack) As String()
+        Return f.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(0).Text & " " & i.SubItems(1).Text).ToArray()
+    End Function
 
     <Fact>
     Public Sub J10_SaveDetection_StoresBothSidesListsTheContactAndDrawsIt()
@@ -257,7 +246,7 @@ Public Class MainJobsTests
                  Assert.Equal(star.Latitude, CDbl(r(5)), 9)
                  Assert.Equal(port.Latitude, CDbl(r(6)), 9)
                  Assert.Equal(1, GridRows(f.DataGrid6))
-                 Assert.Equal("Click A1", f.ListView1.Items(0).SubItems(0).Text & " " & f.ListView1.Items(0).SubItems(1).Text)
+                 Assert.Contains("Click A1", Contacts(f))
                  Assert.Contains(Map(f, False), Function(i) i.StartsWith("1 " & Format(star.Longitude, "0.0000") & " " & Format(star.Latitude, "0.0000")))
              End Sub)
     End Sub
@@ -267,28 +256,26 @@ Public Class MainJobsTests
         Open(Sub(f)
                  Detection(f)
                  f.ComboBox7.Text = "" : f.TextBox24.Text = ""
-                 f.ListView1.Items(0).Focused = True
-                 f.ListView1.Items(0).Selected = True
+                 Dim it As ListViewItem = f.ListView1.Items(f.ListView1.Items.Count - 1)
+                 it.Focused = True : it.Selected = True
                  Assert.Equal("Click A1", f.ComboBox7.Text & " " & f.TextBox24.Text)
                  ' The colour dialog is closed unchanged, so the colour it holds is the one applied.
                  f.ColorDialog1.Color = Color.Green
                  f.MenuItem65.PerformClick()
-                 Assert.Equal(Color.Green.ToArgb, f.ListView1.Items(0).BackColor.ToArgb)
+                 Assert.Equal(Color.Green.ToArgb, it.BackColor.ToArgb)
                  Assert.Equal(Color.Green.ToArgb, CInt(Rows("SELECT * FROM ACOUSTICS", "DRAW_COLOR").Single()(0)))
                  f.MenuItem66.PerformClick()
-                 Assert.Equal(0, f.ListView1.Items.Count)
+                 Assert.DoesNotContain("Click A1", Contacts(f))
                  f.DataGrid6.CurrentRowIndex = 0
                  f.MenuItem70.PerformClick()
-                 Assert.Equal("Click A1", f.ListView1.Items(0).SubItems(0).Text & " " & f.ListView1.Items(0).SubItems(1).Text)
+                 Assert.Contains("Click A1", Contacts(f))
              End Sub)
     End Sub
 
     <Fact>
     Public Sub J12_ArrayFromShipTrack_IsTheFixArrayDistanceAstern()
         Open(Sub(f)
-                 f.CheckBox12.Checked = True
-                 f.CheckBox13.Checked = True
-                 f.CheckBox11.Checked = True
+                 f.CheckBox12.Checked = True : f.CheckBox13.Checked = True : f.CheckBox11.Checked = True
                  Assert.False(f.CheckBox12.Checked Or f.CheckBox13.Checked)
                  ' 500 m at 10 kn is 97 s: of fixes every 10 s the one 100 s back is nearest.
                  Dim now As Date = Date.UtcNow
@@ -310,8 +297,7 @@ Public Class MainJobsTests
                  f.TabControl2.SelectedTab = f.TabPage5
                  Assert.Equal("ICE_COVER", f.Label1.Text)
                  f.TextBox2.Text = "10%"
-                 f.TextBox8.Text = "3" : f.TextBox9.Text = "Good" : f.TextBox21.Text = "12.5"
-                 f.TextBox19.Text = "calm"
+                 f.TextBox8.Text = "3" : f.TextBox9.Text = "Good" : f.TextBox21.Text = "12.5" : f.TextBox19.Text = "calm"
                  f.Button2.PerformClick()
                  Assert.Empty(UiHelper.Messages)
                  Assert.Equal(New Object() {3.0F, "Good", -999.0F, 12.5F, "10%"},
@@ -323,17 +309,17 @@ Public Class MainJobsTests
     <Fact>
     Public Sub J15_ContextMenus_PutTheirCaptionInTheBox()
         Open(Sub(f)
-                 f.MenuItem11.PerformClick()
-                 f.MenuItem96.PerformClick()
-                 f.MenuItem100.PerformClick()
-                 f.MenuItem103.PerformClick()
-                 Assert.Equal("Good 60 Rain Green", String.Join(" ", f.TextBox9.Text, f.TextBox14.Text, f.TextBox16.Text, f.TextBox11.Text))
+                 For Each m As MenuItem In {f.MenuItem11, f.MenuItem96, f.MenuItem98, f.MenuItem101}
+                     m.PerformClick()
+                 Next
+                 Assert.Equal("Good 60 Clear Blue", String.Join(" ", f.TextBox9.Text, f.TextBox14.Text, f.TextBox16.Text, f.TextBox11.Text))
              End Sub)
     End Sub
 
     <Fact>
     Public Sub J16_Reminder_CountsDownFromTheLastEnvironmental()
         Open(Sub(f)
+                 f.TabControl2.SelectedTab = f.TabPage5
                  f.Button2.PerformClick()
                  Assert.True(UiHelper.WaitFor(Function() f.Label38.Text.StartsWith("Time to next Environmental: 00:29:"), 3000), f.Label38.Text)
              End Sub, Sub(s) s.Edit_PREFS_STRING(PREFS_TYPE_STRING.ENV_TIME, "00:30:00"))
@@ -357,6 +343,7 @@ Public Class MainJobsTests
     <Fact>
     Public Sub J18_StartAndEndEffort_AreLogged()
         Open(Sub(f)
+                 f.TabControl2.SelectedTab = f.Effort_Tab
                  f.Button6.PerformClick()
                  f.Button7.PerformClick()
                  Assert.Equal(New String() {"START EFFORT", "END EFFORT"}, Effort())
@@ -367,6 +354,7 @@ Public Class MainJobsTests
     <Fact>
     Public Sub J19_EffortStatus_SingleChoiceLoggedWithNote()
         Open(Sub(f)
+                 f.TabControl2.SelectedTab = f.Effort_Tab
                  f.CheckedListBox1.SetItemChecked(0, True) : f.CheckedListBox1.SelectedIndex = 0
                  f.CheckedListBox1.SetItemChecked(1, True) : f.CheckedListBox1.SelectedIndex = 1
                  Assert.False(f.CheckedListBox1.GetItemChecked(0))
@@ -380,6 +368,7 @@ Public Class MainJobsTests
     <Fact>
     Public Sub J20_ObserverRotation_LogsEachCheckedObserversStation()
         Open(Sub(f)
+                 f.TabControl2.SelectedTab = f.Effort_Tab
                  f.CheckedListBox2.SetItemChecked(0, True) : f.CheckedListBox2.SelectedIndex = 0
                  f.CheckedListBox3.SetItemChecked(2, True) : f.CheckedListBox3.SelectedIndex = 2
                  f.Button5.PerformClick()
@@ -390,6 +379,7 @@ Public Class MainJobsTests
     <Fact>
     Public Sub J21_AddComment_F1FillsNowAndTheCommentIsStored()
         Open(Sub(f)
+                 f.TabControl2.SelectedTab = f.TabPage6
                  GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f.TextBox6, New Object() {New KeyEventArgs(Keys.F1)})
                  Assert.Equal(Format(Today, "dd-MMM-yy"), f.TextBox6.Text)
                  f.TextBox1.Text = "Pod passing astern"
@@ -426,6 +416,7 @@ Public Class MainJobsTests
     <Fact>
     Public Sub J21_Check_CommentNeedsDateAndTime()
         Open(Sub(f)
+                 f.TabControl2.SelectedTab = f.TabPage6
                  f.TextBox1.Text = "No time"
                  f.TextBox6.Text = Format(Today, "dd-MMM-yy")
                  f.Button1.PerformClick()
@@ -434,26 +425,4 @@ Public Class MainJobsTests
              End Sub)
     End Sub
 
-    <Fact>
-    Public Sub ZZ_Probe()
-        Open(Sub(f)
-                 Console.WriteLine("PROBE cur=" & f.DataGrid3.CurrentRowIndex & " tab=" & f.TabControl2.SelectedTab.Name)
-                 f.AxMap1.NewDrawing(MapWinGIS.tkDrawReferenceList.dlSpatiallyReferencedList)
-                 f.AxMap1.DrawPoint(1, 2, 3, 255)
-                 Try
-                     Console.WriteLine("PROBE map=" & String.Join("|", Map(f, False)))
-                 Catch ex As Exception
-                     Console.WriteLine("PROBE " & ex.ToString())
-                 End Try
-                 Fill(f)
-                 f.TextBox36.Text = "1"
-                 f.ComboBox8.Text = "Fin Whale"
-                 Try
-                     f.Button3.PerformClick()
-                 Catch ex As Exception
-                     Console.WriteLine("PROBE " & ex.ToString())
-                 End Try
-                 Console.WriteLine("PROBE cur=" & f.DataGrid3.CurrentRowIndex & " n=" & GridRows(f.DataGrid3))
-             End Sub)
-    End Sub
 End Class

@@ -773,6 +773,7 @@ skip:
                         tEnvData.Wind_Direction = strlist(17)
                         tEnvData.Wind_Speed_kmph = CSng(strlist(18))
                         Dim tCount As Integer = 0
+                        ReDim tEnvData.UserParam(1, 0) 'the sender's layout when it has no pairs
                         ' Name/value pairs start at index 19, and i moves two fields per pass (the
                         ' i += 1 plus Next). Example: "Sea;3;Ice;none" gives UserParam(0,0)="Sea",
                         ' (1,0)="3", (0,1)="Ice", (1,1)="none". ReDim Preserve can only grow the

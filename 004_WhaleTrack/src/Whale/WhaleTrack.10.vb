@@ -426,6 +426,7 @@ Partial Public Class WhaleTrack
             If Not IsNumeric(.Text) And Not .Text = "" Then
                 .Text = strSightID
             End If
+            strSightID = .Text
             ' Runs only with a numeric sighting ID and a non-blank ComboBox8. It fills min, best
             ' and max group size from the last visual record of today.
             If IsNumeric(strSightID) And Not ComboBox8.Text = "" Then
@@ -435,7 +436,6 @@ Partial Public Class WhaleTrack
                 TextBox40.Text = CStr(VisualData.GroupSizeBest)
                 TextBox39.Text = CStr(VisualData.GroupSizeMax)
             End If
-            strSightID = .Text
         End With
     End Sub
 

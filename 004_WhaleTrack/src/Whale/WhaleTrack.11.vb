@@ -529,13 +529,13 @@ Partial Public Class WhaleTrack
                     Speed_Vessel, CheckBox5.Checked, ComboBox2.Text, ComboBox3.Text, (Vessel_Height + Obs_EyeHeight), ComboBox4.Text, A_Param, ComboBox8.Text, ComboBox6.Text, _
                     GroupSize_Min, GroupSize_Best, GroupSize_Max, ComboBox5.Text, CSng(TextBox38.Text), CSng(TextBox37.Text), SysDB.Get_PREFS_BOOLEAN(SysDBB.PREFS_TYPE_BOOLEAN.REFRACTION), Temperature, Pressure)
         ' The selected row is remembered before the reload, and the selection moves one row past
-        ' it.
+        ' it, to an existing row only (an empty grid's CurrentRowIndex is 0 in Mono, not -1).
         NextRow = DataGrid3.CurrentRowIndex
 
         VDataTable = DataDB.Visual_DataTable(Today, "", "")
 
         DataGrid3.DataSource = VDataTable.DefaultView
-        If (NextRow + 1) <= VDataTable.Rows.Count Then
+        If (NextRow + 1) < VDataTable.Rows.Count Then
             DataGrid3.Select(NextRow + 1)
             DataGrid3.CurrentRowIndex = NextRow + 1
         End If

@@ -166,9 +166,11 @@ Public Class NetworkTests
     <Fact>
     Public Sub ClickingAFlagCellOfTheStationsGridStoresIt()
         Station(47020, Sub(f)
+                           Console.WriteLine("DBG pre " & String.Join("|", CType(f.DataGrid2.DataSource, DataView)(0).Row.ItemArray.Select(Function(o) Convert.ToString(o))))
                            ShowTab(f.DataGrid2)
+                           Console.WriteLine("DBG shown " & String.Join("|", CType(f.DataGrid2.DataSource, DataView)(0).Row.ItemArray.Select(Function(o) Convert.ToString(o))))
                            f.DataGrid2.CurrentCell = New DataGridCell(0, 6)
-                           Console.WriteLine("DBG row " & String.Join("|", CType(f.DataGrid2.DataSource, DataView)(0).Row.ItemArray.Select(Function(o) CStr(o))) & " cols " & f.DataGrid2.TableStyles.Count & " " & String.Join("|", Enumerable.Range(0, 11).Select(Function(i) CStr(f.DataGrid2.Item(0, i)))) & " servs " & SYSMOD.Servs(0).Comment & SYSMOD.Servs(0).Visual)
+                           Console.WriteLine("DBG row " & String.Join("|", CType(f.DataGrid2.DataSource, DataView)(0).Row.ItemArray.Select(Function(o) Convert.ToString(o))) & " cols " & f.DataGrid2.TableStyles.Count & " " & String.Join("|", Enumerable.Range(0, 11).Select(Function(i) Convert.ToString(f.DataGrid2.Item(0, i)))) & " servs " & SYSMOD.Servs(0).Comment & SYSMOD.Servs(0).Visual)
                            Console.WriteLine("DBG cell " & f.DataGrid2.CurrentCell.ToString & " " & CStr(f.DataGrid2.Item(0, 1)) & "|" & CStr(f.DataGrid2.Item(0, 2)) & "|" & CStr(f.DataGrid2.Item(0, 6)) & " before " & SYSMOD.SysDB.GET_BOOLEAN_PARA(PARA_TYPE.OUTPUT_IP, "127.0.0.1:47021", PARA_TYPE_BOOLEAN.SEND_COMMENT))
                            Raise(f.DataGrid2, "OnClick", EventArgs.Empty)
                            Console.WriteLine("DBG after " & CStr(f.DataGrid2.Item(0, 6)))

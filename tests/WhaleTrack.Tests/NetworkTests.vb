@@ -169,7 +169,11 @@ Public Class NetworkTests
                            Console.WriteLine("DBG pre " & String.Join("|", CType(f.DataGrid2.DataSource, DataView)(0).Row.ItemArray.Select(Function(o) Convert.ToString(o))))
                            ShowTab(f.DataGrid2)
                            Console.WriteLine("DBG shown " & String.Join("|", CType(f.DataGrid2.DataSource, DataView)(0).Row.ItemArray.Select(Function(o) Convert.ToString(o))))
-                           f.DataGrid2.CurrentCell = New DataGridCell(0, 6)
+                           f.DataGrid2.ReadOnly = True
+                           Dim r As Rectangle = f.DataGrid2.GetCellBounds(0, 6)
+                           Dim me1 As New MouseEventArgs(MouseButtons.Left, 1, r.X + r.Width \ 2, r.Y + r.Height \ 2, 0)
+                           Raise(f.DataGrid2, "OnMouseDown", me1)
+                           Raise(f.DataGrid2, "OnMouseUp", me1)
                            Console.WriteLine("DBG row " & String.Join("|", CType(f.DataGrid2.DataSource, DataView)(0).Row.ItemArray.Select(Function(o) Convert.ToString(o))) & " cols " & f.DataGrid2.TableStyles.Count & " " & String.Join("|", Enumerable.Range(0, 11).Select(Function(i) Convert.ToString(f.DataGrid2.Item(0, i)))) & " servs " & SYSMOD.Servs(0).Comment & SYSMOD.Servs(0).Visual)
                            Console.WriteLine("DBG cell " & f.DataGrid2.CurrentCell.ToString & " " & CStr(f.DataGrid2.Item(0, 1)) & "|" & CStr(f.DataGrid2.Item(0, 2)) & "|" & CStr(f.DataGrid2.Item(0, 6)) & " before " & SYSMOD.SysDB.GET_BOOLEAN_PARA(PARA_TYPE.OUTPUT_IP, "127.0.0.1:47021", PARA_TYPE_BOOLEAN.SEND_COMMENT))
                            Raise(f.DataGrid2, "OnClick", EventArgs.Empty)

@@ -166,18 +166,13 @@ Public Class NetworkTests
     <Fact>
     Public Sub ClickingAFlagCellOfTheStationsGridStoresIt()
         Station(47020, Sub(f)
-                           Console.WriteLine("DBG pre " & String.Join("|", CType(f.DataGrid2.DataSource, DataView)(0).Row.ItemArray.Select(Function(o) Convert.ToString(o))))
                            ShowTab(f.DataGrid2)
-                           Console.WriteLine("DBG shown " & String.Join("|", CType(f.DataGrid2.DataSource, DataView)(0).Row.ItemArray.Select(Function(o) Convert.ToString(o))))
-                           f.DataGrid2.ReadOnly = True
+                           ' A click on the Comments cell of the peer's row.
                            Dim r As Rectangle = f.DataGrid2.GetCellBounds(0, 6)
-                           Dim me1 As New MouseEventArgs(MouseButtons.Left, 1, r.X + r.Width \ 2, r.Y + r.Height \ 2, 0)
-                           Raise(f.DataGrid2, "OnMouseDown", me1)
-                           Raise(f.DataGrid2, "OnMouseUp", me1)
-                           Console.WriteLine("DBG row " & String.Join("|", CType(f.DataGrid2.DataSource, DataView)(0).Row.ItemArray.Select(Function(o) Convert.ToString(o))) & " cols " & f.DataGrid2.TableStyles.Count & " " & String.Join("|", Enumerable.Range(0, 11).Select(Function(i) Convert.ToString(f.DataGrid2.Item(0, i)))) & " servs " & SYSMOD.Servs(0).Comment & SYSMOD.Servs(0).Visual)
-                           Console.WriteLine("DBG cell " & f.DataGrid2.CurrentCell.ToString & " " & CStr(f.DataGrid2.Item(0, 1)) & "|" & CStr(f.DataGrid2.Item(0, 2)) & "|" & CStr(f.DataGrid2.Item(0, 6)) & " before " & SYSMOD.SysDB.GET_BOOLEAN_PARA(PARA_TYPE.OUTPUT_IP, "127.0.0.1:47021", PARA_TYPE_BOOLEAN.SEND_COMMENT))
+                           Dim m As New MouseEventArgs(MouseButtons.Left, 1, r.X + r.Width \ 2, r.Y + r.Height \ 2, 0)
+                           Raise(f.DataGrid2, "OnMouseDown", m)
+                           Raise(f.DataGrid2, "OnMouseUp", m)
                            Raise(f.DataGrid2, "OnClick", EventArgs.Empty)
-                           Console.WriteLine("DBG after " & CStr(f.DataGrid2.Item(0, 6)))
                            Assert.False(SYSMOD.SysDB.GET_BOOLEAN_PARA(PARA_TYPE.OUTPUT_IP, "127.0.0.1:47021", PARA_TYPE_BOOLEAN.SEND_COMMENT))
                            Assert.Equal(False, f.DataGrid2.Item(0, 6))
                            Assert.True(SYSMOD.SysDB.GET_BOOLEAN_PARA(PARA_TYPE.OUTPUT_IP, "127.0.0.1:47021", PARA_TYPE_BOOLEAN.SEND_VISUAL))
@@ -246,9 +241,7 @@ Public Class NetworkTests
                                    env.LocalDate = Today : env.LocalTime = at : env.Beaufort = 3 : env.Weather = "Fog" : env.Pressure = 1013
                                    env.UserParam = New String(1, 0) {{""}, {""}}
                                    f.SClient.Send_Environmental_To_Clients(env)
-                                   Dim ok As Boolean = relay(Function() Has(SYSMOD.DataDB.Environmental_Table(Today), "Fog"))
-                                   Console.WriteLine("DBG msgs " & String.Join(" // ", UiHelper.Messages) & " log " & String.Join(" // ", f.SClient.ListBox1.Items.Cast(Of Object).Select(Function(o) CStr(o).Replace(ChrW(0), ""))))
-                                   Assert.True(ok)
+                                   Assert.True(relay(Function() Has(SYSMOD.DataDB.Environmental_Table(Today), "Fog")))
                                    Dim p As DataDBB.EstPos
                                    p.LocalDate = Today : p.LocalTime = at : p.Latitude = 47.6 : p.Longitude = -52.6
                                    f.SClient.Send_EstPos_To_Clients(p)

@@ -3,7 +3,8 @@
 // UTCUpdate after its own UTCRequest and acknowledges with "UTCok;", sends NewBearing and NewPosition
 // in the field order ServClient parses, and logs every line it receives (WTConnected, UTCUpdate, ShowLoc...).
 // Every message is ';'-separated fields, each followed by ';', ending in CRLF.
-// Usage: Devices ishmael <port> [version]; each line typed on standard input is sent to the clients.
+// Usage: Devices ishmael <port> [version]; each line typed on standard input is sent to the clients
+// (UTCRequest also makes it wait for a UTCUpdate).
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -23,7 +24,8 @@ namespace Devices
             host.Received += line => Console.WriteLine("< " + line);
             Console.WriteLine("listening on 127.0.0.1:" + host.Port);
             string input;
-            while ((input = Console.ReadLine()) != null) host.Send(input);
+            while ((input = Console.ReadLine()) != null)
+                if (input.StartsWith("UTCRequest", StringComparison.OrdinalIgnoreCase)) host.RequestUtc(); else host.Send(input);
             host.Dispose();
             return 0;
         }

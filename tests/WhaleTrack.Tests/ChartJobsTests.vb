@@ -25,8 +25,7 @@ Public Class ChartJobsTests
                                            f = New Whale.WhaleTrack
                                            f.Show()
                                        End If
-                                       ' Without a window manager (Xvfb) Mono raises no Activated: raise it as activation does.
-                                       GetType(Form).GetMethod("OnActivated", NonPublic).Invoke(f, New Object() {EventArgs.Empty})
+                                       Activate(f)
                                        UiHelper.Messages.Clear()
                                        Try
                                            body(f, dir)
@@ -80,6 +79,7 @@ Public Class ChartJobsTests
         Return CSng(SYSMOD.Geo_Dist_Between(e.xMax, e.yMax, e.xMax, e.yMin, "km"))
     End Function
 
+    ''' <summary>Without a window manager (Xvfb) Mono raises no Activated: raise it as activation does.</summary>
     Private Shared Sub Activate(ByVal f As Whale.WhaleTrack)
         GetType(Form).GetMethod("OnActivated", NonPublic).Invoke(f, New Object() {EventArgs.Empty})
     End Sub
@@ -272,12 +272,13 @@ Public Class ChartJobsTests
                  UiHelper.Answer(MsgBoxResult.Yes)
                  Click(f, MouseButtons.Right, -52.6, 47.55)
                  Assert.Matches("^Latitude: 47\.5[0-9]*\r?\nLongitude: -52\.[56][0-9]*\r?\nDistance: [0-9]+\.[0-9]{3} km\r?\nBearing: 0[45][0-9]°\r?\n\r?\nWould you like to save this position\?$", UiHelper.Messages.Single())
-                 Dim lat As Double = Values("SELECT * FROM POSITIONS", "LATITUDE").Single(), lon As Double = Values("SELECT * FROM POSITIONS", "LONGITUDE").Single()
+                 Dim row As Func(Of String, Double) = Function(col) Values("SELECT * FROM POSITIONS", col).Single()
+                 Dim lat As Double = row("LATITUDE"), lon As Double = row("LONGITUDE")
                  Assert.Equal(47.55, lat, 2)
                  Assert.Equal(-52.6, lon, 2)
-                 Assert.Equal(SYSMOD.Geo_Dist_Between(-52.7, 47.5, lon, lat, "km"), CDbl(Values("SELECT * FROM POSITIONS", "SHIP_DISTANCE").Single()), 1)
-                 Assert.InRange(CDbl(Values("SELECT * FROM POSITIONS", "SHIP_TO_POSITION").Single()), 45, 60)
-                 Assert.Equal(47.5, CDbl(Values("SELECT * FROM POSITIONS", "SHIP_LATITUDE").Single()), 4)
+                 Assert.Equal(SYSMOD.Geo_Dist_Between(-52.7, 47.5, lon, lat, "km"), row("SHIP_DISTANCE"), 1)
+                 Assert.InRange(row("SHIP_TO_POSITION"), 45, 60)
+                 Assert.Equal(47.5, row("SHIP_LATITUDE"), 4)
                  Assert.Contains(Item(0, Color.Purple, 5, lon, lat), Drawn(f))
                  Assert.Equal(New String() {"E1"}, Labels(f))
              End Sub)
@@ -288,6 +289,7 @@ Public Class ChartJobsTests
         Open(Sub(f, dir)
                  View(f, -52.7, 47.45, -52.4, 47.75)
                  Dim rows As Func(Of String, List(Of Object)) = Function(col) Values("SELECT * FROM ACOUSTICS ORDER BY LOCAL_TIME", col)
+                 Assert.Equal(New String() {"Identify Contact", "Change Point Size", "Change Color", "Toggle Track", "-", "Clear Tracks", "Clear Drawings"}, f.AxMap1.ContextMenu.MenuItems.Cast(Of MenuItem).Select(Function(m) m.Text).ToArray())
                  ' Identify opens ContactInfo on contact B; an ID typed there is saved at once.
                  f.MenuItem109.PerformClick()
                  Click(f, MouseButtons.Left, -52.51, 47.56)

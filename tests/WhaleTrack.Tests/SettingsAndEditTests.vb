@@ -181,6 +181,7 @@ Public Class SettingsAndEditTests
                              s.CreateSysDB(sysFile)
                              s.OpenSysDB(sysFile)
                              s.Edit_PREFS_STRING(SysDBB.PREFS_TYPE_STRING.DATAFILE, IO.Path.Combine(dir, "data.mdb"))
+                             s.Edit_PREFS_STRING(SysDBB.PREFS_TYPE_STRING.SERVER_PORT, CStr(FreePort()))
                              s.CloseSysDB()
                              Dim db As New DataDBB
                              db.CreateDataDB(IO.Path.Combine(dir, "data.mdb"))
@@ -203,6 +204,14 @@ Public Class SettingsAndEditTests
             IO.Directory.Delete(dir, True)
         End Try
     End Sub
+
+    ''' <summary>A port no other program listens on, for the main window's server.</summary>
+    Private Shared Function FreePort() As Integer
+        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        l.Start()
+        FreePort = CType(l.LocalEndpoint, Net.IPEndPoint).Port
+        l.Stop()
+    End Function
 
     ''' <summary>A point shapefile with one text field, as a chart layer.</summary>
     Private Shared Function MakeLayer(ByVal dir As String) As String
@@ -245,7 +254,7 @@ Public Class SettingsAndEditTests
                      Assert.Equal(New Object() {"Ann"}, Ctl(Of ListBox)(o, "ListBox1").Items.Cast(Of Object).ToArray())
                      Ctl(Of TabControl)(o, "TabControl1").SelectedIndex = 1
                      SetPref(o, "POINT_SIZE", "7")
-                     SetPref(o, "SERVER_PORT", "8123")
+                     SetPref(o, "SERVER_PORT", CStr(FreePort()))
                      Ctl(Of Button)(o, "Button3").PerformClick()
                      Ctl(Of TabControl)(o, "TabControl1").SelectedIndex = 2
                      UiHelper.Answer(layer)

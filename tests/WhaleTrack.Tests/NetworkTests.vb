@@ -239,7 +239,7 @@ Public Class NetworkTests
                                    Assert.True(relay(Function() Has(SYSMOD.DataDB.Effort_Table(Today), "Searching")))
                                    Dim env As DataDBB.Env_Data
                                    env.LocalDate = Today : env.LocalTime = at : env.Beaufort = 3 : env.Weather = "Fog" : env.Pressure = 1013
-                                   env.UserParam = New String(1, 0) {{""}, {""}}
+                                   env.UserParam = New String(1, 0) {{""}, {""}} ' as the window's own Save makes it with no user parameters
                                    f.SClient.Send_Environmental_To_Clients(env)
                                    Assert.True(relay(Function() Has(SYSMOD.DataDB.Environmental_Table(Today), "Fog")))
                                    Dim p As DataDBB.EstPos
@@ -247,7 +247,7 @@ Public Class NetworkTests
                                    f.SClient.Send_EstPos_To_Clients(p)
                                    Assert.True(relay(Function() MapLabels(f).Contains("E1")))
                                    Assert.Equal(47.6, SYSMOD.DataDB.GET_ESTIMATED_POSITIONS(Today).Single().Latitude)
-                                   Assert.DoesNotContain(UiHelper.Messages, Function(m) m.Length > 0)
+                                   Assert.Empty(UiHelper.Messages)
                                End Using
                            End Sub, Sub(s) AddPeer(s, 47041, PARA_TYPE_BOOLEAN.SEND_VISUAL, PARA_TYPE_BOOLEAN.SEND_ACOUSTICS, PARA_TYPE_BOOLEAN.SEND_COMMENT,
                                                    PARA_TYPE_BOOLEAN.SEND_EFFORT, PARA_TYPE_BOOLEAN.SEND_ENVIRONMENTAL, PARA_TYPE_BOOLEAN.SEND_ESTPOS))

@@ -2127,6 +2127,7 @@ Partial Public Class WhaleTrack
         Me.DataGrid2.Size = New System.Drawing.Size(424, 200)
         Me.DataGrid2.ContextMenu = Me.SClientContext
         Me.DataGrid2.CaptionVisible = False
+        Me.DataGrid2.ReadOnly = True
         Me.DataGrid2.DataMember = ""
         Me.ListBox2.Location = New System.Drawing.Point(4, 232)
         Me.ListBox2.Name = "ListBox2"

@@ -16,7 +16,6 @@ Public NotInheritable Class UiHelper
     Private Shared Marshaller As Control
     Private Shared WithEvents Watch As Windows.Forms.Timer
     Private Shared ReadOnly Answers As New Queue(Of Object)
-    Private Shared PendingFileDialog As Form
     Public Shared ReadOnly Messages As New List(Of String)
 
     ''' <summary>Runs body on the UI thread and rethrows what it throws.</summary>
@@ -102,7 +101,7 @@ Public NotInheritable Class UiHelper
             Dim kind As String = f.GetType().Name
             If kind = "MessageBoxForm" Then
                 AnswerMessageBox(f)
-            ElseIf kind = "DialogForm" AndAlso f.Modal AndAlso f IsNot PendingFileDialog Then
+            ElseIf kind = "DialogForm" AndAlso f.Modal Then
                 AnswerFileDialog(f)
             End If
         Next
@@ -141,21 +140,13 @@ Public NotInheritable Class UiHelper
             f.DialogResult = DialogResult.Cancel
             Return
         End If
-        ' The file name box is the combo box that follows the "File name:" label; the accept button is Open or Save.
-        Dim combos = f.Controls.OfType(Of ComboBox)().Where(Function(c) c.GetType() Is GetType(ComboBox)).ToList()
-        Dim nameBox As ComboBox = combos.Last()
-        nameBox.Text = CStr(a)
-        Dim ok As Button = f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open" OrElse b.Text = "Save")
-        ' Clicked after this tick returns, so a question the dialog asks (overwrite?) is answered too;
-        ' until the dialog closes it is not answered again.
-        PendingFileDialog = f
-        AddHandler f.VisibleChanged, AddressOf FileDialogClosed
-        f.BeginInvoke(New MethodInvoker(AddressOf ok.PerformClick))
+        ' The dialog's form keeps its FileDialog in the field "owner": the name is given to it and the form
+        ' closed with OK, as its Save/Open button would (clicking it can deadlock Mono's thumbnail thread;
+        ' the dialog's own closing would turn the answer into Cancel).
+        Dim dlg = CType(f.GetType().GetField("owner", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), FileDialog)
+        dlg.FileName = CStr(a)
+        GetType(FileDialog).GetField("disable_form_closed_event", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(dlg, True)
+        f.DialogResult = DialogResult.OK
     End Sub
 
-    Private Shared Sub FileDialogClosed(ByVal sender As Object, ByVal e As EventArgs)
-        If CType(sender, Form).Visible Then Return
-        RemoveHandler CType(sender, Form).VisibleChanged, AddressOf FileDialogClosed
-        PendingFileDialog = Nothing
-    End Sub
 End Class

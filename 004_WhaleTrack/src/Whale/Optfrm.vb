@@ -190,13 +190,19 @@ Public Class Optfrm
 
     Private Sub CheckedListBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckedListBox1.SelectedIndexChanged
         Dim MapName As String = Cur_Map()
+        Dim Field As Integer
         If MapName = "" Then Exit Sub
         Loading = True
         ' Combo positions are the shapefile's field indexes; -1 (no field chosen) selects nothing.
         SYSMOD.SysDB.MAP_FIELDS_COMBO(MapName, ComboBox2)
-        SYSMOD.SysDB.MAP_FIELDS_COMBO(MapName, ComboBox3)
-        If SYSMOD.SysDB.GET_MAP_FEATURE(MapName) < ComboBox2.Items.Count Then ComboBox2.SelectedIndex = SYSMOD.SysDB.GET_MAP_FEATURE(MapName)
-        If SYSMOD.SysDB.GET_MAP_COLOR_SCHEME(MapName) < ComboBox3.Items.Count Then ComboBox3.SelectedIndex = SYSMOD.SysDB.GET_MAP_COLOR_SCHEME(MapName)
+        ComboBox3.Items.Clear()
+        For Each Item As Object In ComboBox2.Items
+            ComboBox3.Items.Add(Item)
+        Next
+        Field = SYSMOD.SysDB.GET_MAP_FEATURE(MapName)
+        If Field < ComboBox2.Items.Count Then ComboBox2.SelectedIndex = Field
+        Field = SYSMOD.SysDB.GET_MAP_COLOR_SCHEME(MapName)
+        If Field < ComboBox3.Items.Count Then ComboBox3.SelectedIndex = Field
         ' The buttons show the stored colours, made opaque.
         Button6.BackColor = Color.FromArgb(255, Color.FromArgb(SYSMOD.SysDB.GET_MAP_LINE_COLOR(MapName)))
         Button8.BackColor = Color.FromArgb(255, Color.FromArgb(SYSMOD.SysDB.GET_MAP_FILL_COLOR(MapName)))

@@ -218,20 +218,20 @@ Partial Class Optfrm
         Me.Column1.HeaderText = "Type"
         Me.Column1.Name = "Column1"
         Me.Column1.ReadOnly = True
-        Me.Column1.Width = 130
+        Me.Column1.Width = 80
         '
         'Column2
         '
         Me.Column2.HeaderText = "Preference"
         Me.Column2.Name = "Column2"
         Me.Column2.ReadOnly = True
-        Me.Column2.Width = 130
+        Me.Column2.Width = 150
         '
         'Column3
         '
         Me.Column3.HeaderText = "Value"
         Me.Column3.Name = "Column3"
-        Me.Column3.Width = 130
+        Me.Column3.Width = 150
         '
         'Button3
         '

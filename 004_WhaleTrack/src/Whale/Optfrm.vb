@@ -138,7 +138,7 @@ Public Class Optfrm
         DataGridView1.Rows.Clear()
         For Each Kind As Type In PrefKinds
             For Each Pref In [Enum].GetValues(Kind)
-                Row = DataGridView1.Rows.Add(Kind.Name, Pref.ToString, CStr(Get_Pref(Pref)))
+                Row = DataGridView1.Rows.Add(Kind.Name.Replace("PREFS_TYPE_", ""), Pref.ToString, CStr(Get_Pref(Pref)))
                 DataGridView1.Rows(Row).Tag = Pref
             Next
         Next

@@ -16,47 +16,31 @@ Public Class GpsTests
     Private Const Knots As Double = 10.0
     Private Const Course As Double = 45.0
     Private Shared Ship As Devices.GpsShip
-    Private Shared ReadOnly SysFile As String = Path.Combine(Path.GetDirectoryName(GetType(Whale.WhaleTrack).Assembly.Location), "SYSDB.mdb")
 
     Private Shared Function Log(ByVal f As Whale.WhaleTrack) As String()
         Return f.ListBox1.Items.Cast(Of Object).Select(Function(o) CStr(o)).ToArray()
     End Function
 
-    ''' <summary>Runs body on the UI thread with the main window open, the GPS stand-in on COM47.</summary>
+    ''' <summary>Runs body on the UI thread with the main window open (NetworkTests.Station), the GPS stand-in on COM47.</summary>
     Private Shared Sub WithMainWindow(ByVal body As Action(Of Whale.WhaleTrack))
-        Dim dir As String = Path.Combine(Path.GetTempPath(), "wt_gps_" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(dir)
         Ship = New Devices.GpsShip(47.5, -52.7, Course, Knots)
         Dim server As Devices.LineServer = Devices.Gps.Start(0, Ship, 200)
         Environment.SetEnvironmentVariable("WHALETRACK_COM47", "127.0.0.1:" & server.Port)
-        File.Delete(SysFile)
-        UiHelper.Reset()
-        Dim f As Whale.WhaleTrack = Nothing
         Try
-            UiHelper.Run(Sub()
-                             Dim data As New DataDBB
-                             data.CreateDataDB(Path.Combine(dir, "data.mdb"))
-                             Dim sys As New SysDBB
-                             sys.CreateSysDB(SysFile)
-                             sys.OpenSysDB(SysFile)
-                             sys.Edit_PREFS_STRING(PREFS_TYPE_STRING.DATAFILE, Path.Combine(dir, "data.mdb"))
-                             sys.Edit_PREFS_STRING(PREFS_TYPE_STRING.GPS_PORT, "COM47:")
-                             sys.Edit_PREFS_INTEGER(PREFS_TYPE_INTEGER.SHIP_LOG_TIME, 1)
-                             sys.Edit_PREFS_SINGLE(PREFS_TYPE_SINGLE.SHIP_PLOT_MS, 0.5)
-                             sys.Edit_PREFS_BOOLEAN(PREFS_TYPE_BOOLEAN.SYNC_TIME, True)
-                             sys.CloseSysDB()
-                             f = New Whale.WhaleTrack
-                             f.Show()
-                             ' Without a window manager (Xvfb) Mono raises no Activated: raise it as activation does.
-                             GetType(Form).GetMethod("OnActivated", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, New Object() {EventArgs.Empty})
-                             body(f)
-                         End Sub)
+            NetworkTests.Station(47099, Sub(f)
+                                            ' Without a window manager (Xvfb) Mono raises no Activated: raise it as activation does.
+                                            GetType(Form).GetMethod("OnActivated", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, New Object() {EventArgs.Empty})
+                                            body(f)
+                                        End Sub,
+                                 Sub(sys)
+                                     sys.Edit_PREFS_STRING(PREFS_TYPE_STRING.GPS_PORT, "COM47:")
+                                     sys.Edit_PREFS_INTEGER(PREFS_TYPE_INTEGER.SHIP_LOG_TIME, 1)
+                                     sys.Edit_PREFS_SINGLE(PREFS_TYPE_SINGLE.SHIP_PLOT_MS, 0.5)
+                                     sys.Edit_PREFS_BOOLEAN(PREFS_TYPE_BOOLEAN.SYNC_TIME, True)
+                                 End Sub)
         Finally
-            UiHelper.Run(Sub() If f IsNot Nothing AndAlso Not f.IsDisposed Then f.Close())
             server.Dispose()
             Environment.SetEnvironmentVariable("WHALETRACK_COM47", Nothing)
-            File.Delete(SysFile)
-            Directory.Delete(dir, True)
         End Try
     End Sub
 

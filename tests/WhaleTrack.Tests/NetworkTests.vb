@@ -22,7 +22,7 @@ Public Class NetworkTests
     Private Shared ReadOnly Host As String = Dns.GetHostName()
 
     ''' <summary>Runs body on the UI thread with the window open, its server on port; prefs and data add settings and rows first.</summary>
-    Private Shared Sub Station(ByVal port As Integer, ByVal body As Action(Of Whale.WhaleTrack), Optional ByVal prefs As Action(Of SysDBB) = Nothing, Optional ByVal data As Action(Of DataDBB) = Nothing)
+    Friend Shared Sub Station(ByVal port As Integer, ByVal body As Action(Of Whale.WhaleTrack), Optional ByVal prefs As Action(Of SysDBB) = Nothing, Optional ByVal data As Action(Of DataDBB) = Nothing)
         Dim dir As String = Path.Combine(Path.GetTempPath(), "wt_net_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(dir)
         File.Delete(SysFile)

@@ -131,41 +131,72 @@ Partial Module SYSMOD
     End Function
 
     ''' <summary>
-    ''' Dipole (degree 1) IGRF Gauss coefficients g10, g11, h11 in nT at the five-year epochs from
-    ''' 1990, and the secular variation a year after the last one.
+    ''' World Magnetic Model WMM2025 (NOAA NCEI and BGS, public domain): for degree n = 1 to 12 and
+    ''' order m = 0 to n, in that order, the Gauss coefficients g and h in nT at 2025.0 and their
+    ''' secular variation in nT a year.
     ''' </summary>
-    Private ReadOnly IGRF_DIPOLE(,) As Double = { _
-        {1990, -29775, -1848, 5406}, {1995, -29692, -1784, 5306}, {2000, -29619.4, -1728.2, 5186.1}, _
-        {2005, -29554.63, -1669.05, 5077.99}, {2010, -29496.57, -1586.42, 4944.26}, _
-        {2015, -29441.46, -1501.77, 4795.99}, {2020, -29403.41, -1451.37, 4653.35}, _
-        {2025, -29350.0, -1410.3, 4545.5}}
-    Private ReadOnly IGRF_DIPOLE_SV() As Double = {12.6, 10.0, -21.5}
+    Private ReadOnly WMM2025(,) As Double = { _
+        {-29351.8, 0, 12.0, 0}, {-1410.8, 4545.4, 9.7, -21.5}, _
+        {-2556.6, 0, -11.6, 0}, {2951.1, -3133.6, -5.2, -27.7}, {1649.3, -815.1, -8.0, -12.1}, _
+        {1361.0, 0, -1.3, 0}, {-2404.1, -56.6, -4.2, 4.0}, {1243.8, 237.5, 0.4, -0.3}, {453.6, -549.5, -15.6, -4.1}, _
+        {895.0, 0, -1.6, 0}, {799.5, 278.6, -2.4, -1.1}, {55.7, -133.9, -6.0, 4.1}, {-281.1, 212.0, 5.6, 1.6}, {12.1, -375.6, -7.0, -4.4}, _
+        {-233.2, 0, 0.6, 0}, {368.9, 45.4, 1.4, -0.5}, {187.2, 220.2, 0, 2.2}, {-138.7, -122.9, 0.6, 0.4}, {-142.0, 43.0, 2.2, 1.7}, {20.9, 106.1, 0.9, 1.9}, _
+        {64.4, 0, -0.2, 0}, {63.8, -18.4, -0.4, 0.3}, {76.9, 16.8, 0.9, -1.6}, {-115.7, 48.8, 1.2, -0.4}, {-40.9, -59.8, -0.9, 0.9}, {14.9, 10.9, 0.3, 0.7}, {-60.7, 72.7, 0.9, 0.9}, _
+        {79.5, 0, 0, 0}, {-77.0, -48.9, -0.1, 0.6}, {-8.8, -14.4, -0.1, 0.5}, {59.3, -1.0, 0.5, -0.8}, {15.8, 23.4, -0.1, 0}, {2.5, -7.4, -0.8, -1.0}, {-11.1, -25.1, -0.8, 0.6}, {14.2, -2.3, 0.8, -0.2}, _
+        {23.2, 0, -0.1, 0}, {10.8, 7.1, 0.2, -0.2}, {-17.5, -12.6, 0, 0.5}, {2.0, 11.4, 0.5, -0.4}, {-21.7, -9.7, -0.1, 0.4}, {16.9, 12.7, 0.3, -0.5}, {15.0, 0.7, 0.2, -0.6}, {-16.8, -5.2, 0, 0.3}, {0.9, 3.9, 0.2, 0.2}, _
+        {4.6, 0, 0, 0}, {7.8, -24.8, -0.1, -0.3}, {3.0, 12.2, 0.1, 0.3}, {-0.2, 8.3, 0.3, -0.3}, {-2.5, -3.3, -0.3, 0.3}, {-13.1, -5.2, 0, 0.2}, {2.4, 7.2, 0.3, -0.1}, {8.6, -0.6, -0.1, -0.2}, {-8.7, 0.8, 0.1, 0.4}, {-12.9, 10.0, -0.1, 0.1}, _
+        {-1.3, 0, 0.1, 0}, {-6.4, 3.3, 0, 0}, {0.2, 0, 0.1, 0}, {2.0, 2.4, 0.1, -0.2}, {-1.0, 5.3, 0, 0.1}, {-0.6, -9.1, -0.3, -0.1}, {-0.9, 0.4, 0, 0.1}, {1.5, -4.2, -0.1, 0}, {0.9, -3.8, -0.1, -0.1}, {-2.7, 0.9, 0, 0.2}, {-3.9, -9.1, 0, 0}, _
+        {2.9, 0, 0, 0}, {-1.5, 0, 0, 0}, {-2.5, 2.9, 0, 0.1}, {2.4, -0.6, 0, 0}, {-0.6, 0.2, 0, 0.1}, {-0.1, 0.5, -0.1, 0}, {-0.6, -0.3, 0, 0}, {-0.1, -1.2, 0, 0.1}, {1.1, -1.7, -0.1, 0}, {-1.0, -2.9, -0.1, 0}, {-0.2, -1.8, -0.1, 0}, {2.6, -2.3, -0.1, 0}, _
+        {-2.0, 0, 0, 0}, {-0.2, -1.3, 0, 0}, {0.3, 0.7, 0, 0}, {1.2, 1.0, 0, -0.1}, {-1.3, -1.4, 0, 0.1}, {0.6, 0, 0, 0}, {0.6, 0.6, 0.1, 0}, {0.5, -0.1, 0, 0}, {-0.1, 0.8, 0, 0}, {-0.4, 0.1, 0, 0}, {-0.2, -1.0, -0.1, 0}, {-1.3, 0.1, 0, 0}, {-0.7, 0.2, -0.1, -0.1}}
 
     ''' <summary>
-    ''' Magnetic variation in degrees at a position and date from the geomagnetic dipole, signed to
-    ''' be added to a true bearing to give the magnetic one (a westerly declination is positive).
-    ''' Dates before 1990 use 1990.
+    ''' Magnetic variation in degrees at a position at sea level and a date from the World Magnetic
+    ''' Model WMM2025, signed to be added to a true bearing to give the magnetic one (a westerly
+    ''' declination is positive).
     ''' </summary>
     Public Function MagVar(ByVal inLat As Double, ByVal inLong As Double, ByVal inDate As Date) As Double
-        Dim yr As Double = inDate.Year + (inDate.DayOfYear - 1) / If(Date.IsLeapYear(inDate.Year), 366.0, 365.0)
-        Dim last As Integer = IGRF_DIPOLE.GetUpperBound(0)
-        Dim g(2) As Double
-        Dim i, j As Integer
-        For j = 0 To 2
-            If yr >= IGRF_DIPOLE(last, 0) Then
-                g(j) = IGRF_DIPOLE(last, j + 1) + IGRF_DIPOLE_SV(j) * (yr - IGRF_DIPOLE(last, 0))
+        Dim t As Double = inDate.Year + (inDate.DayOfYear - 1) / If(Date.IsLeapYear(inDate.Year), 366.0, 365.0) - 2025.0
+        ' Geodetic latitude on the WGS84 ellipsoid to geocentric latitude and radius (km).
+        Dim e2 As Double = (2 - 1 / 298.257223563) / 298.257223563
+        Dim lat As Double = ConvertDecToRad(inLat)
+        Dim rc As Double = 6378.137 / Math.Sqrt(1 - e2 * Math.Sin(lat) ^ 2)
+        Dim r As Double = rc * Math.Sqrt(Math.Cos(lat) ^ 2 + ((1 - e2) * Math.Sin(lat)) ^ 2)
+        Dim latc As Double = Math.Asin(rc * (1 - e2) * Math.Sin(lat) / r)
+        Dim x As Double = Math.Sin(latc), s As Double = Math.Cos(latc)
+        ' Legendre functions P(n, m) of cos(colatitude), their derivatives dP in colatitude and the
+        ' Schmidt semi-normalising factors Norm, built up in the table's order.
+        Dim P(12, 12), dP(12, 12), Norm(12, 12) As Double
+        P(0, 0) = 1 : Norm(0, 0) = 1
+        Dim north, east, down As Double
+        Dim n, m As Integer
+        n = 1 : m = 0
+        For k As Integer = 0 To WMM2025.GetUpperBound(0)
+            If m = n Then
+                P(n, m) = s * P(n - 1, m - 1)
+                dP(n, m) = s * dP(n - 1, m - 1) + x * P(n - 1, m - 1)
+                Norm(n, m) = Norm(n, m - 1) * Math.Sqrt(If(m = 1, 2.0, 1.0) / (2 * n))
             Else
-                i = Math.Max(0, Math.Min(last - 1, CInt(Math.Floor((yr - IGRF_DIPOLE(0, 0)) / 5))))
-                Dim f As Double = Math.Max(0.0, (yr - IGRF_DIPOLE(i, 0)) / 5)
-                g(j) = IGRF_DIPOLE(i, j + 1) + f * (IGRF_DIPOLE(i + 1, j + 1) - IGRF_DIPOLE(i, j + 1))
+                Dim K2 As Double = If(n > 1, ((n - 1) ^ 2 - m * m) / ((2 * n - 1) * (2 * n - 3)), 0)
+                P(n, m) = x * P(n - 1, m) - If(n > 1, K2 * P(n - 2, m), 0)
+                dP(n, m) = x * dP(n - 1, m) - s * P(n - 1, m) - If(n > 1, K2 * dP(n - 2, m), 0)
+                Norm(n, m) = If(m = 0, Norm(n - 1, 0) * (2 * n - 1) / n, Norm(n, m - 1) * Math.Sqrt((n - m + 1) * If(m = 1, 2.0, 1.0) / (n + m)))
+            End If
+            Dim g As Double = WMM2025(k, 0) + t * WMM2025(k, 2)
+            Dim h As Double = WMM2025(k, 1) + t * WMM2025(k, 3)
+            Dim rr As Double = (6371.2 / r) ^ (n + 2)
+            Dim cm As Double = Math.Cos(m * ConvertDecToRad(inLong)), sm As Double = Math.Sin(m * ConvertDecToRad(inLong))
+            north += rr * (g * cm + h * sm) * Norm(n, m) * dP(n, m)
+            east += rr * m * (g * sm - h * cm) * Norm(n, m) * P(n, m) / s
+            down -= rr * (n + 1) * (g * cm + h * sm) * Norm(n, m) * P(n, m)
+            If m = n Then
+                n += 1 : m = 0
+            Else
+                m += 1
             End If
         Next
-        Dim theta As Double = ConvertDecToRad(90 - inLat)
-        Dim phi As Double = ConvertDecToRad(inLong)
-        ' North (X) and east (Y) components of the dipole field; declination is east of north.
-        Dim X As Double = -g(0) * Math.Sin(theta) + (g(1) * Math.Cos(phi) + g(2) * Math.Sin(phi)) * Math.Cos(theta)
-        Dim Y As Double = g(1) * Math.Sin(phi) - g(2) * Math.Cos(phi)
-        Return -RadToDeg(Math.Atan2(Y, X))
+        ' The geocentric north and down components turned to the geodetic frame.
+        north = north * Math.Cos(latc - lat) - down * Math.Sin(latc - lat)
+        Return -RadToDeg(Math.Atan2(east, north))
     End Function
 
     ''' <summary>

@@ -18,7 +18,9 @@ Public Class ChartJobsTests
 
     ''' <summary>Runs body on the window, started again after seed (when given) wrote settings and data.</summary>
     Private Shared Sub Open(ByVal body As Action(Of Whale.WhaleTrack, String), Optional ByVal seed As Action(Of String) = Nothing)
-        MainWindowTests.WithWindow(Sub(f, dir)
+        ' Detections are timed minutes back from the time of day and age out by it, so the window
+        ' runs in a zone where it is about noon, whatever the hour.
+        UiHelper.InZone("Etc/GMT" & (Date.UtcNow.Hour - 12).ToString("+0;-0"), Sub() MainWindowTests.WithWindow(Sub(f, dir)
                                        If seed IsNot Nothing Then
                                            seed(dir)
                                            f.Close()
@@ -32,7 +34,23 @@ Public Class ChartJobsTests
                                        Finally
                                            If Not f.IsDisposed Then f.Close()
                                        End Try
-                                   End Sub)
+                                   End Sub))
+    End Sub
+
+    ''' <summary>Open with the GPS stand-in serving ship on COM48, the GPS port, plotted every 0.3 s; seed adds settings and data.</summary>
+    Private Shared Sub OpenWithGps(ByVal ship As Devices.GpsShip, ByVal body As Action(Of Whale.WhaleTrack, String), ByVal seed As Action(Of String))
+        Dim server As Devices.LineServer = Devices.Gps.Start(0, ship, 200)
+        Environment.SetEnvironmentVariable("WHALETRACK_COM48", "127.0.0.1:" & server.Port)
+        Try
+            Open(body, Sub(dir)
+                           SYSMOD.SysDB.Edit_PREFS_STRING(PREFS_TYPE_STRING.GPS_PORT, "COM48:")
+                           SYSMOD.SysDB.Edit_PREFS_SINGLE(PREFS_TYPE_SINGLE.SHIP_PLOT_MS, 0.3)
+                           seed(dir)
+                       End Sub)
+        Finally
+            server.Dispose()
+            Environment.SetEnvironmentVariable("WHALETRACK_COM48", Nothing)
+        End Try
     End Sub
 
     Private Shared Function Field(ByVal o As Object, ByVal name As String) As Object
@@ -160,7 +178,7 @@ Public Class ChartJobsTests
                  Assert.Equal(New Boolean() {True, False, False, False, False}, {f.MenuItem5.Checked, f.MenuItem6.Checked, f.MenuItem7.Checked, f.MenuItem8.Checked, f.MenuItem9.Checked})
                  Click(f, MouseButtons.Left, -52.5, 47.5)
                  Assert.Equal(km * 0.7, ViewKm(f), 1)
-                 Assert.Equal(ViewKm(f), scale(), 2)
+                 Assert.Equal(ViewKm(f) / 1.852, scale(), 2)
                  ' The wheel zooms the map it is over; the scale is kept only in a zoom mode.
                  f.MenuItem7.PerformClick()
                  Assert.Equal(MapWinGIS.tkCursorMode.cmPan, f.AxMap1.CursorMode)
@@ -172,7 +190,7 @@ Public Class ChartJobsTests
                  f.MenuItem6.PerformClick()
                  GetType(Control).GetMethod("OnMouseWheel", NonPublic).Invoke(f, New Object() {New MouseEventArgs(MouseButtons.None, 0, 10, 10, -120)})
                  Assert.Equal(km * 0.637, ViewKm(f), 1)
-                 Assert.Equal(ViewKm(f), scale(), 2)
+                 Assert.Equal(ViewKm(f) / 1.852, scale(), 2)
                  f.MenuItem8.PerformClick()
                  Assert.Equal(MapWinGIS.tkCursorMode.cmSelection, f.AxMap1.CursorMode)
                  f.MenuItem9.PerformClick()
@@ -184,47 +202,56 @@ Public Class ChartJobsTests
     <Fact>
     Public Sub J24_ShipTrack_TodaysLegsAtLoad_ThenLiveFixesDrawnAndTheFirstCentresTheMap()
         Dim ship As New Devices.GpsShip(47.5, -52.7, 90, 10)
-        Dim server As Devices.LineServer = Devices.Gps.Start(0, ship, 200)
-        Environment.SetEnvironmentVariable("WHALETRACK_COM48", "127.0.0.1:" & server.Port)
-        Try
-            Open(Sub(f, dir)
-                     Dim d As List(Of String) = Drawn(f)
-                     Assert.Contains(Item(0, Color.Yellow, 5, -52.7, 47.5), d)
-                     Assert.Contains(Item(0, Color.Yellow, 5, -52.69, 47.51), d)
-                     Assert.Contains(Item(1, Color.Red, 3, -52.7, 47.5), d)
-                     Assert.DoesNotContain(Item(0, Color.Yellow, 5, -52.68, 47.52), d)
-                     f.MenuItem23.PerformClick()
-                     Dim lat, lon As Double
-                     Assert.True(UiHelper.WaitFor(Function() Drawn(f).Count > d.Count, 10000))
-                     ship.PositionAt(Date.UtcNow, lat, lon)
-                     Dim live As String() = Drawn(f).Skip(d.Count).ToArray()
-                     Dim p As String() = live(0).Split(" "c)
-                     Assert.Equal(Item(0, Color.Yellow, 5, 0, 0).Remove(10), live(0).Remove(10))
-                     Assert.Equal(lon, CDbl(p(3)), 3)
-                     Assert.Equal(lat, CDbl(p(4)), 3)
-                     Dim e As MapWinGIS.Extents = f.AxMap1.Extents
-                     Assert.Equal(lat, (e.yMin + e.yMax) / 2, 2)
-                     Assert.Equal(lon, (e.xMin + e.xMax) / 2, 2)
-                     Assert.Equal(10 * (2 - Math.Cos(lat * Math.PI / 180)) / 60, e.xMax - e.xMin, 3)
-                     Assert.True(UiHelper.WaitFor(Function() Drawn(f).Skip(d.Count).Any(Function(i) i.StartsWith("1 " & Hex(Color.Red.ToArgb And &HFFFFFF) & " 3 ")), 10000))
-                     f.MenuItem24.PerformClick()
-                 End Sub,
-                 Sub(dir)
-                     With SYSMOD.DataDB
-                         .ADD_SHIP_POINT(1, Today, #8:00:00 AM#, Today, #10:00:00 AM#, 47.5, -52.7, 10, 90)
-                         .ADD_SHIP_POINT(1, Today, #8:01:00 AM#, Today, #10:01:00 AM#, 47.51, -52.69, 10, 90)
-                         .ADD_SHIP_POINT(2, Today, #8:02:00 AM#, Today, #10:02:00 AM#, 47.52, -52.68, 10, 90)
-                     End With
-                     With SYSMOD.SysDB
-                         .Edit_PREFS_STRING(PREFS_TYPE_STRING.GPS_PORT, "COM48:")
-                         .Edit_PREFS_SINGLE(PREFS_TYPE_SINGLE.SHIP_PLOT_MS, 0.3)
-                         .Edit_PREFS_SINGLE(PREFS_TYPE_SINGLE.MAP_SCALE, 10)
-                     End With
-                 End Sub)
-        Finally
-            server.Dispose()
-            Environment.SetEnvironmentVariable("WHALETRACK_COM48", Nothing)
-        End Try
+        OpenWithGps(ship, Sub(f, dir)
+                 Dim d As List(Of String) = Drawn(f)
+                 Assert.Contains(Item(0, Color.Yellow, 5, -52.7, 47.5), d)
+                 Assert.Contains(Item(0, Color.Yellow, 5, -52.69, 47.51), d)
+                 Assert.Contains(Item(1, Color.Red, 3, -52.7, 47.5), d)
+                 Assert.DoesNotContain(Item(0, Color.Yellow, 5, -52.68, 47.52), d)
+                 f.MenuItem23.PerformClick()
+                 Dim lat, lon As Double
+                 Assert.True(UiHelper.WaitFor(Function() Drawn(f).Count > d.Count, 10000))
+                 ship.PositionAt(Date.UtcNow, lat, lon)
+                 Dim live As String() = Drawn(f).Skip(d.Count).ToArray()
+                 Dim p As String() = live(0).Split(" "c)
+                 Assert.Equal(Item(0, Color.Yellow, 5, 0, 0).Remove(10), live(0).Remove(10))
+                 Assert.Equal(lon, CDbl(p(3)), 3)
+                 Assert.Equal(lat, CDbl(p(4)), 3)
+                 Dim e As MapWinGIS.Extents = f.AxMap1.Extents
+                 Assert.Equal(lat, (e.yMin + e.yMax) / 2, 2)
+                 Assert.Equal(lon, (e.xMin + e.xMax) / 2, 2)
+                 Assert.Equal(10 * (2 - Math.Cos(lat * Math.PI / 180)) / 60, e.xMax - e.xMin, 3)
+                 Assert.True(UiHelper.WaitFor(Function() Drawn(f).Skip(d.Count).Any(Function(i) i.StartsWith("1 " & Hex(Color.Red.ToArgb And &HFFFFFF) & " 3 ")), 10000))
+                 f.MenuItem24.PerformClick()
+             End Sub,
+             Sub(dir)
+                 With SYSMOD.DataDB
+                     .ADD_SHIP_POINT(1, Today, #8:00:00 AM#, Today, #10:00:00 AM#, 47.5, -52.7, 10, 90)
+                     .ADD_SHIP_POINT(1, Today, #8:01:00 AM#, Today, #10:01:00 AM#, 47.51, -52.69, 10, 90)
+                     .ADD_SHIP_POINT(2, Today, #8:02:00 AM#, Today, #10:02:00 AM#, 47.52, -52.68, 10, 90)
+                 End With
+                 SYSMOD.SysDB.Edit_PREFS_SINGLE(PREFS_TYPE_SINGLE.MAP_SCALE, 10)
+             End Sub)
+    End Sub
+
+    ''' <summary>With the moving map the ship plot shows the view height a zoom saved as the scale.</summary>
+    <Fact>
+    Public Sub J24_MovingMap_TheZoomedViewHeightIsKeptAtTheNextShipPlot()
+        OpenWithGps(New Devices.GpsShip(47.5, -52.7, 90, 10), Sub(f, dir)
+                 ' A wide map shows the whole height the plot asks for.
+                 f.AxMap1.Dock = DockStyle.None : f.AxMap1.Size = New Size(900, 300)
+                 View(f, -53, 47, -52, 48)
+                 f.MenuItem5.PerformClick()
+                 Click(f, MouseButtons.Left, -52.5, 47.5)
+                 Dim km As Single = ViewKm(f)
+                 f.MenuItem23.PerformClick()
+                 Assert.True(UiHelper.WaitFor(Function() Math.Abs((f.AxMap1.Extents.xMin + f.AxMap1.Extents.xMax) / 2 + 52.7) < 0.01, 10000))
+                 Assert.Equal(km, ViewKm(f), 0)
+                 f.MenuItem24.PerformClick()
+             End Sub,
+             Sub(dir)
+                 SYSMOD.SysDB.Edit_PREFS_BOOLEAN(PREFS_TYPE_BOOLEAN.MAP_MOVEABLE, True)
+             End Sub)
     End Sub
 
     <Fact>
@@ -319,6 +346,26 @@ Public Class ChartJobsTests
                  Assert.Equal(Color.Green.ToArgb(), CInt(rows("DRAW_COLOR")(2)))
                  Assert.Contains(Item(1, Color.Green, 12, -52.5, 47.55), Drawn(f))
              End Sub, AddressOf Contacts)
+    End Sub
+
+    ''' <summary>Identify relabels on the map a detection saved in this run, so the next tool finds its record.</summary>
+    <Fact>
+    Public Sub J27_IdentifyContact_RelabelsADetectionSavedInThisRun()
+        Open(Sub(f, dir)
+                 MainJobsTests.Detection(f)
+                 Dim star As DataDBB.GeoRtn = SYSMOD.Destination(47.5, -52.7, 120, 5)
+                 View(f, star.Longitude - 0.1, star.Latitude - 0.1, star.Longitude + 0.1, star.Latitude + 0.1)
+                 f.MenuItem109.PerformClick()
+                 Click(f, MouseButtons.Left, star.Longitude, star.Latitude)
+                 Dim info As Whale.ContactInfo5 = Application.OpenForms.OfType(Of Whale.ContactInfo5).Single()
+                 info.TextBox24.Text = "A2"
+                 info.Close()
+                 AnswerInput("Change point size", "12")
+                 f.MenuItem108.PerformClick()
+                 Click(f, MouseButtons.Left, star.Longitude, star.Latitude)
+                 Assert.Empty(UiHelper.Messages)
+                 Assert.Equal(New Object() {"A2", 12}, {Values("SELECT * FROM ACOUSTICS", "CONTACT_ID").Single(), Values("SELECT * FROM ACOUSTICS", "PT_SIZE").Single()})
+             End Sub)
     End Sub
 
     <Fact>

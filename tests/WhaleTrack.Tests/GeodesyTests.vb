@@ -115,4 +115,15 @@ Public Class GeodesyTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The published WMM2025 test values at sea level (declination east positive, so the variation
+    ''' is its negative): 2025.0 at 80N 0E and 0N 120E, 2027.5 at 80S 240E.
+    ''' </summary>
+    <Fact>
+    Public Sub MagVar_GivesTheWorldMagneticModelDeclination()
+        Assert.InRange(SYSMOD.MagVar(80, 0, #1/1/2025#), -1.38, -1.18)
+        Assert.InRange(SYSMOD.MagVar(0, 120, #1/1/2025#), 0.06, 0.26)
+        Assert.InRange(SYSMOD.MagVar(-80, 240, #7/2/2027#), -68.59, -68.39)
+    End Sub
+
 End Class

@@ -221,7 +221,7 @@ Public Class MainJobsTests
     End Sub
 
     ''' <summary>Click A1 heard 30° to starboard of an array at 47.5 -52.7 heading 90, 120 m deep.</summary>
-    Private Shared Sub Detection(ByVal f As Whale.WhaleTrack)
+    Friend Shared Sub Detection(ByVal f As Whale.WhaleTrack)
         f.TabControl2.SelectedTab = f.TabPage4
         f.CheckBox13.Checked = True
         f.ComboBox7.Text = "Click" : f.TextBox24.Text = "A1"
@@ -389,6 +389,19 @@ Public Class MainJobsTests
                  Assert.Equal(1, GridRows(f.DataGrid1))
                  Assert.Equal("", f.TextBox1.Text)
              End Sub)
+    End Sub
+
+    ''' <summary>West of UTC the UTC date is the date of the UTC time: 21:30 on 12/15 in New York is 02:30 on 12/16.</summary>
+    <Fact>
+    Public Sub J5_SaveSighting_UtcDateIsTheDateOfTheUtcTime()
+        UiHelper.InZone("America/New_York", Sub() Open(Sub(f)
+                                                            Fill(f)
+                                                            f.TextBox42.Text = "15-Dec-26" : f.TextBox43.Text = "21:30:00" : f.TextBox36.Text = "1" : f.ComboBox8.Text = "Fin Whale"
+                                                            f.Button3.PerformClick()
+                                                            Dim r = Rows("SELECT * FROM VISUAL", "UTC_DATE", "UTC_TIME").Single()
+                                                            Assert.Equal(#12/16/2026#, CDate(r(0)))
+                                                            Assert.Equal("02:30:00", Format(r(1), "HH:mm:ss"))
+                                                        End Sub))
     End Sub
 
     ''' <summary>J5's checks, in the order they stop the save; none stores a row.</summary>

@@ -58,6 +58,19 @@ Public NotInheritable Class UiHelper
         Loop While Now < until
     End Sub
 
+    ''' <summary>Runs body with this process's local time zone set to zone (a tz database name), then restores it.</summary>
+    Public Shared Sub InZone(ByVal zone As String, ByVal body As Action)
+        Dim old As String = Environment.GetEnvironmentVariable("TZ")
+        Environment.SetEnvironmentVariable("TZ", zone)
+        TimeZoneInfo.ClearCachedData()
+        Try
+            body()
+        Finally
+            Environment.SetEnvironmentVariable("TZ", old)
+            TimeZoneInfo.ClearCachedData()
+        End Try
+    End Sub
+
     ''' <summary>On the UI thread: pumps until cond holds or timeoutMs passes; returns cond.</summary>
     Public Shared Function WaitFor(ByVal cond As Func(Of Boolean), Optional ByVal timeoutMs As Integer = 5000) As Boolean
         Dim until As Date = Now.AddMilliseconds(timeoutMs)

@@ -5,7 +5,8 @@ Namespace Whale
 ''' The settings window (main menu Options and Preferences). Parameter lists and chart layers are
 ''' written as soon as they are changed; the preferences grid is written by Save Preferences. The
 ''' main window picks the changes up on its next Activated: SYSMOD.DoUpdate reloads the layers and
-''' SYSMOD.UPDATESERVER restarts the server.
+''' SYSMOD.UPDATESERVER restarts the server. The OUTPUT_IP and ISHMAEL_IP lists are read only when
+''' the program starts.
 ''' </summary>
 Public Class Optfrm
     Inherits System.Windows.Forms.Form

@@ -485,9 +485,7 @@ Partial Public Class WhaleTrack
         Sighting_ID = CSng(TextBox36.Text)
         ' GET VISUAL SIGHTING DATA
         V_Data.Sighting_ID = Sighting_ID
-        ' ToUniversalTime uses this machine's time zone. UTCDate is local midnight converted to
-        ' UTC, so it can fall on a different day than the date part of UTCTime.
-        V_Data.UTCDate = SightingTime.Date.ToUniversalTime
+        V_Data.UTCDate = SightingTime.ToUniversalTime.Date
         V_Data.UTCTime = SightingTime.ToUniversalTime
         V_Data.LocalDate = SightingTime.Date
         V_Data.LocalTime = SightingTime
@@ -525,7 +523,7 @@ Partial Public Class WhaleTrack
 
         ' Add_Sighting returns the computed sighting position that is used for the map point
         ' below.
-        Geo_Result = DataDB.Add_Sighting(Sighting_ID, SightingTime.Date.ToUniversalTime, SightingTime.ToUniversalTime, SightingTime.Date, SightingTime, LatVesselPos, LongVesselPos, Ves_Bearing, _
+        Geo_Result = DataDB.Add_Sighting(Sighting_ID, SightingTime.ToUniversalTime.Date, SightingTime.ToUniversalTime, SightingTime.Date, SightingTime, LatVesselPos, LongVesselPos, Ves_Bearing, _
                     Speed_Vessel, CheckBox5.Checked, ComboBox2.Text, ComboBox3.Text, (Vessel_Height + Obs_EyeHeight), ComboBox4.Text, A_Param, ComboBox8.Text, ComboBox6.Text, _
                     GroupSize_Min, GroupSize_Best, GroupSize_Max, ComboBox5.Text, CSng(TextBox38.Text), CSng(TextBox37.Text), SysDB.Get_PREFS_BOOLEAN(SysDBB.PREFS_TYPE_BOOLEAN.REFRACTION), Temperature, Pressure)
         ' The selected row is remembered before the reload, and the selection moves one row past

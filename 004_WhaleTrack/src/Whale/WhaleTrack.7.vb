@@ -307,10 +307,10 @@ TheError:
             If AxMap1.CursorMode = MapWinGIS.tkCursorMode.cmZoomIn Or AxMap1.CursorMode = MapWinGIS.tkCursorMode.cmZoomOut Then
                 Dim MapExtents As MapWinGIS.Extents
                 MapExtents = AxMap1.Extents()
-                ' Scale is the north-south span of the visible extent in kilometres, measured
-                ' along the east edge from top to bottom. If the view spans 0.5° of latitude, that
-                ' is about 55.6 km.
-                distKM = Geo_Dist_Between(CType(MapExtents.xMax, Double), CType(MapExtents.yMax, Double), CType(MapExtents.xMax, Double), CType(MapExtents.yMin, Double), "km")
+                ' Scale is the north-south span of the visible extent in nautical miles (minutes
+                ' of latitude, as the moving map reads it), measured along the east edge from top
+                ' to bottom. If the view spans 0.5° of latitude, that is about 30 nmi.
+                distKM = Geo_Dist_Between(CType(MapExtents.xMax, Double), CType(MapExtents.yMax, Double), CType(MapExtents.xMax, Double), CType(MapExtents.yMin, Double), "nmi")
                 SysDB.Edit_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.MAP_SCALE, CType(distKM, Single))
                 Areaa = CType(distKM, Single)
             End If
@@ -439,7 +439,7 @@ ErrHandle:
         If AxMap1.CursorMode = MapWinGIS.tkCursorMode.cmZoomIn Or AxMap1.CursorMode = MapWinGIS.tkCursorMode.cmZoomOut Then
             Dim MapExtents As MapWinGIS.Extents
             MapExtents = AxMap1.Extents()
-            distKM = Geo_Dist_Between(CType(MapExtents.xMax, Double), CType(MapExtents.yMax, Double), CType(MapExtents.xMax, Double), CType(MapExtents.yMin, Double), "km")
+            distKM = Geo_Dist_Between(CType(MapExtents.xMax, Double), CType(MapExtents.yMax, Double), CType(MapExtents.xMax, Double), CType(MapExtents.yMin, Double), "nmi")
             SysDB.Edit_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.MAP_SCALE, CType(distKM, Single))
             Areaa = CType(distKM, Single)
         End If

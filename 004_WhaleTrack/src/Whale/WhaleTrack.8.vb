@@ -29,7 +29,7 @@ Partial Public Class WhaleTrack
             With CXt
                 ' Runs along the right edge from yMax to yMin, so this is the north-south extent
                 ' of the view.
-                ExtentX = Geo_Dist_Between(.xMax, .yMax, .xMax, .yMin, "km")
+                ExtentX = Geo_Dist_Between(.xMax, .yMax, .xMax, .yMin, "nmi")
             End With
             SysDB.Edit_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.MAP_SCALE, ExtentX)
             Areaa = ExtentX
@@ -291,8 +291,8 @@ Partial Public Class WhaleTrack
         End If
     End Sub
     ''' <summary>
-    ''' Relabels every AHand entry whose date, time, type and ID match OldAco, then redraws each one
-    ''' in its own slot under the new type and ID.
+    ''' Relabels every AHand entry whose date, time of day, type and ID match OldAco, then redraws
+    ''' each one in its own slot under the new type and ID.
     ''' </summary>
     Public Sub ChangeAHANDParam(ByVal ContactType As String, ByVal ContactID As String, ByVal OldAco As DataDBB.ACOUST_PARAM)
         Dim NewLayerHand As Integer
@@ -300,7 +300,7 @@ Partial Public Class WhaleTrack
         Dim NewAco As DataDBB.ACOUST_PARAM
         Dim ChgHand As Integer
         For ChgHand = 0 To UBound(AHand)
-            If AHand(ChgHand).AcoDate = OldAco.DateNow And AHand(ChgHand).AcoTime = OldAco.TimeNow And AHand(ChgHand).ContactType = OldAco.ContactType And AHand(ChgHand).ContactID = OldAco.ContactID Then
+            If AHand(ChgHand).AcoDate = OldAco.DateNow And AHand(ChgHand).AcoTime.TimeOfDay = OldAco.TimeNow.TimeOfDay And AHand(ChgHand).ContactType = OldAco.ContactType And AHand(ChgHand).ContactID = OldAco.ContactID Then
                 AHand(ChgHand).ContactID = ContactID
                 AHand(ChgHand).ContactType = ContactType
                 AxMap1.ClearDrawing(AHand(ChgHand).AcoHand)

@@ -27,7 +27,7 @@ Public Class ChartJobsTests
                                            f = New Whale.WhaleTrack
                                            f.Show()
                                        End If
-                                       Activate(f)
+                                       UiHelper.Activate(f)
                                        UiHelper.Messages.Clear()
                                        Try
                                            body(f, dir)
@@ -97,11 +97,6 @@ Public Class ChartJobsTests
         Return CSng(SYSMOD.Geo_Dist_Between(e.xMax, e.yMax, e.xMax, e.yMin, "km"))
     End Function
 
-    ''' <summary>Without a window manager (Xvfb) Mono raises no Activated: raise it as activation does.</summary>
-    Private Shared Sub Activate(ByVal f As Whale.WhaleTrack)
-        GetType(Form).GetMethod("OnActivated", NonPublic).Invoke(f, New Object() {EventArgs.Empty})
-    End Sub
-
     ''' <summary>Answers the next input box titled title with text and OK; the timer stays enabled till then.</summary>
     Private Shared Function AnswerInput(ByVal title As String, ByVal text As String) As Windows.Forms.Timer
         Dim t As New Windows.Forms.Timer With {.Interval = 100}
@@ -158,7 +153,7 @@ Public Class ChartJobsTests
                  SYSMOD.SysDB.ADD_MAP(gone)
                  SYSMOD.DoUpdate = True
                  UiHelper.Messages.Clear()
-                 Activate(f)
+                 UiHelper.Activate(f)
                  Assert.False(SYSMOD.DoUpdate)
                  Assert.NotEqual(-1, f.AxMap1.get_LayerHandle(0))
                  Assert.Equal(-1, f.AxMap1.get_LayerHandle(1))
@@ -444,7 +439,7 @@ Public Class ChartJobsTests
                  Assert.Equal(New Object() {6, 6, 6}, Values("SELECT * FROM ACOUSTICS", "PT_SIZE").ToArray())
                  ' LINE_TIME 0: the next tick hides every contact; then no tool asks.
                  SYSMOD.SysDB.Edit_PREFS_INTEGER(PREFS_TYPE_INTEGER.LINE_TIME, 0)
-                 Activate(f)
+                 UiHelper.Activate(f)
                  UiHelper.Pump(1500)
                  size = AnswerInput("Change point size", "12")
                  f.MenuItem108.PerformClick()

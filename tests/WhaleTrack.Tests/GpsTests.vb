@@ -28,8 +28,7 @@ Public Class GpsTests
         Environment.SetEnvironmentVariable("WHALETRACK_COM47", "127.0.0.1:" & server.Port)
         Try
             NetworkTests.Station(47099, Sub(f)
-                                            ' Without a window manager (Xvfb) Mono raises no Activated: raise it as activation does.
-                                            GetType(Form).GetMethod("OnActivated", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, New Object() {EventArgs.Empty})
+                                            UiHelper.Activate(f)
                                             body(f)
                                         End Sub,
                                  Sub(sys)

@@ -8,13 +8,12 @@ Imports WhaleTrack.SysDBB
 ''' <summary>
 ''' The main window's entry jobs (jobs.md J5-J12, J14-J21) driven through the real form as a user
 ''' runs them: typing into its boxes, clicking its buttons and menu items, answering its message
-''' boxes, then reading the rows of the data file, the grids and what AxMap1 holds. The settings file
-''' SYSDB.mdb beside WhaleTrack.exe is made first through SysDBB (as the settings window would) and
-''' the first-start prompt is answered with a new data file in a temp folder.
+''' boxes, then reading the rows of the data file, the grids and what AxMap1 holds. The window opens
+''' as NetworkTests.Station opens it, on settings made first through SysDBB (as the settings window
+''' would).
 ''' </summary>
 Public Class MainJobsTests
 
-    Private Shared ReadOnly SysFile As String = Path.Combine(Path.GetDirectoryName(GetType(Whale.WhaleTrack).Assembly.Location), "SYSDB.mdb")
     Private Shared ReadOnly Ship As New Devices.GpsShip(47.5, -52.7, 90, 10)
 
     ''' <summary>
@@ -23,41 +22,24 @@ Public Class MainJobsTests
     ''' statuses, the user parameter ICE_COVER and ship height 10 m; more can be set by prefs.
     ''' </summary>
     Private Shared Sub Open(ByVal body As Action(Of Whale.WhaleTrack), Optional ByVal prefs As Action(Of SysDBB) = Nothing)
-        Dim dir As String = Path.Combine(Path.GetTempPath(), "wt_jobs_" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(dir)
-        File.Delete(SysFile)
-        UiHelper.Reset()
-        Dim f As Whale.WhaleTrack = Nothing
-        Try
-            UiHelper.Run(Sub()
-                             Dim s As New SysDBB
-                             s.CreateSysDB(SysFile)
-                             s.OpenSysDB(SysFile)
-                             s.Edit_PREFS_SINGLE(PREFS_TYPE_SINGLE.SHIP_HEIGHT, 10)
-                             For Each p As Object() In New Object()() {
-                                     New Object() {PARA_TYPE.OBSERVERS, "Anna", PARA_TYPE.OBS_EYEHEIGHT, 1.5F}, New Object() {PARA_TYPE.OBSERVERS, "Ben"},
-                                     New Object() {PARA_TYPE.OBSERVER_LOCATION, "Port"}, New Object() {PARA_TYPE.OBSERVER_LOCATION, "Starboard"}, New Object() {PARA_TYPE.OBSERVER_LOCATION, "Bridge"},
-                                     New Object() {PARA_TYPE.VISUAL_AID, "Fujinon", PARA_TYPE.CONVERSION_FACTOR, 0.28F}, New Object() {PARA_TYPE.VISUAL_AID, "Naked eye", PARA_TYPE.CONVERSION_FACTOR, 0.0F},
-                                     New Object() {PARA_TYPE.SPECIES, "Fin Whale", PARA_TYPE.SPECIES, CSng(Color.Blue.ToArgb)}, New Object() {PARA_TYPE.CONTACT_TYPE, "Click"},
-                                     New Object() {PARA_TYPE.EFFORT_STATUS, "Searching"}, New Object() {PARA_TYPE.EFFORT_STATUS, "Resting"}, New Object() {PARA_TYPE.ENVIRONMENTAL, "ICE_COVER"}}
-                                 s.Add_PARAMETERS(p(0), p(1))
-                                 If p.Length > 2 Then s.Add_PARAMETERS(p(2), p(1), p(3))
-                             Next
-                             If prefs IsNot Nothing Then prefs(s)
-                             s.CloseSysDB()
-                             UiHelper.Answer(MsgBoxResult.Yes, Path.Combine(dir, "data.mdb"))
-                             f = New Whale.WhaleTrack
-                             f.Show()
-                             ' Without a window manager (Xvfb) Mono raises no Activated: raise it as activation does.
-                             GetType(Form).GetMethod("OnActivated", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, New Object() {EventArgs.Empty})
-                             UiHelper.Messages.Clear()
-                             body(f)
-                         End Sub)
-        Finally
-            UiHelper.Run(Sub() If f IsNot Nothing AndAlso Not f.IsDisposed Then f.Close())
-            File.Delete(SysFile)
-            Directory.Delete(dir, True)
-        End Try
+        NetworkTests.Station(47098, Sub(f)
+                                        UiHelper.Activate(f)
+                                        UiHelper.Messages.Clear()
+                                        body(f)
+                                    End Sub,
+                             Sub(s)
+                                 s.Edit_PREFS_SINGLE(PREFS_TYPE_SINGLE.SHIP_HEIGHT, 10)
+                                 For Each p As Object() In New Object()() {
+                                         New Object() {PARA_TYPE.OBSERVERS, "Anna", PARA_TYPE.OBS_EYEHEIGHT, 1.5F}, New Object() {PARA_TYPE.OBSERVERS, "Ben"},
+                                         New Object() {PARA_TYPE.OBSERVER_LOCATION, "Port"}, New Object() {PARA_TYPE.OBSERVER_LOCATION, "Starboard"}, New Object() {PARA_TYPE.OBSERVER_LOCATION, "Bridge"},
+                                         New Object() {PARA_TYPE.VISUAL_AID, "Fujinon", PARA_TYPE.CONVERSION_FACTOR, 0.28F}, New Object() {PARA_TYPE.VISUAL_AID, "Naked eye", PARA_TYPE.CONVERSION_FACTOR, 0.0F},
+                                         New Object() {PARA_TYPE.SPECIES, "Fin Whale", PARA_TYPE.SPECIES, CSng(Color.Blue.ToArgb)}, New Object() {PARA_TYPE.CONTACT_TYPE, "Click"},
+                                         New Object() {PARA_TYPE.EFFORT_STATUS, "Searching"}, New Object() {PARA_TYPE.EFFORT_STATUS, "Resting"}, New Object() {PARA_TYPE.ENVIRONMENTAL, "ICE_COVER"}}
+                                     s.Add_PARAMETERS(p(0), p(1))
+                                     If p.Length > 2 Then s.Add_PARAMETERS(p(2), p(1), p(3))
+                                 Next
+                                 If prefs IsNot Nothing Then prefs(s)
+                             End Sub)
     End Sub
 
     ''' <summary>The named columns of the data file's rows that sql selects.</summary>

@@ -11,7 +11,7 @@ Imports WhaleTrack.Whale
 ''' </summary>
 Public Class MainWindowTests
 
-    Private Shared ReadOnly SysFile As String = Path.Combine(Path.GetDirectoryName(GetType(WhaleTrack.Whale.WhaleTrack).Assembly.Location), "SYSDB.mdb")
+    Friend Shared ReadOnly SysFile As String = Path.Combine(Path.GetDirectoryName(GetType(WhaleTrack.Whale.WhaleTrack).Assembly.Location), "SYSDB.mdb")
     Private Const Prompt As String = "Data file does not exist!" & vbCrLf & "Would you like to create one?"
     Private Const UseDefault As String = "Do you want to use this database as your default database?"
 

@@ -18,9 +18,9 @@ Public Class MapTests
         Return l.Items.Cast(Of Object).Select(Function(o) CStr(o)).ToArray()
     End Function
 
-    ''' <summary>Runs body on the UI thread with fresh SysDB and DataDB files in a temp folder.</summary>
-    Private Shared Sub InTemp(ByVal body As Action(Of String))
-        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "wt_map_" & Guid.NewGuid().ToString("N"))
+    ''' <summary>Runs body on the UI thread with fresh SysDB and DataDB files in a temp folder, then closes the forms left open.</summary>
+    Friend Shared Sub InTemp(ByVal body As Action(Of String))
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "wt_tmp_" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(dir)
         UiHelper.Reset()
         Try
@@ -32,7 +32,7 @@ Public Class MapTests
                                  SYSMOD.DataDB.OpenDataDB(IO.Path.Combine(dir, "data.mdb"))
                                  body(dir)
                              Finally
-                                 For Each f As Form In Application.OpenForms.OfType(Of View_Sightings)().ToList()
+                                 For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
                                      f.Close()
                                  Next
                                  SYSMOD.DataDB.CloseDataDB()

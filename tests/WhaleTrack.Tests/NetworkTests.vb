@@ -18,14 +18,13 @@ Imports WhaleTrack.Whale
 ''' </summary>
 Public Class NetworkTests
 
-    Private Shared ReadOnly SysFile As String = Path.Combine(Path.GetDirectoryName(GetType(Whale.WhaleTrack).Assembly.Location), "SYSDB.mdb")
     Private Shared ReadOnly Host As String = Dns.GetHostName()
 
     ''' <summary>Runs body on the UI thread with the window open, its server on port; prefs and data add settings and rows first.</summary>
     Friend Shared Sub Station(ByVal port As Integer, ByVal body As Action(Of Whale.WhaleTrack), Optional ByVal prefs As Action(Of SysDBB) = Nothing, Optional ByVal data As Action(Of DataDBB) = Nothing)
         Dim dir As String = Path.Combine(Path.GetTempPath(), "wt_net_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(dir)
-        File.Delete(SysFile)
+        File.Delete(MainWindowTests.SysFile)
         UiHelper.Reset()
         Dim f As Whale.WhaleTrack = Nothing
         Try
@@ -37,8 +36,8 @@ Public Class NetworkTests
                                  data(d)
                                  d.CloseDataDB()
                              End If
-                             s.CreateSysDB(SysFile)
-                             s.OpenSysDB(SysFile)
+                             s.CreateSysDB(MainWindowTests.SysFile)
+                             s.OpenSysDB(MainWindowTests.SysFile)
                              s.Edit_PREFS_STRING(PREFS_TYPE_STRING.DATAFILE, Path.Combine(dir, "data.mdb"))
                              s.Edit_PREFS_STRING(PREFS_TYPE_STRING.SERVER_PORT, CStr(port))
                              If prefs IsNot Nothing Then prefs(s)
@@ -49,7 +48,7 @@ Public Class NetworkTests
                          End Sub)
         Finally
             UiHelper.Run(Sub() If f IsNot Nothing AndAlso Not f.IsDisposed Then f.Close())
-            File.Delete(SysFile)
+            File.Delete(MainWindowTests.SysFile)
             Directory.Delete(dir, True)
         End Try
     End Sub
@@ -363,7 +362,7 @@ Public Class NetworkTests
                 Station(47094, Sub(f)
                                    f.CheckBox1.Checked = True
                                    ' Without a window manager (Xvfb) Mono raises no Activated: raise it as activation does.
-                                   Raise(f, "OnActivated", EventArgs.Empty)
+                                   UiHelper.Activate(f)
                                    Assert.True(UiHelper.WaitFor(Function() f.TextBox62.Text = "123.5"))
                                    Assert.Equal("Ishmael: Listening", f.GroupBox14.Text)
                                    Assert.True(Has(SYSMOD.DataDB.Acoustics_Table(True, Today), 123.5F))

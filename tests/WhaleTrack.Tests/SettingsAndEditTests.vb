@@ -60,70 +60,20 @@ Public Class SettingsAndEditTests
         db.ADD_ACOUSTICS(a)
     End Sub
 
-    ''' <summary>Runs body on the UI thread with SYSMOD's settings and data files fresh in a temp folder.</summary>
-    Private Shared Sub InTemp(ByVal body As Action(Of String))
-        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "wt_opt_" & Guid.NewGuid().ToString("N"))
-        IO.Directory.CreateDirectory(dir)
-        UiHelper.Reset()
-        Try
-            UiHelper.Run(Sub()
-                             Try
-                                 SysDB.CreateSysDB(IO.Path.Combine(dir, "SYSDB.mdb"))
-                                 SysDB.OpenSysDB(IO.Path.Combine(dir, "SYSDB.mdb"))
-                                 DataDB.CreateDataDB(IO.Path.Combine(dir, "data.mdb"))
-                                 DataDB.OpenDataDB(IO.Path.Combine(dir, "data.mdb"))
-                                 body(dir)
-                             Finally
-                                 For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                     f.Close()
-                                 Next
-                                 DataDB.CloseDataDB()
-                                 SysDB.CloseSysDB()
-                             End Try
-                         End Sub)
-        Finally
-            IO.Directory.Delete(dir, True)
-        End Try
-    End Sub
-
     ''' <summary>
-    ''' Runs body with the main window open: a fresh settings file beside the program (the one
-    ''' WhaleTrack_Load opens) names a fresh data file seeded for today, and a free server port.
+    ''' Runs body with the main window open (NetworkTests.Station) on a data file seeded for today
+    ''' and a free server port; body gets the data file's folder. Forms body leaves open are closed.
     ''' </summary>
     Private Shared Sub WithMain(ByVal body As Action(Of Whale.WhaleTrack, String))
-        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "wt_opt_" & Guid.NewGuid().ToString("N"))
-        Dim sysFile As String = IO.Path.Combine(CStr(Glob("APPPATH")), "SYSDB.mdb")
-        IO.Directory.CreateDirectory(dir)
-        IO.File.Delete(sysFile)
-        UiHelper.Reset()
-        Try
-            UiHelper.Run(Sub()
-                             Dim s As New SysDBB
-                             s.CreateSysDB(sysFile)
-                             s.OpenSysDB(sysFile)
-                             s.Edit_PREFS_STRING(SysDBB.PREFS_TYPE_STRING.DATAFILE, IO.Path.Combine(dir, "data.mdb"))
-                             s.Edit_PREFS_STRING(SysDBB.PREFS_TYPE_STRING.SERVER_PORT, CStr(FreePort()))
-                             s.CloseSysDB()
-                             Dim db As New DataDBB
-                             db.CreateDataDB(IO.Path.Combine(dir, "data.mdb"))
-                             db.OpenDataDB(IO.Path.Combine(dir, "data.mdb"))
-                             Seed(db, Today)
-                             db.CloseDataDB()
-                             Dim m As New Whale.WhaleTrack
-                             Try
-                                 m.Show()
-                                 body(m, dir)
-                             Finally
-                                 For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                     If f IsNot m Then f.Close()
-                                 Next
-                                 m.Close()
-                             End Try
-                         End Sub)
-        Finally
-            IO.File.Delete(sysFile)
-            IO.Directory.Delete(dir, True)
-        End Try
+        NetworkTests.Station(FreePort(), Sub(m)
+                                             Try
+                                                 body(m, IO.Path.GetDirectoryName(SysDB.Get_PREFS_STRING(SysDBB.PREFS_TYPE_STRING.DATAFILE)))
+                                             Finally
+                                                 For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                                     If f IsNot m Then f.Close()
+                                                 Next
+                                             End Try
+                                         End Sub, data:=Sub(db) Seed(db, Today))
     End Sub
 
     Private Shared Function FreePort() As Integer
@@ -228,8 +178,7 @@ Public Class SettingsAndEditTests
                      Assert.Equal(0, SysDB.GET_MAP_FEATURE(layer))
                      Assert.True(CBool(Glob("DoUpdate")) And CBool(Glob("UPDATESERVER")))
                      o.Close()
-                     ' Xvfb has no window manager to activate the window, so Activated is raised directly.
-                     GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(m, New Object() {EventArgs.Empty})
+                     UiHelper.Activate(m)
                      Assert.False(CBool(Glob("DoUpdate")) Or CBool(Glob("UPDATESERVER")))
                      Assert.Contains("Orca", Ctl(Of ComboBox)(m, "ComboBox8").Items.Cast(Of String))
                      Assert.Contains("Ann", Ctl(Of ComboBox)(m, "ComboBox2").Items.Cast(Of String))
@@ -246,7 +195,7 @@ Public Class SettingsAndEditTests
     ''' </summary>
     <Fact>
     Public Sub Options_ChecksEntries_AndSavesNoPreferenceWhenOneIsBad()
-        InTemp(Sub(dir)
+        MapTests.InTemp(Sub(dir)
                    SysMod.GetField("UPDATESERVER").SetValue(Nothing, False)
                    Dim o As New Whale.Optfrm
                    o.Show()
@@ -274,7 +223,7 @@ Public Class SettingsAndEditTests
     ''' </summary>
     <Fact>
     Public Sub ViewData_ListsDatesTypesAndIds_AndShowsEachGrid()
-        InTemp(Sub(dir)
+        MapTests.InTemp(Sub(dir)
                    Seed(DataDB(), D)
                    ' The same contact type on the next day.
                    Dim a As DataDBB.ACOUST_PARAM = DataDB.Get_Acoustics(D, #10:04:00 AM#, "7", "Sperm")
@@ -304,7 +253,7 @@ Public Class SettingsAndEditTests
     ''' <summary>J56: each kind edited and deleted from View_Data's grids for a chosen date.</summary>
     <Fact>
     Public Sub ViewData_EditsAndDeletesEachKind()
-        InTemp(Sub(dir)
+        MapTests.InTemp(Sub(dir)
                    Seed(DataDB(), D)
                    Dim f As New Whale.View_Data
                    f.Show()

@@ -58,6 +58,11 @@ Public NotInheritable Class UiHelper
         Loop While Now < until
     End Sub
 
+    ''' <summary>Without a window manager (Xvfb) Mono raises no Activated: raises it as activation does.</summary>
+    Public Shared Sub Activate(ByVal f As Form)
+        GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f, New Object() {EventArgs.Empty})
+    End Sub
+
     ''' <summary>Runs body with this process's local time zone set to zone (a tz database name), then restores it.</summary>
     Public Shared Sub InZone(ByVal zone As String, ByVal body As Action)
         Dim old As String = Environment.GetEnvironmentVariable("TZ")

@@ -267,8 +267,9 @@ Public Class MainJobsTests
                  Dim lat, lon As Double
                  Ship.PositionAt(now.AddSeconds(-100), lat, lon)
                  Assert.True(UiHelper.WaitFor(Function() f.TextBox58.Text <> "", 5000))
-                 Assert.Equal(lat, CDbl(f.TextBox58.Text), 5)
-                 Assert.Equal(lon, CDbl(f.TextBox59.Text), 5)
+                 ' NMEA carries minutes to 4 decimals (2e-6°), so the fix is compared within 1e-5°.
+                 Assert.InRange(CDbl(f.TextBox58.Text), lat - 0.00001, lat + 0.00001)
+                 Assert.InRange(CDbl(f.TextBox59.Text), lon - 0.00001, lon + 0.00001)
                  Assert.Contains(Map(f, False), Function(i) i.StartsWith("1 " & Format(lon, "0.0000")) AndAlso i.EndsWith(CStr(Color.Green.ToArgb)))
              End Sub, Sub(s) s.Edit_PREFS_BOOLEAN(PREFS_TYPE_BOOLEAN.SHOW_ARRAY, True))
     End Sub

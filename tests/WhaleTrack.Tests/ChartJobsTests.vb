@@ -215,7 +215,7 @@ Public Class ChartJobsTests
                  Dim e As MapWinGIS.Extents = f.AxMap1.Extents
                  Assert.Equal(lat, (e.yMin + e.yMax) / 2, 2)
                  Assert.Equal(lon, (e.xMin + e.xMax) / 2, 2)
-                 Assert.Equal(10 * (2 - Math.Cos(lat * Math.PI / 180)) / 60, e.xMax - e.xMin, 3)
+                 Assert.Equal(10 / 60, e.yMax - e.yMin, 3)
                  Assert.True(UiHelper.WaitFor(Function() Drawn(f).Skip(d.Count).Any(Function(i) i.StartsWith("1 " & Hex(Color.Red.ToArgb And &HFFFFFF) & " 3 ")), 10000))
                  f.MenuItem24.PerformClick()
              End Sub,
@@ -233,8 +233,6 @@ Public Class ChartJobsTests
     <Fact>
     Public Sub J24_MovingMap_TheZoomedViewHeightIsKeptAtTheNextShipPlot()
         OpenWithGps(New Devices.GpsShip(47.5, -52.7, 90, 10), Sub(f, dir)
-                 ' A wide map shows the whole height the plot asks for.
-                 f.AxMap1.Dock = DockStyle.None : f.AxMap1.Size = New Size(900, 300)
                  View(f, -53, 47, -52, 48)
                  f.MenuItem5.PerformClick()
                  Click(f, MouseButtons.Left, -52.5, 47.5)

@@ -307,11 +307,10 @@ Partial Public Class WhaleTrack
                        "     Speed: " & GpsReceiver.Speed.ToKnots().ToString("0.0") & " kts      Bearing: " & CurHeadd.ToString("000.0") & "°     Scale: " & DistanceScale.ToString("0.0") & " km"
         If FirstGPSPt Then
             ' Builds the first chart window around the ship. The half-height is Areaa/2/60 degrees
-            ' of latitude. The half-width is scaled by (2 - cos(lat)), which is 1 at the equator
-            ' and 2 at the poles. Example: Areaa = 10 at 60° gives cos = 0.5, a half-width of
-            ' 10*1.5/2/60 = 0.125° and a half-height of 0.0833°.
-            MidShipLong = GpsReceiver.Position.Longitude.DecimalDegrees + Areaa * (2 - Math.Cos(ConvertDecToRad(GpsReceiver.Position.Latitude.DecimalDegrees))) / 2 / 60
-            WestExtent = GpsReceiver.Position.Longitude.DecimalDegrees - Areaa * (2 - Math.Cos(ConvertDecToRad(GpsReceiver.Position.Latitude.DecimalDegrees))) / 2 / 60
+            ' of latitude. The half-width is that times the map's own shape (width / height), so
+            ' the map shows the box as it is and keeps its height.
+            MidShipLong = GpsReceiver.Position.Longitude.DecimalDegrees + Areaa * (AxMap1.Width / AxMap1.Height) / 2 / 60
+            WestExtent = GpsReceiver.Position.Longitude.DecimalDegrees - Areaa * (AxMap1.Width / AxMap1.Height) / 2 / 60
             NorthExtent = GpsReceiver.Position.Latitude.DecimalDegrees + Areaa / 2 / 60
             SouthExtent = GpsReceiver.Position.Latitude.DecimalDegrees - Areaa / 2 / 60
             ' A bound of exactly zero skips the recentre. FirstGPSPt is still cleared below, so
@@ -383,8 +382,8 @@ Partial Public Class WhaleTrack
             Label88.Text = "Latitude: " & GpsReceiver.Position.Latitude.DecimalDegrees.ToString("0.00000") & "    Longitude: " & GpsReceiver.Position.Longitude.DecimalDegrees.ToString("0.00000") & _
                            "     Speed: " & GpsReceiver.Speed.ToKnots().ToString("0.0") & " kts      Bearing: " & CurHeadd.ToString("000.0") & "°     Scale: " & DistanceScale.ToString("0.0") & " km"
             If FirstGPSPt Then
-                MidShipLong = GpsReceiver.Position.Longitude.DecimalDegrees + Areaa * (2 - Math.Cos(ConvertDecToRad(GpsReceiver.Position.Latitude.DecimalDegrees))) / 2 / 60
-                WestExtent = GpsReceiver.Position.Longitude.DecimalDegrees - Areaa * (2 - Math.Cos(ConvertDecToRad(GpsReceiver.Position.Latitude.DecimalDegrees))) / 2 / 60
+                MidShipLong = GpsReceiver.Position.Longitude.DecimalDegrees + Areaa * (AxMap1.Width / AxMap1.Height) / 2 / 60
+                WestExtent = GpsReceiver.Position.Longitude.DecimalDegrees - Areaa * (AxMap1.Width / AxMap1.Height) / 2 / 60
                 NorthExtent = GpsReceiver.Position.Latitude.DecimalDegrees + Areaa / 2 / 60
                 SouthExtent = GpsReceiver.Position.Latitude.DecimalDegrees - Areaa / 2 / 60
                 If WestExtent <> 0 And MidShipLong <> 0 Then

@@ -278,11 +278,11 @@ Partial Public Class WhaleTrack
                     AxMap1.DrawPoint(LongG, Latt, 5, ShipCL)
 
                     ' Areaa is halved and divided by 60 to give a half-size in degrees. With Areaa
-                    ' = 10 that is 0.0833. The bound scaled by (2 - cos lat) grows with latitude:
-                    ' at 60 degrees the factor is 1.5, giving 0.125.
+                    ' = 10 that is 0.0833. The half-width is that times the map's own shape
+                    ' (width / height), so the map shows the box as it is and keeps its height.
                     If MovingShip Then
-                        NewLat = LongG + (Areaa * (2 - Math.Cos(SYSMOD.ConvertDecToRad(Latt))) / 2 / 60)
-                        MinLat = LongG - (Areaa * (2 - Math.Cos(SYSMOD.ConvertDecToRad(Latt))) / 2 / 60)
+                        NewLat = LongG + (Areaa * (AxMap1.Width / AxMap1.Height) / 2 / 60)
+                        MinLat = LongG - (Areaa * (AxMap1.Width / AxMap1.Height) / 2 / 60)
                         NeWLong = Latt + (Areaa / 2 / 60)
                         MinLong = Latt - (Areaa / 2 / 60)
                         If MinLat <> 0 And NewLat <> 0 Then

@@ -17,10 +17,10 @@ Public Class ChartJobsTests
     Private Const NonPublic As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
 
     ''' <summary>Runs body on the window, started again after seed (when given) wrote settings and data.</summary>
-    Private Shared Sub Open(ByVal body As Action(Of Whale.WhaleTrack, String), Optional ByVal seed As Action(Of String) = Nothing)
+    Private Shared Sub Open(ByVal body As Action(Of Whale.WhaleTrack, String), Optional ByVal seed As Action(Of String) = Nothing, Optional ByVal hour As Integer = 12)
         ' Detections are timed minutes back from the time of day and age out by it, so the window
-        ' runs in a zone where it is about noon, whatever the hour.
-        UiHelper.InZone("Etc/GMT" & (Date.UtcNow.Hour - 12).ToString("+0;-0"), Sub() MainWindowTests.WithWindow(Sub(f, dir)
+        ' runs in a zone where the local hour is hour (about noon), whatever the hour.
+        UiHelper.InZone("Etc/GMT" & ((Date.UtcNow.Hour - hour + 36) Mod 24 - 12).ToString("+0;-0"), Sub() MainWindowTests.WithWindow(Sub(f, dir)
                                        If seed IsNot Nothing Then
                                            seed(dir)
                                            f.Close()
@@ -280,6 +280,22 @@ Public Class ChartJobsTests
                  Next
                  Contacts(dir)
              End Sub)
+    End Sub
+
+    ''' <summary>In the first LINE_TIME of the day the clock's age-out pass keeps today's detections and track.</summary>
+    <Fact>
+    Public Sub J25_JustAfterMidnight_TodaysContactsStayDrawnAfterTheAgeOutPass()
+        Open(Sub(f, dir)
+                 UiHelper.Pump(1500)
+                 Dim d As List(Of String) = Drawn(f)
+                 Assert.Contains(Item(1, Color.Magenta, 6, -52.6, 47.6), d)
+                 Assert.Contains(Item(1, Color.Magenta, 2, -52.6, 47.6), d)
+             End Sub,
+             Sub(dir)
+                 SYSMOD.SysDB.Edit_PREFS_INTEGER(PREFS_TYPE_INTEGER.LINE_TIME, 10800)
+                 Detection("A", 0, 47.6, -52.6, True)
+                 Detection("A", 0, 47.61, -52.58, True)
+             End Sub, 0)
     End Sub
 
     <Fact>

@@ -108,13 +108,14 @@ Partial Public Class WhaleTrack
 
         ' Clears acoustic bearing lines older than AcoustLineTime. For a line dated today, the
         ' cutoff is the current time of day minus AcoustLineTime. For example, with AcoustLineTime
-        ' 00:30:00 at 10:00:00 the cutoff is 09:30:00, so a line timed 09:20:00 is cleared.
+        ' 00:30:00 at 10:00:00 the cutoff is 09:30:00, so a line timed 09:20:00 is cleared. Before
+        ' AcoustLineTime has passed in the day the cutoff is midnight.
         For h = 0 To UBound(AHand)
             ' Only an AcoDate equal to midnight today counts as today. Any time part in AcoDate
             ' sends the line to the other-day branch.
             If DateTime.Compare(AHand(h).AcoDate, Today) = 0 Then
                 dtimeA = CDate(Format(AHand(h).AcoTime, "HH:mm:ss"))
-                dtimeB = CDate(Format(DateTime.FromOADate(TimeOfDay.ToOADate - AcoustLineTime.ToOADate), "HH:mm:ss"))
+                dtimeB = CDate(Format(DateTime.FromOADate(Math.Max(0, TimeOfDay.ToOADate - AcoustLineTime.ToOADate)), "HH:mm:ss"))
                 If DateTime.Compare(dtimeB, dtimeA) > 0 Then
                     If AHand(h).IsShown Then
                         AxMap1.ClearDrawing(AHand(h).AcoHand)
@@ -137,7 +138,7 @@ Partial Public Class WhaleTrack
             For h = 0 To UBound(TrackHand(n).Hand)
                 If DateTime.Compare(TrackHand(n).Hand(h).AcoDate, Today) = 0 Then
                     dtimeA = CDate(Format(TrackHand(n).Hand(h).AcoTime, "HH:mm:ss"))
-                    dtimeB = CDate(Format(DateTime.FromOADate(TimeOfDay.ToOADate - AcoustLineTime.ToOADate), "HH:mm:ss"))
+                    dtimeB = CDate(Format(DateTime.FromOADate(Math.Max(0, TimeOfDay.ToOADate - AcoustLineTime.ToOADate)), "HH:mm:ss"))
                     If DateTime.Compare(dtimeB, dtimeA) > 0 Then
                         If TrackHand(n).Hand(h).IsShown Then
                             AxMap1.ClearDrawing(TrackHand(n).Hand(h).AcoHand)

@@ -404,13 +404,14 @@ Partial Public Class WhaleTrack
 
 
 ' Cut-off is the current time of day minus AcoustLineTime. At 14:30:00 with 00:20:00 the cut-off
-' is 14:10:00, and a segment at 14:05:00 is hidden.
+' is 14:10:00, and a segment at 14:05:00 is hidden. Before AcoustLineTime has passed in the day
+' the cut-off is midnight.
 TimeComparison:
         For i = 0 To UBound(TrackHand)
             For j = 0 To UBound(TrackHand(i).Hand)
                 If TrackHand(i).Hand(j).AcoDate = Today Then
                     i1 = Format(TrackHand(i).Hand(j).AcoTime, "HH:mm:ss")
-                    j1 = Format(DateTime.FromOADate(TimeOfDay.ToOADate - AcoustLineTime.ToOADate), "HH:mm:ss")
+                    j1 = Format(DateTime.FromOADate(Math.Max(0, TimeOfDay.ToOADate - AcoustLineTime.ToOADate)), "HH:mm:ss")
                     If j1 > i1 Then
                         ' Hidden segments are not shown again by this routine.
                         If TrackHand(i).Hand(j).IsShown Then

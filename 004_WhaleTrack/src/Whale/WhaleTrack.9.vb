@@ -98,12 +98,13 @@ Partial Public Class WhaleTrack
 
         ' Age-out pass. For fixes dated today the cutoff is the time of day minus AcoustLineTime.
         ' With a window of 00:30:00 at 14:00:00 the cutoff is 13:30:00, and a segment stamped
-        ' 13:20:00 is cleared. Only the time of day is compared.
+        ' 13:20:00 is cleared. Only the time of day is compared. Before AcoustLineTime has passed
+        ' in the day the cutoff is midnight.
         For I = 0 To UBound(TrackHand)
             For k = 0 To UBound(TrackHand(I).Hand)
                 If (TrackHand(I).Hand(k).AcoDate = Today) Then
                     AcoustTime = CDate(Format(TrackHand(I).Hand(k).AcoTime, "HH:mm:ss"))
-                    TmpDate = CDate(Format(Date.FromOADate(TimeOfDay.ToOADate - AcoustLineTime.ToOADate), "HH:mm:ss"))
+                    TmpDate = CDate(Format(Date.FromOADate(Math.Max(0, TimeOfDay.ToOADate - AcoustLineTime.ToOADate)), "HH:mm:ss"))
                     If TmpDate > AcoustTime Then
                         ' IsShown makes sure each handle is cleared only once across repeated
                         ' passes.
@@ -229,7 +230,7 @@ Partial Public Class WhaleTrack
         For i = 0 To UBound(AHand)
             If (AHand(i).AcoDate = Today) Then
                 AcoustTime = CDate(Format(AHand(i).AcoTime, "HH:mm:ss"))
-                TmpDate = CDate(Format(Date.FromOADate(TimeOfDay.ToOADate - AcoustLineTime.ToOADate), "HH:mm:ss"))
+                TmpDate = CDate(Format(Date.FromOADate(Math.Max(0, TimeOfDay.ToOADate - AcoustLineTime.ToOADate)), "HH:mm:ss"))
                 If TmpDate > AcoustTime Then
                     If AHand(i).IsShown = True Then
                         AxMap1.ClearDrawing(AHand(i).AcoHand)

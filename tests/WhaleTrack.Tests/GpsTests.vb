@@ -22,7 +22,7 @@ Public Class GpsTests
     End Function
 
     ''' <summary>Runs body on the UI thread with the main window open (NetworkTests.Station), the GPS stand-in on COM47.</summary>
-    Private Shared Sub WithMainWindow(ByVal body As Action(Of Whale.WhaleTrack))
+    Private Shared Sub WithMainWindow(ByVal body As Action(Of Whale.WhaleTrack), Optional ByVal prefs As Action(Of SysDBB) = Nothing)
         Ship = New Devices.GpsShip(47.5, -52.7, Course, Knots)
         Dim server As Devices.LineServer = Devices.Gps.Start(0, Ship, 200)
         Environment.SetEnvironmentVariable("WHALETRACK_COM47", "127.0.0.1:" & server.Port)
@@ -36,6 +36,7 @@ Public Class GpsTests
                                      sys.Edit_PREFS_INTEGER(PREFS_TYPE_INTEGER.SHIP_LOG_TIME, 1)
                                      sys.Edit_PREFS_SINGLE(PREFS_TYPE_SINGLE.SHIP_PLOT_MS, 0.5)
                                      sys.Edit_PREFS_BOOLEAN(PREFS_TYPE_BOOLEAN.SYNC_TIME, True)
+                                     If prefs IsNot Nothing Then prefs(sys)
                                  End Sub)
         Finally
             server.Dispose()
@@ -127,15 +128,22 @@ Public Class GpsTests
                        End Sub)
     End Sub
 
-    ''' <summary>J34: at a sync minute (11, not 06) the clock is set; the setter's failure reaches the log through ErrorOccurred.</summary>
+    ''' <summary>J34: at a sync minute (11, not 06) the clock is given the GPS time, and a connected Ishmael one UTC update.</summary>
     <Fact>
-    Public Sub UtcChange_AtSyncMinute_ReportsTheClockSetterError()
-        WithMainWindow(Sub(f)
-                           f.Incoming_GPS_Sentence(Devices.GpsShip.Line("GPRMC,100600.00,A,4730.0000,N,05242.0000,W,10.0,45.0,151226,,,A").TrimEnd())
-                           Assert.DoesNotContain(Log(f), Function(l) l.StartsWith("ERROR:"))
-                           f.Incoming_GPS_Sentence(Devices.GpsShip.Line("GPRMC,101100.00,A,4730.0000,N,05242.0000,W,10.0,45.0,151226,,,A").TrimEnd())
-                           Assert.Contains(Log(f), Function(l) l.StartsWith("ERROR:") AndAlso l.Contains("PlatformNotSupportedException"))
-                       End Sub)
+    Public Sub UtcChange_AtSyncMinute_SetsTheClockAndSendsIshmaelOneUtcUpdate()
+        Using ish As New Devices.IshmaelHost(0)
+            WithMainWindow(Sub(f)
+                               Assert.True(UiHelper.WaitFor(Function() SYSMOD.IshIPs(0).Connected))
+                               For Each t As String In {"100600", "101100", "101101"}
+                                   f.Incoming_GPS_Sentence(Devices.GpsShip.Line("GPRMC," & t & ".00,A,4730.0000,N,05242.0000,W,10.0,45.0,151226,,,A").TrimEnd())
+                                   If t = "101100" Then Assert.Equal(New Date(2026, 12, 15, 10, 11, 0, DateTimeKind.Utc).ToLocalTime.TimeOfDay, PcClock.SetTime.TimeOfDay)
+                               Next
+                               Assert.True(UiHelper.WaitFor(Function() ish.Log.Any(Function(l) l.StartsWith("UTCUpdate;"))))
+                               UiHelper.Pump(500)
+                               Assert.Single(ish.Log, Function(l) l.StartsWith("UTCUpdate;"))
+                               Assert.DoesNotContain(Log(f), Function(l) l.StartsWith("ERROR:"))
+                           End Sub, Sub(s) s.Add_PARAMETERS(PARA_TYPE.ISHMAEL_IP, "127.0.0.1:" & ish.Port))
+        End Using
     End Sub
 
 End Class

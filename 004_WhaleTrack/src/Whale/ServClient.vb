@@ -161,7 +161,7 @@ Public Class ServClient
                         Exit Do
                     End If
                 Catch ex As Exception
-                    ListBox1.Items.Add("READ ERROR " & ex.ToString)
+                    AddToLog("READ ERROR " & ex.ToString)
                     If Not stm.Connected Then
                         Exit Do 'Close this thread
                     End If
@@ -183,7 +183,7 @@ Public Class ServClient
         Dim tSock As ClientData = ISHdataHolder(inRealID)
         On Error GoTo skip
         If inStr <> "" Then
-            ListBox1.Items.Add("Ishmael Received - " & inStr & " FROM " & tSock.IP & ":" & tSock.Port)
+            AddToLog("Ishmael Received - " & inStr & " FROM " & tSock.IP & ":" & tSock.Port)
             'Split string into array
             Dim strlist() As String = Split(inStr, Delim)
 
@@ -329,7 +329,7 @@ skip:
     ''' </summary>
     Public Sub OnThreadException(ByVal sender As Object, ByVal t As ThreadExceptionEventArgs)
         Try
-            ListBox1.Items.Add("Thread Exception: " & t.Exception.ToString)
+            AddToLog("Thread Exception: " & t.Exception.ToString)
         Catch
             Try
             Finally
@@ -373,7 +373,7 @@ skip:
                     tThrd = Nothing
                 End If
             Catch ex As Threading.ThreadAbortException
-                ListBox1.Items.Add(ex.ToString)
+                AddToLog(ex.ToString)
             Catch ex As Exception
                 MsgBox(ex.ToString)
             End Try
@@ -468,7 +468,7 @@ skip:
         ' SERVER_PORT throws here when the string is converted.
         ServLsn = New TcpListener(System.Net.IPAddress.Parse(inIPAdd), MyPort)
         ServLsn.Start()
-        ListBox1.Items.Add("Server Listening at: " & ServLsn.LocalEndpoint.ToString)
+        AddToLog("Server Listening at: " & ServLsn.LocalEndpoint.ToString)
         UpdateServerStatus("Listening...")
         ServThd = New Thread(New ThreadStart(AddressOf WaitingForClient))
         ServThd.Name = "SERVTHREAD"
@@ -562,7 +562,7 @@ skip:
                         Exit Do
                     End If
                 Catch ex As Exception
-                    ListBox1.Items.Add("READ ERROR " & ex.ToString)
+                    AddToLog("READ ERROR " & ex.ToString)
                     ' A read error ends the loop only when the socket has dropped; otherwise
                     ' reading continues.
                     If Not tSocket.Connected Then
@@ -604,7 +604,7 @@ skip:
         On Error GoTo skip
         UpdateServerStatus("Processing")
         If inStr <> "" Then
-            ListBox1.Items.Add("Received - " & inStr & " FROM " & tSock.IP & ":" & tSock.Port)
+            AddToLog("Received - " & inStr & " FROM " & tSock.IP & ":" & tSock.Port)
             'Split string into array
             Dim strlist() As String = Split(inStr, Delim)
 
@@ -617,11 +617,11 @@ skip:
                     tSock.Name = strlist(1)
                     tSock.IP = MyIP
                     tSock.Port = strlist(2)
-                    ListBox1.Items.Add("Client " & tSock.Name & " connected at " & tSock.IP & ":" & tSock.Port)
+                    AddToLog("Client " & tSock.Name & " connected at " & tSock.IP & ":" & tSock.Port)
                     outString = "connected" & Delim & MyIP & ":" & MyPort & Delim & MyIPName & Delim & EndStr
                     CheckTheServers() 'start server connections
                 Case "chat"
-                    ListBox1.Items.Add(strlist(1) & "> " & strlist(2))
+                    AddToLog(strlist(1) & "> " & strlist(2))
                     WT_II.AddToChat(strlist(1), strlist(2))
                 Case "disconnected"
                     Dim Hostport() As String = Split(strlist(1), " ")
@@ -840,7 +840,7 @@ skip:
         Catch ex As Exception
             SyncLock Me
                 UpdateServerStatus("Close Thread Error: " & ex.Message)
-                ListBox1.Items.Add("Client Disconnected")
+                AddToLog("Client Disconnected")
                 ' This is the only place an entry leaves dataHolder. When ReadSocket closes its
                 ' own entry, the Abort above throws on that thread and lands here.
                 dataHolder.Remove(realId)
@@ -874,7 +874,7 @@ skip:
         ' tName holds the index set by CheckTheServers or Try_Connect. With Option Strict Off, the
         ' string converts to the array index.
         Servs(tName).structSocket = New TcpClient
-        ListBox1.Items.Add("Attempting connection to: " & Servs(tName).IP & ":" & Servs(tName).Port)
+        AddToLog("Attempting connection to: " & Servs(tName).IP & ":" & Servs(tName).Port)
         Try
             Servs(tName).structSocket.Connect(Servs(tName).IP, Servs(tName).Port)
             ' The handshake sends the host name and this entry's configured port. The peer's
@@ -886,7 +886,7 @@ skip:
             connceted = True
         Catch ex As Exception
             SyncLock (tThrd)
-                ListBox1.Items.Add("Connection to " & Servs(tName).IP & ":" & Servs(tName).Port & " failed!")
+                AddToLog("Connection to " & Servs(tName).IP & ":" & Servs(tName).Port & " failed!")
             End SyncLock
         End Try
         Dim inInt As Integer = CInt(tName)
@@ -899,7 +899,7 @@ skip:
                     Dim serverString As String = System.Text.Encoding.ASCII.GetString(serverStr)
                     ReadServers(serverString, inInt)
                 Catch ex As Exception
-                    ListBox1.Items.Add(ex.ToString)
+                    AddToLog(ex.ToString)
                     Exit Do
                 End Try
             Loop
@@ -912,7 +912,7 @@ skip:
         Dim strlist() As String = Split(inStr, Delim)
         Select Case LCase(strlist(0))
             Case "connected"
-                ListBox1.Items.Add(strlist(2) & " reporting connected!")
+                AddToLog(strlist(2) & " reporting connected!")
                 Dim tIp() As String = Split(strlist(1), ":")
                 ' The reported ip:port must equal this entry's configured IP and Port as strings.
                 ' A peer that reports its address in another form is logged but stays unconnected.
@@ -922,7 +922,7 @@ skip:
                 End If
                 DoTUpdate = True
             Case "disconnected"
-                ListBox1.Items.Add(Servs(inID).Name & " requesting disconnection!")
+                AddToLog(Servs(inID).Name & " requesting disconnection!")
                 Servs(inID).Connected = False
                 ' This runs on the entry's own reader thread, so CloseServThread's Abort ends it,
                 ' and StartClient's closing lines are not reached.
@@ -937,7 +937,7 @@ skip:
         '"chat" & Delim & "inIPName" & Delim & "inChat" deliM tcr
         Dim tStr As String = "chat" & Delim & inIPName & Delim & inChat & Delim & tcr
         SendStringToAllClients(tStr, "CHAT")
-        ListBox1.Items.Add(inIPName & "> " & inChat)
+        AddToLog(inIPName & "> " & inChat)
     End Function
 
     Public Function Send_Visual_To_Clients(ByVal inVisual As DataDBB.Visual_Dataa)
@@ -956,7 +956,7 @@ skip:
         inVisual.Behavior & Delim & inVisual.Reticles & Delim & inVisual.Bearing_Relative & Delim & _
          inVisual.Temperature & Delim & inVisual.Pressure & Delim & tcr
         SendStringToAllClients(tStr, "VISUAL")
-        ListBox1.Items.Add("Sent Visual To clients!")
+        AddToLog("Sent Visual To clients!")
     End Function
 
     Public Function Send_Acoustics_To_Clients(ByVal inAcoustic As DataDBB.ACOUST_PARAM)
@@ -976,7 +976,7 @@ skip:
         inAcoustic.IshPosY & Delim & inAcoustic.IshPosZ & Delim & inAcoustic.PTSize & Delim & inAcoustic.Track & Delim & _
         inAcoustic.TrackPort & Delim & inAcoustic.Phones_Dimensions & Delim & inAcoustic.Phones_Number & Delim & Phones_To_String(inAcoustic) & Delim & tcr
         SendStringToAllClients(tStr, "ACOUSTICS")
-        ListBox1.Items.Add("Sent Acoustics To clients!")
+        AddToLog("Sent Acoustics To clients!")
     End Function
 
     Public Function Send_EstPos_To_Clients(ByVal inEstPos As DataDBB.EstPos)
@@ -987,7 +987,7 @@ skip:
             inEstPos.Ship_Heading & Delim & inEstPos.Ship_Speed & Delim & inEstPos.BearingTOShip & Delim & _
             inEstPos.Ship_Distance & Delim & tcr
         SendStringToAllClients(tStr, "ESTPOS")
-        ListBox1.Items.Add("Sent Estimated Position To clients!")
+        AddToLog("Sent Estimated Position To clients!")
     End Function
 
     Public Function Send_Comment_To_Clients(ByVal inComment As DataDBB.Comment_Data)
@@ -996,7 +996,7 @@ skip:
         Dim tStr As String = "comments" & Delim & inComment.UTC_Date & Delim & inComment.UTC_Time & Delim & _
             inComment.Local_Date & Delim & inComment.Local_Time & Delim & inComment.Comment & Delim & tcr
         SendStringToAllClients(tStr, "COMMENTS")
-        ListBox1.Items.Add("Sent Estimated Position To clients!")
+        AddToLog("Sent Estimated Position To clients!")
     End Function
 
     Public Function Send_Effort_To_Clients(ByVal inEffort As DataDBB.Effort_Data)
@@ -1004,7 +1004,7 @@ skip:
         Dim tStr As String = "efforts" & Delim & inEffort.UTC_Date & Delim & inEffort.UTC_Time & Delim & _
             inEffort.Local_Date & Delim & inEffort.Local_Time & Delim & inEffort.Effort_Msg & Delim & tcr
         SendStringToAllClients(tStr, "EFFORTS")
-        ListBox1.Items.Add("Sent Effort To clients!")
+        AddToLog("Sent Effort To clients!")
     End Function
 
     Public Function Send_Environmental_To_Clients(ByVal inENV As DataDBB.Env_Data)
@@ -1021,7 +1021,7 @@ skip:
         Next
         tStr += tcr
         SendStringToAllClients(tStr, "ENV")
-        ListBox1.Items.Add("Sent Environmental To clients!")
+        AddToLog("Sent Environmental To clients!")
     End Function
 
     Public Function Send_GPSSTRING_To_Clients(ByVal inGPSString As String)
@@ -1029,7 +1029,7 @@ skip:
         Dim tcr As String = vbCrLf
         Dim tStr As String = "gps" & Delim & inGPSString & Delim & tcr
         SendStringToAllClients(tStr, "GPS")
-        ListBox1.Items.Add("Sent GPS String To clients!")
+        AddToLog("Sent GPS String To clients!")
     End Function
 
     Private Sub SendStringToAllClients(ByVal inString As String, ByVal TYPE As String)
@@ -1084,7 +1084,7 @@ skip:
         Dim tcr As String = vbCrLf
         Dim tStr As String = "disconnected" & Delim & MyIP & ":" & MyPort & Delim & MyIPName & Delim & tcr 'idstr
         '"disconnect" & Delim & "ip" & Delim & "port" & Delim & "host name" & Delim & deliM tcr
-        ListBox1.Items.Add("Sending disconnecting to clients!")
+        AddToLog("Sending disconnecting to clients!")
         ' The "disconnect" type bypasses the per-type flags.
         SendStringToAllClients(tStr, "disconnect")
     End Sub
@@ -1100,7 +1100,7 @@ skip:
                 If Servs(i).IP = inIP And Servs(i).Port = inPort Then
                     If Servs(i).Connected = False Then
                         Dim tIpPort As String = Servs(i).IP & ":" & Servs(i).Port
-                        ListBox1.Items.Add("Trying to connect to address " & tIpPort)
+                        AddToLog("Trying to connect to address " & tIpPort)
                         tstartthrd = New ThreadStart(AddressOf StartClient)
                         Servs(i).structThread = Nothing
                         Servs(i).structThread = New Thread(tstartthrd)
@@ -1121,7 +1121,7 @@ skip:
         For i As Integer = 0 To UBound(Servs)
             If Servs(i).IP = inIP And Servs(i).Port = inPort Then
                 If Servs(i).Connected Then
-                    ListBox1.Items.Add("Trying to disconnect from address " & Servs(i).IP & ":" & Servs(i).Port)
+                    AddToLog("Trying to disconnect from address " & Servs(i).IP & ":" & Servs(i).Port)
                     Dim tStr As String = "disconnected" & Delim & MyIP & ":" & MyPort & Delim & MyIPName & Delim & tcr 'idstr
                     Dim tData() As Byte = System.Text.Encoding.Default.GetBytes(tStr.ToCharArray)
                     ' The peer is told before the socket closes. Here CloseServThread runs on the
@@ -1159,7 +1159,7 @@ skip:
             ' When a reader thread closes its own entry, Abort throws ThreadAbortException above,
             ' so this log line and reset run in that case too.
             SyncLock Me
-                ListBox1.Items.Add("Disconnected From Server> " & Servs(realId).Name & " at " & Servs(realId).IP & ":" & Servs(realId).Port)
+                AddToLog("Disconnected From Server> " & Servs(realId).Name & " at " & Servs(realId).IP & ":" & Servs(realId).Port)
                 Servs(realId).Connected = False
                 DoTUpdate = True
             End SyncLock
@@ -1192,7 +1192,7 @@ skip:
         Dim tThrd As Thread = Thread.CurrentThread
         Dim tName As String = tThrd.Name
         IshIPs(tName).structSocket = New TcpClient
-        ListBox1.Items.Add("Attempting connection to Ishmael Server: " & IshIPs(tName).IP & ":" & IshIPs(tName).Port)
+        AddToLog("Attempting connection to Ishmael Server: " & IshIPs(tName).IP & ":" & IshIPs(tName).Port)
         Try
             IshIPs(tName).structSocket.Connect(IshIPs(tName).IP, IshIPs(tName).Port)
             ' The peer is expected to answer "IshConnected". ReadIshServers turns that into
@@ -1203,7 +1203,7 @@ skip:
             connceted = True
         Catch ex As Exception
             SyncLock (tThrd)
-                ListBox1.Items.Add("Connection to Ishmael IP: " & IshIPs(tName).IP & ":" & IshIPs(tName).Port & " failed!")
+                AddToLog("Connection to Ishmael IP: " & IshIPs(tName).IP & ":" & IshIPs(tName).Port & " failed!")
             End SyncLock
         End Try
         Dim inInt As Integer = CInt(tName)
@@ -1223,7 +1223,7 @@ skip:
                     ' The whole 5001-byte buffer is decoded, so the piece after the last CRLF
                     ' holds NUL padding.
                     Dim datareceived As String = System.Text.ASCIIEncoding.ASCII.GetString(buff)
-                    ListBox1.Items.Add("Ish Connection Received: " & datareceived)
+                    AddToLog("Ish Connection Received: " & datareceived)
                     'Observe and Output data received
                     Dim databuff() As String = Split(datareceived, EndStr)
                     For i As Integer = 0 To UBound(databuff)
@@ -1232,13 +1232,13 @@ skip:
                         ' written back on the same stream.
                         datareceived = ReadIshServers(datareceived, inInt)
                         If datareceived <> "" Then
-                            ListBox1.Items.Add("Ish Connection Sending: " & datareceived)
+                            AddToLog("Ish Connection Sending: " & datareceived)
                             Dim mydata2() As Byte = System.Text.Encoding.Default.GetBytes(datareceived.ToCharArray)
                             tstm.Write(mydata2, 0, mydata2.Length)
                         End If
                     Next
                 Catch ex As Exception
-                    ListBox1.Items.Add("ISH_CLIENT ERROR:" & ex.ToString)
+                    AddToLog("ISH_CLIENT ERROR:" & ex.ToString)
                     Exit Do
                 End Try
             Loop
@@ -1257,7 +1257,7 @@ skip:
         Dim outstr As String = ""
         Select Case LCase(strlist(0))
             Case "ishconnected"
-                ListBox1.Items.Add("Ishmael " & inID + 1 & " reporting connected!")
+                AddToLog("Ishmael " & inID + 1 & " reporting connected!")
                 ' More than 2 means at least four fields. The version is read from index 2 only
                 ' when it is numeric.
                 If ULImiti > 2 Then
@@ -1268,7 +1268,7 @@ skip:
                     outstr = "WTConnected" & Delim & "WTVersion" & Delim & WTVersion & Delim & EndStr
                 End If
             Case "ishdisconnected"
-                ListBox1.Items.Add("Ishmael " & inID + 1 & " requesting disconnection!")
+                AddToLog("Ishmael " & inID + 1 & " requesting disconnection!")
                 IshIPs(inID).Connected = False
                 IshIPs(inID).structSocket.Close()
                 CloseIshIPThread(inID)
@@ -1422,7 +1422,7 @@ skip:
     'Send Ishmael Commands
     Private Sub Send_Ishmael_Discconnect()
         Dim sendMe As String = "WTDisconnected" & Delim & EndStr
-        ListBox1.Items.Add("Sending disconnecting to Ishmael clients!")
+        AddToLog("Sending disconnecting to Ishmael clients!")
         Send_To_All_IshConnections(sendMe)
     End Sub
 
@@ -1439,7 +1439,7 @@ skip:
                 Delim & EndStr
                 Dim tData() As Byte = System.Text.Encoding.Default.GetBytes(sendMe.ToCharArray)
                 IshIPs(i).structSocket.GetStream.Write(tData, 0, tData.Length)
-                ListBox1.Items.Add("Send to Ishmael " & i + 1 & ": " & sendMe)
+                AddToLog("Send to Ishmael " & i + 1 & ": " & sendMe)
             End If
         Next
     End Sub
@@ -1473,7 +1473,7 @@ skip:
         For i As Integer = 0 To UBound(IshIPs)
             If IshIPs(i).Connected Then
                 IshIPs(i).structSocket.GetStream.Write(tData, 0, tData.Length)
-                ListBox1.Items.Add("Send to Ishmael " & i + 1 & ": " & inStr)
+                AddToLog("Send to Ishmael " & i + 1 & ": " & inStr)
             End If
         Next
     End Sub
@@ -1489,7 +1489,7 @@ skip:
             IshIPs(realId).structThread = Nothing
         Catch ex As Exception
             SyncLock Me
-                ListBox1.Items.Add("Disconnected From Ishmael Server> " & IshIPs(realId).Name & " at " & IshIPs(realId).IP & ":" & IshIPs(realId).Port)
+                AddToLog("Disconnected From Ishmael Server> " & IshIPs(realId).Name & " at " & IshIPs(realId).IP & ":" & IshIPs(realId).Port)
                 IshIPs(realId).Connected = False
                 DoTUpdate = True
                 If Not IshIPs(realId).structSocket Is Nothing Then IshIPs(realId).structSocket.Close()
@@ -1530,45 +1530,45 @@ skip:
         End If
         If AcousticUPdate Then
             WT_II.Incoming_Acoustics(ACData)
-            ListBox1.Items.Add("Acoustics Data Added!")
+            AddToLog("Acoustics Data Added!")
             AcousticUPdate = False
         End If
         If VisualUpdate Then
             WT_II.Add_Incoming_VisualData(VDataa)
-            ListBox1.Items.Add("Visual Data Added!")
+            AddToLog("Visual Data Added!")
             VisualUpdate = False
         End If
         If EPosUpdate Then
             WT_II.Incoming_ESTPOS(ESTTPos)
-            ListBox1.Items.Add("Estimated Position Added!")
+            AddToLog("Estimated Position Added!")
             EPosUpdate = False
         End If
         If CommentUpdate Then
             WT_II.Incoming_Comments(CommentData)
-            ListBox1.Items.Add("Comment Data Added!")
+            AddToLog("Comment Data Added!")
             CommentUpdate = False
         End If
         If EffortUpdate Then
             WT_II.Incoming_Effort(EffortData)
-            ListBox1.Items.Add("Effort Data Added!")
+            AddToLog("Effort Data Added!")
             EffortUpdate = False
         End If
         If ENVUpdate Then
             WT_II.Incoming_ENVIORNMENTAL(ENVData)
-            ListBox1.Items.Add("Environmental Data Added!")
+            AddToLog("Environmental Data Added!")
             ENVUpdate = False
         End If
         If GPSUpdate Then
             WT_II.Incoming_GPS_Sentence(GPSString)
-            ListBox1.Items.Add("GPS Data Added!")
+            AddToLog("GPS Data Added!")
             GPSUpdate = False
         End If
         If ISHUpdate Then
             WT_II.Incoming_Ishmael_Acoustics(ISHData, NewBearr)
             If NewBearr = False Then
-                ListBox1.Items.Add("Ishmael NewPosition Data Added!")
+                AddToLog("Ishmael NewPosition Data Added!")
             Else
-                ListBox1.Items.Add("Ishmael NewBearing Data Added!")
+                AddToLog("Ishmael NewBearing Data Added!")
             End If
             ISHUpdate = False
         End If
@@ -1583,9 +1583,25 @@ skip:
                 Delim & EndStr
                 Dim tData() As Byte = System.Text.Encoding.Default.GetBytes(sendMe.ToCharArray)
                 IshIPs(i).structSocket.GetStream.Write(tData, 0, tData.Length)
-                ListBox1.Items.Add("Send to Ishmael " & i + 1 & ": " & sendMe)
+                AddToLog("Send to Ishmael " & i + 1 & ": " & sendMe)
             End If
         Next
+    End Sub
+
+    ''' <summary>
+    ''' Adds a line to the log ListBox1 on the window's thread: the network threads call it too, and
+    ''' their lines are queued there through BeginInvoke.
+    ''' </summary>
+    Private Sub AddToLog(ByVal inLine As String)
+        If ListBox1.InvokeRequired Then
+            ' Once the window has closed its handle is gone, and the line has no log to go to.
+            Try
+                ListBox1.BeginInvoke(New Action(Of String)(AddressOf AddToLog), inLine)
+            Catch ex As InvalidOperationException
+            End Try
+        Else
+            ListBox1.Items.Add(inLine)
+        End If
     End Sub
 
     Private Sub ListBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBox1.SelectedIndexChanged

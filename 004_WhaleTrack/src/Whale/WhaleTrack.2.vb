@@ -27,11 +27,13 @@ Partial Public Class WhaleTrack
     ''' </summary>
     <STAThread()> _
     Public Shared Sub Main()
-        ' Blocks until this form closes, and then the process exits.
-        System.Windows.Forms.Application.Run(New WhaleTrack)
-        ' Mono, unlike .NET, aborts and then waits for the background threads at exit, and the
-        ' Update_Objects loop resumes past every abort, so the process is ended here.
-        End
+        ' Runs until this form closes, and then the process exits. Mono, unlike .NET, aborts and
+        ' then waits for the background threads at exit, and the Update_Objects loop resumes past
+        ' every abort; Mono's Application.Run may also never return after the form has closed. So
+        ' the process is ended when the form has closed.
+        Dim MainForm As New WhaleTrack
+        AddHandler MainForm.FormClosed, Sub() End
+        System.Windows.Forms.Application.Run(MainForm)
     End Sub
 
     Public Sub New()

@@ -19,7 +19,8 @@ Public Class ChartJobsTests
     ''' <summary>Runs body on the window, started again after seed (when given) wrote settings and data.</summary>
     Private Shared Sub Open(ByVal body As Action(Of Whale.WhaleTrack, String), Optional ByVal seed As Action(Of String) = Nothing, Optional ByVal hour As Integer = 12)
         ' Detections are timed minutes back from the time of day and age out by it, so the window
-        ' runs in a zone where the local hour is hour (about noon), whatever the hour.
+        ' runs in a zone where the local hour is hour (noon unless a test asks for another),
+        ' whatever the hour in UTC.
         UiHelper.InZone("Etc/GMT" & ((Date.UtcNow.Hour - hour + 36) Mod 24 - 12).ToString("+0;-0"), Sub() MainWindowTests.WithWindow(Sub(f, dir)
                                        If seed IsNot Nothing Then
                                            seed(dir)

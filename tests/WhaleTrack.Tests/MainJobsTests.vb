@@ -274,6 +274,29 @@ Public Class MainJobsTests
              End Sub, Sub(s) s.Edit_PREFS_BOOLEAN(PREFS_TYPE_BOOLEAN.SHOW_ARRAY, True))
     End Sub
 
+    ''' <summary>J12 with AVG_HEAD: a course change after local midnight reaches the heading average.</summary>
+    <Fact>
+    Public Sub J12_HeadingAverage_FollowsACourseChangeAfterMidnight()
+        ' Etc/GMT+N is N hours west of UTC: the zone where the local hour is 23, then the one an hour east of it.
+        Dim west As Integer = (Date.UtcNow.Hour - 23 + 36) Mod 24 - 12
+        UiHelper.InZone("Etc/GMT" & west.ToString("+0;-0"),
+                        Sub() Open(Sub(f)
+                                       f.CheckBox11.Checked = True
+                                       Fix(f, Date.UtcNow)
+                                       Assert.True(UiHelper.WaitFor(Function() f.TextBox60.Text = "90", 8000), f.TextBox60.Text)
+                                       UiHelper.InZone("Etc/GMT" & (west - 1).ToString("+0;-0"),
+                                                       Sub()
+                                                           For Each s As String In New Devices.GpsShip(47.5, -52.7, 270, 10).Sentences(Date.UtcNow)
+                                                               f.Incoming_GPS_Sentence(s.TrimEnd())
+                                                           Next
+                                                           Assert.True(UiHelper.WaitFor(Function() f.TextBox60.Text = "270", 10000), f.TextBox60.Text)
+                                                       End Sub)
+                                   End Sub, Sub(s)
+                                                s.Edit_PREFS_BOOLEAN(PREFS_TYPE_BOOLEAN.AVG_HEAD, True)
+                                                s.Edit_PREFS_INTEGER(PREFS_TYPE_INTEGER.AVG_HEADING, 4)
+                                            End Sub))
+    End Sub
+
     <Fact>
     Public Sub J14_SaveEnvironmental_StoresFieldsAndUserParameter()
         Open(Sub(f)

@@ -431,7 +431,7 @@ Partial Public Class WhaleTrack
                     UsePosition = SysDB.Get_PREFS_BOOLEAN(SysDBB.PREFS_TYPE_BOOLEAN.SHOW_ARRAY)
                     ' Window start on the PC clock, AVG_HEADING before now. Only samples stamped
                     ' at or after it are averaged.
-                    CurTime = Date.FromOADate(DateAndTime.TimeOfDay.ToOADate - SecToHMS(headingav).ToOADate)
+                    CurTime = Date.FromOADate(Now.ToOADate - SecToHMS(headingav).ToOADate)
                     ' One slot per 2 s pass: a window of 60 gives AB(30), 31 slots. Preserve keeps
                     ' the samples across passes.
                     ReDim Preserve AB(CInt(headingav / (Timedelay / 1000.0)))
@@ -439,7 +439,7 @@ Partial Public Class WhaleTrack
                     If GpsReceiver.IsFixObtained Then
                         AvgCurHead = True
                         AvgCurHead2 = CurHeadd
-                        HeadTime = Date.FromOADate(DateAndTime.TimeOfDay.ToOADate)
+                        HeadTime = Date.FromOADate(Now.ToOADate)
                         NumPoints = 0
                         CurHeadtot = 0
                         ' Each pass gives the current heading to the first stale slot and blanks

@@ -162,6 +162,27 @@ Public Class NetworkTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' J43: the exit's "disconnected" reaches a station that left and joined again. Connect ids count up
+    ''' from 0 and are never reused: after two leaves the rejoined station's id 2 is past the table's count.
+    ''' </summary>
+    <Fact>
+    Public Sub ExitTellsAStationThatRejoinedTheServer()
+        Station(47002, Sub(f)
+                           Dim ip As String = ServerIP(f)
+                           For i As Integer = 1 To 2
+                               Using c As TcpClient = Join(f, 47002)
+                                   Send(c, "disconnected;peer;" & vbCrLf)
+                               End Using
+                               Assert.True(UiHelper.WaitFor(Function() Lines(f.SClient.ListBox1).Count(Function(l) l = "Client Disconnected") = i))
+                           Next
+                           Using c As TcpClient = Join(f, 47002)
+                               f.Close()
+                               Assert.Equal("disconnected;" & ip & ":47002;" & Host & ";" & vbCrLf, Receive(c))
+                           End Using
+                       End Sub)
+    End Sub
+
     <Fact>
     Public Sub ClickingAFlagCellOfTheStationsGridStoresIt()
         Station(47020, Sub(f)

@@ -579,11 +579,7 @@ skip:
         UpdateServerStatus("Sending Data")
         Try
             Dim Data() As Byte = System.Text.Encoding.ASCII.GetBytes(inString) 'Output buffer
-            For i As Integer = 0 To dataHolder.Count
-                ' Hashtable keys are Long connect ids, and an Integer key never equals a boxed
-                ' Long key, hence CLng. An id that is not in the table returns Nothing, which
-                ' becomes an empty ClientData with Connected False, so it is skipped.
-                Dim tSock As ClientData = dataHolder(CLng(i))
+            For Each tSock As ClientData In dataHolder.Values
                 ' Any failed Send ends the loop through the Catch, so later clients get nothing.
                 If tSock.Connected Then tSock.structSocket.Send(Data, Data.Length, SocketFlags.None)
             Next
@@ -819,8 +815,9 @@ skip:
     Private Function CloseALLFromServer()
         UpdateServerStatus("Closing Server")
         Try
-            For i As Integer = 0 To dataHolder.Count
-                CloseTheThread(i)
+            ' A copy of the keys, since CloseTheThread removes entries while the loop runs.
+            For Each realId As Long In New ArrayList(dataHolder.Keys)
+                CloseTheThread(realId)
             Next
         Catch ex As Exception
 

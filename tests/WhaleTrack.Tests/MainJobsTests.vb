@@ -80,9 +80,9 @@ Public Class MainJobsTests
         Return l
     End Function
 
-    ''' <summary>The GPS stand-in's sentences for the ship at utc, handed to the window as received.</summary>
-    Private Shared Sub Fix(ByVal f As Whale.WhaleTrack, ByVal utc As Date)
-        For Each s As String In Ship.Sentences(utc)
+    ''' <summary>The GPS stand-in's sentences for vessel (Ship unless given) at utc, handed to the window as received.</summary>
+    Private Shared Sub Fix(ByVal f As Whale.WhaleTrack, ByVal utc As Date, Optional ByVal vessel As Devices.GpsShip = Nothing)
+        For Each s As String In If(vessel, Ship).Sentences(utc)
             f.Incoming_GPS_Sentence(s.TrimEnd())
         Next
     End Sub
@@ -286,9 +286,7 @@ Public Class MainJobsTests
                                        Assert.True(UiHelper.WaitFor(Function() f.TextBox60.Text = "90", 8000), f.TextBox60.Text)
                                        UiHelper.InZone("Etc/GMT" & (west - 1).ToString("+0;-0"),
                                                        Sub()
-                                                           For Each s As String In New Devices.GpsShip(47.5, -52.7, 270, 10).Sentences(Date.UtcNow)
-                                                               f.Incoming_GPS_Sentence(s.TrimEnd())
-                                                           Next
+                                                           Fix(f, Date.UtcNow, New Devices.GpsShip(47.5, -52.7, 270, 10))
                                                            Assert.True(UiHelper.WaitFor(Function() f.TextBox60.Text = "270", 10000), f.TextBox60.Text)
                                                        End Sub)
                                    End Sub, Sub(s)

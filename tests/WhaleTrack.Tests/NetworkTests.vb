@@ -183,6 +183,36 @@ Public Class NetworkTests
                        End Sub)
     End Sub
 
+    ''' <summary>J43: a changed SERVER_PORT restarts the server at the next activation; a station that had joined it is told first.</summary>
+    <Fact>
+    Public Sub ServerPortChangeTellsAStationThatJoinedTheServer()
+        Station(47003, Sub(f)
+                           Dim ip As String = ServerIP(f)
+                           Using c As TcpClient = Join(f, 47003)
+                               SYSMOD.SysDB.Edit_PREFS_STRING(PREFS_TYPE_STRING.SERVER_PORT, "47004")
+                               SYSMOD.UPDATESERVER = True
+                               UiHelper.Activate(f)
+                               Assert.Equal("disconnected;" & ip & ":47003;" & Host & ";" & vbCrLf, Receive(c))
+                           End Using
+                       End Sub)
+    End Sub
+
+    ''' <summary>J43: a linked peer that closes its socket without a word shows as disconnected.</summary>
+    <Fact>
+    Public Sub APeerThatDropsTheLinkShowsDisconnected()
+        Dim peer As New TcpListener(IPAddress.Loopback, 47013)
+        peer.Start()
+        Try
+            Station(47012, Sub(f)
+                               AcceptPeer(f, peer).Close()
+                               Assert.True(UiHelper.WaitFor(Function() CStr(f.DataGrid2.Item(0, 3)) = "False" AndAlso
+                                   Lines(f.SClient.ListBox1).Contains("Disconnected From Server> peer at 127.0.0.1:47013")))
+                           End Sub, Sub(s) AddPeer(s, 47013))
+        Finally
+            peer.Stop()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub ClickingAFlagCellOfTheStationsGridStoresIt()
         Station(47020, Sub(f)

@@ -479,7 +479,6 @@ skip:
         UpdateServerStatus("Resetting Server")
         'Stop the Connection Listening
         Dim tStr As String = "disconnected" & Delim & MyIP & ":" & MyPort & Delim & MyIPName & Delim & EndStr 'idstr
-        CloseALLFromServer()
         ServThd.Abort()
         ServThd = Nothing 'WaitingForClient thread
         'Send Disconnecting to all clients
@@ -891,8 +890,8 @@ skip:
             Do
                 Try
                     Dim serverStr() As Byte = New Byte(5000) {}
-                    ' Only an exception ends this loop.
-                    Servs(inInt).structSocket.GetStream.Read(serverStr, 0, 5000)
+                    ' Read returns 0 when the peer closes the connection.
+                    If Servs(inInt).structSocket.GetStream.Read(serverStr, 0, 5000) = 0 Then Exit Do
                     Dim serverString As String = System.Text.Encoding.ASCII.GetString(serverStr)
                     ReadServers(serverString, inInt)
                 Catch ex As Exception

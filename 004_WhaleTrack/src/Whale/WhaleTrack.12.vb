@@ -474,12 +474,9 @@ Partial Public Class WhaleTrack
                             AvgCurHead2 = CurHeadav - 180
                             If AvgCurHead2 < 0 Then AvgCurHead2 = AvgCurHead2 + 360
                             ArrayPos = Destination(GpsReceiver.Position.Latitude.DecimalDegrees, GpsReceiver.Position.Longitude.DecimalDegrees, AvgCurHead2, ArrayDist)
-                            TextBox58.Text = ArrayPos.Latitude
-                            TextBox59.Text = ArrayPos.Longitude
                             ' Set after Destination because its return value replaces ArrayPos.
                             ArrayPos.Bearing = CurHeadav
-                            TextBox60.Text = CurHeadav
-                            TextBox61.Text = AvgCurHead2
+                            Set_Array_Boxes(ArrayPos.Latitude, ArrayPos.Longitude, CurHeadav, AvgCurHead2)
                             If UsePosition Then
                                 If Not (ArrayMapHandle = -999) Then
                                     AxMap1.ClearDrawing(ArrayMapHandle)
@@ -496,10 +493,7 @@ Partial Public Class WhaleTrack
 
                 If CheckBox12.Checked Then
                     If GpsReceiver.IsFixObtained Then
-                        TextBox58.Text = GpsReceiver.Position.Latitude.DecimalDegrees
-                        TextBox59.Text = GpsReceiver.Position.Longitude.DecimalDegrees
-                        TextBox60.Text = CurHeadd
-                        TextBox61.Text = ""
+                        Set_Array_Boxes(GpsReceiver.Position.Latitude.DecimalDegrees, GpsReceiver.Position.Longitude.DecimalDegrees, CurHeadd, "")
                     End If
                 End If
                 Threading.Thread.Sleep(Timedelay)
@@ -509,6 +503,22 @@ Partial Public Class WhaleTrack
             Me.ListBox2.Items.Add("AVG ARRAY EXCEPTION: " & ex.Message)
         End Try
 
+    End Sub
+
+    ' Array_Position runs on its own thread; the Array boxes are set on the window's thread.
+    Private Sub Set_Array_Boxes(ByVal inLat As String, ByVal inLong As String, ByVal inHead As String, ByVal inBrg As String)
+        If TextBox58.InvokeRequired Then
+            ' Once the window has closed its handle is gone, and the boxes are not shown.
+            Try
+                TextBox58.BeginInvoke(New Action(Of String, String, String, String)(AddressOf Set_Array_Boxes), inLat, inLong, inHead, inBrg)
+            Catch ex As InvalidOperationException
+            End Try
+        Else
+            TextBox58.Text = inLat
+            TextBox59.Text = inLong
+            TextBox60.Text = inHead
+            TextBox61.Text = inBrg
+        End If
     End Sub
 
 End Class

@@ -357,7 +357,6 @@ skip:
             End If
             If Not dataHolder Is Nothing Then
                 dataHolder.Clear()
-                dataHolder = Nothing
             End If
         Catch ex As Exception
 
@@ -394,7 +393,6 @@ skip:
         ServLsn.Stop()
         ServLsn = Nothing
         dataHolder.Clear()
-        dataHolder = Nothing
     End Sub
 
     Private Sub WhaleTrackIPTable()

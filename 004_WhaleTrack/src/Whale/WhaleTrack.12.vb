@@ -419,9 +419,8 @@ Partial Public Class WhaleTrack
         Try
             Do While 1
 
-                ' With no initializer, Timedelay keeps the previous pass's value while CheckBox11
-                ' is clear.
-                Dim Timedelay As Integer
+                ' Every pass sleeps 2 s, whether or not CheckBox11 is ticked.
+                Dim Timedelay As Integer = 2000
 
                 If CheckBox11.Checked Then
                     Timedelay = 2000

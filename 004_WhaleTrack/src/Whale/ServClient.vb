@@ -487,7 +487,6 @@ skip:
         ServLsn.Stop() 'Stop Listening
         ServLsn = Nothing
         dataHolder.Clear()
-        dataHolder = Nothing
         dataHolder = New Hashtable
         ' Host name, IP and port are read again so a changed SERVER_PORT preference takes effect.
         ' connectId is not reset, so new ids continue from the old ones.

@@ -423,7 +423,6 @@ Partial Public Class WhaleTrack
                 Dim Timedelay As Integer = 2000
 
                 If CheckBox11.Checked Then
-                    Timedelay = 2000
                     headingav = SysDB.Get_PREFS_INTEGER(SysDBB.PREFS_TYPE_INTEGER.AVG_HEADING)
                     ' ARRAY_DISTANCE is divided by 1000 before it is handed to Destination.
                     ArrayDist = SysDB.Get_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.ARRAY_DISTANCE) / 1000

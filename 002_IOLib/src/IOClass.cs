@@ -273,11 +273,12 @@ namespace IOLib
         public virtual extern int WriteBytes([MarshalAs(UnmanagedType.Struct)] object Data);
 
         /// <summary>
-        /// Data is marshaled as a VARIANT, as in WriteBytes, with Length passed separately.
+        /// Data is marshaled as a VARIANT, as in WriteBytes, but by reference so the read bytes come
+        /// back in it, with Length passed separately.
         /// </summary>
         [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)]
         [DispId(68)]
-        public virtual extern int ReadBytes([MarshalAs(UnmanagedType.Struct)] object Data, int Length);
+        public virtual extern int ReadBytes([MarshalAs(UnmanagedType.Struct)] ref object Data, int Length);
 
         /// <summary>
         /// -552 is the standard dispatch ID ActiveX controls use for their About box, so it does

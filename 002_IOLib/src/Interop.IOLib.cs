@@ -171,12 +171,11 @@ namespace IOLib
         [DispId(0x43), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         int WriteBytes([MarshalAs(UnmanagedType.Struct)] object Data);
         /// <summary>
-        /// Data is passed by value as a VARIANT, so a managed array passed here is marshalled as a
-        /// copy in. Whether bytes come back depends on the control, and the int result is the only
-        /// value returned directly.
+        /// Data is passed by reference as a VARIANT, so the bytes the control reads come back in it;
+        /// the int result is the only value returned directly.
         /// </summary>
         [DispId(0x44), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
-        int ReadBytes([MarshalAs(UnmanagedType.Struct)] object Data, int Length);
+        int ReadBytes([MarshalAs(UnmanagedType.Struct)] ref object Data, int Length);
         /// <summary>
         /// -552 is the standard DISPID_ABOUTBOX that ActiveX controls use for their About dialog;
         /// changing it breaks the call.

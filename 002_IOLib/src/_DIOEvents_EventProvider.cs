@@ -83,8 +83,8 @@ namespace IOLib
 			{
 				// Count is read before RemoveAt, so nSize <= 1 below means the removed sink was
 				// the only one. For example, a count of 1 drops to 0 and the connection point is
-				// released.
-				int nSize = m_aEventSinkHelpers.Count;
+				// released. With no sink list (no add yet, or the last sink gone) nothing is removed.
+				int nSize = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				
 				for (int i = 0; i < nSize; i++)
 				{
@@ -148,7 +148,7 @@ namespace IOLib
 			Monitor.Enter(this);
 			try
 			{
-				int nSize = m_aEventSinkHelpers.Count;
+				int nSize = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				
 				for (int i = 0; i < nSize; i++)
 				{
@@ -207,7 +207,7 @@ namespace IOLib
 			Monitor.Enter(this);
 			try
 			{
-				int nSize = m_aEventSinkHelpers.Count;
+				int nSize = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				
 				for (int i = 0; i < nSize; i++)
 				{
@@ -266,7 +266,7 @@ namespace IOLib
 			Monitor.Enter(this);
 			try
 			{
-				int nSize = m_aEventSinkHelpers.Count;
+				int nSize = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				
 				for (int i = 0; i < nSize; i++)
 				{

@@ -37,6 +37,8 @@ Public Class K4000
     Public Sub New()
         MyBase.New()
         InitializeComponent()
+        UserControl_Initialize()
+        UserControl_InitProperties()
     End Sub
 
     Private Sub UserControl_Initialize()
@@ -355,6 +357,10 @@ Public Class K4000
         Dim EndMarker As Object
         Dim ReturnCrLF As Object
         Dim strngCRLF As Object
+        ' [Continue] is cleared so the IOQueueEvent handler does not read the reply, also for the
+        ' callers that do not clear it themselves.
+        Dim WasContinue As Boolean = [Continue]
+        [Continue] = False
         ReturnCrLF = Strng & "<10><13>"
         KPrompt = "<13><10>> <13><10>> "
         strngCRLF = "<10><13><10><13>"
@@ -375,6 +381,7 @@ Public Class K4000
         End If
 
         SendToKerstel = Response
+        [Continue] = WasContinue
 
     End Function
     Private Function SendToKerstelDOWN(ByRef Strng As Object) As String

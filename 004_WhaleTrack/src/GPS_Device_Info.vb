@@ -63,18 +63,18 @@ Partial Public Class GPS_Device_Info
             Me.WaypointSymbolComboBox.Enabled = Me.WaypointSymbolCheckbox.Checked
 
             ' The lists are sorted, so index 0 is the alphabetically first entry. An empty list
-            ' makes SelectedIndex = 0 throw, which skips the lists after it.
+            ' is left with no selection, so the lists after it are still filled.
             Me.WaypointSymbolComboBox.Items.Clear()
             Me.WaypointSymbolComboBox.Items.AddRange(SYSMOD.Device_Info.WayPointSymbols)
-            Me.WaypointSymbolComboBox.SelectedIndex = 0
+            If Me.WaypointSymbolComboBox.Items.Count > 0 Then Me.WaypointSymbolComboBox.SelectedIndex = 0
 
             Me.WaypointColorComboBox.Items.Clear()
             Me.WaypointColorComboBox.Items.AddRange(SYSMOD.Device_Info.WayPointColors)
-            Me.WaypointColorComboBox.SelectedIndex = 0
+            If Me.WaypointColorComboBox.Items.Count > 0 Then Me.WaypointColorComboBox.SelectedIndex = 0
 
             Me.WaypointDisplayModeComboBox.Items.Clear()
             Me.WaypointDisplayModeComboBox.Items.AddRange(SYSMOD.Device_Info.WayPointDisplayMode)
-            Me.WaypointDisplayModeComboBox.SelectedIndex = 0
+            If Me.WaypointDisplayModeComboBox.Items.Count > 0 Then Me.WaypointDisplayModeComboBox.SelectedIndex = 0
 
         Catch ex As Exception
 

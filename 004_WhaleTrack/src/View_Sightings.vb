@@ -277,7 +277,7 @@ L0:
                     ' Points are joined only within one leg, so the track breaks between legs.
                     If TSP(m - 1).LEGID = TSP(m).LEGID Then
                         If TSP(m - 1).Latitude <> 0 And TSP(m).Longitude <> 0 Then
-                            If (TSP(m).LocalTime.Hour + TSP(m).LocalTime.Minute + TSP(m).LocalTime.Second) - (TSP(m - 1).LocalTime.Hour + TSP(m - 1).LocalTime.Minute + TSP(m - 1).LocalTime.Second) <= time Then
+                            If (TSP(m).LocalTime.Hour * 3600 + TSP(m).LocalTime.Minute * 60 + TSP(m).LocalTime.Second) - (TSP(m - 1).LocalTime.Hour * 3600 + TSP(m - 1).LocalTime.Minute * 60 + TSP(m - 1).LocalTime.Second) <= time Then
                                 AxMap1.DrawPoint(TSP(m - 1).Longitude, TSP(m - 1).Latitude, 5, BGRCOLOR2)
                                 AxMap1.DrawPoint(TSP(m).Longitude, TSP(m).Latitude, 5, BGRCOLOR2)
                                 AxMap1.DrawLine(TSP(m - 1).Longitude, TSP(m - 1).Latitude, TSP(m).Longitude, TSP(m).Latitude, 3, BGRCOLOR)

@@ -234,7 +234,7 @@ namespace IOPort
         string IIoPort.GetInfoString(int InfoID) { throw new NotSupportedException(); }
         int IIoPort.GetInfoInt(int InfoID) { throw new NotSupportedException(); }
         int IIoPort.WriteBytes(object Data) { throw new NotSupportedException(); }
-        int IIoPort.ReadBytes(object Data, int Length) { throw new NotSupportedException(); }
+        int IIoPort.ReadBytes(ref object Data, int Length) { throw new NotSupportedException(); }
         void IIoPort.AboutBox() { throw new NotSupportedException(); }
     }
 }

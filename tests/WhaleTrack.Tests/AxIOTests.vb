@@ -84,4 +84,14 @@ Public Class AxIOTests
         listener.Stop()
     End Sub
 
+    ''' <summary>The IO control's event provider: removing a handler none was added for leaves it as it is.</summary>
+    <Fact>
+    Public Sub EventProviderRemoveWithNoHandlerAdded()
+        Dim t As Type = GetType(IOLib.IIoPort).Assembly.GetType("IOLib._DIOEvents_EventProvider")
+        Dim provider As Object = Activator.CreateInstance(t, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public, Nothing, New Object() {Nothing}, Nothing)
+        For Each name As String In New String() {"remove_IOPeriodicEvent", "remove_IOQueueEvent", "remove_IOCompleteEvent", "remove_IOStatusEvent"}
+            t.GetMethod(name).Invoke(provider, New Object() {Nothing})
+        Next
+    End Sub
+
 End Class

@@ -129,7 +129,7 @@ Public Class ChartJobsTests
         Dim a As DataDBB.ACOUST_PARAM
         a.DateUTC = Today : a.DateNow = Today
         a.TimeUTC = Date.FromOADate(TimeOfDay.ToOADate - minutes / 1440.0) : a.TimeNow = a.TimeUTC
-        a.ContactID = id : a.ContactType = "Click" : a.Bearing_Direction = "Starboard"
+        a.ContactID = id : a.ContactType = "Click" : a.CallType = "Creak" : a.Bearing_Direction = "Starboard"
         a.ContactStarLat = lat : a.ContactStarLong = lon : a.ArrayLat = 47.5 : a.ArrayLong = -52.7
         a.PTSize = 6 : a.Color = Color.Magenta.ToArgb() : a.Track = track
         SYSMOD.DataDB.ADD_ACOUSTICS(a)
@@ -333,6 +333,7 @@ Public Class ChartJobsTests
                  Dim info As Whale.ContactInfo5 = Application.OpenForms.OfType(Of Whale.ContactInfo5).Single()
                  Assert.Equal("ContactInfo", info.Text)
                  Assert.Equal("B", info.TextBox24.Text)
+                 Assert.Equal("Creak", info.ComboBox1.Text)
                  info.TextBox24.Text = "B2"
                  info.Close()
                  Assert.Equal(New Object() {"A", "A", "B2"}, rows("CONTACT_ID").ToArray())

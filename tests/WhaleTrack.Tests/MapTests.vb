@@ -178,6 +178,8 @@ Public Class MapTests
                    a.ContactStarLat = 10.1 : a.ContactStarLong = -19.8 : a.ArrayLat = 10 : a.ArrayLong = -20
                    a.PTSize = 8 : a.Color = Color.Magenta.ToArgb()
                    SYSMOD.DataDB.ADD_ACOUSTICS(a)
+                   ' A fix of leg 2 an hour after its first: more than 1.5 log intervals, so not joined.
+                   SYSMOD.DataDB.ADD_SHIP_POINT(2, D, #10:00:00 AM#, D, #12:00:00 PM#, 10.4, -19.4, 8.0F, 45.0F)
                    SYSMOD.DataDB.Add_Sighting(2, D.AddDays(1), #8:00:00 AM#, D.AddDays(1), #10:00:00 AM#, 10.0, -20.0, 30.0, 12.0, True, "Obs", "Bridge", 10.0F, "Binoculars", 0.1F, "Sperm Whales", "N", 1, 2, 3, "Travel", 1.0F, 60.0F, False, 20.0F, 1000.0F)
 
                    Dim f As New View_Sightings
@@ -194,6 +196,9 @@ Public Class MapTests
                    Assert.True(Has(b, Color.Magenta), "acoustic contact")
                    Assert.True(Has(b, Color.Yellow), "ship positions")
                    Assert.True(Has(b, Color.Red), "ship track")
+                   Dim gap As New MapWinGIS.Extents
+                   gap.SetBounds(-19.46, 10.29, 0, -19.44, 10.31, 0)
+                   Assert.False(Has(Picture(f, dir, gap), Color.Red), "no line across the hour's gap")
                    ' Unticking Ship clears the track only.
                    Ctl(Of CheckBox)(f, "CheckBox3").Checked = False
                    b = Picture(f, dir, box)

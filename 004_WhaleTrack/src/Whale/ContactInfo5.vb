@@ -40,6 +40,7 @@ Public Class ContactInfo5
         TextBox7.Text = CDate(inAcousticData.DateNow)
         TextBox10.Text = CDate(inAcousticData.TimeNow)
         ComboBox7.Text = inAcousticData.ContactType
+        ComboBox1.Text = inAcousticData.CallType
         TextBox24.Text = inAcousticData.ContactID
         TextBox1.Text = CStr(inAcousticData.ContactBearing)
         TextBox13.Text = CStr(inAcousticData.ContactDistance)

@@ -21,7 +21,7 @@ Partial Public Class DataDBB
     ' already in it.
     inList.Items.Clear()
     'First grabs all sighting/sat info
-    If inDate <> "" And IsDate(inDate) = True Then criteria_string = "LOCAL_DATE = #" & CDate(inDate) & "#"
+    If inDate <> "" And IsDate(inDate) = True Then criteria_string = "LOCAL_DATE = #" & Format(CDate(inDate), "MM\/dd\/yyyy") & "#"
     If inType <> "" Then
       If criteria_string <> "" Then criteria_string = criteria_string & " And "
       'user enters optional inType & inDate
@@ -55,7 +55,7 @@ Partial Public Class DataDBB
 
       'Then grabs all acoustic info
       criteria_string = ""
-      If inDate <> "" And IsDate(inDate) = True Then criteria_string = "LOCAL_DATE = #" & CDate(inDate) & "#"
+      If inDate <> "" And IsDate(inDate) = True Then criteria_string = "LOCAL_DATE = #" & Format(CDate(inDate), "MM\/dd\/yyyy") & "#"
       If inType <> "" Then
         If criteria_string <> "" Then criteria_string = criteria_string & " And "
         'user enters optional inType & inDate

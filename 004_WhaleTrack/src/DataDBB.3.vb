@@ -26,7 +26,7 @@ Partial Public Class DataDBB
             ' Nothing as a Date is 1 January 0001 at midnight, and that date is treated as no date
             ' filter.
             If CDate(InLocalDate) <> Nothing Then
-                SQLWhere = SQLWhere & "LOCAL_DATE = #" & InLocalDate & "#"
+                SQLWhere = SQLWhere & "LOCAL_DATE = #" & Format(CDate(InLocalDate), "MM\/dd\/yyyy") & "#"
             End If
         End If
 
@@ -148,7 +148,7 @@ err_handler:
         SQLWhere = ""
 
         If inLocalDate <> "" And IsDate(inLocalDate) Then
-            SQLWhere = "LOCAL_DATE = #" & CDate(inLocalDate) & "#"
+            SQLWhere = "LOCAL_DATE = #" & Format(CDate(inLocalDate), "MM\/dd\/yyyy") & "#"
         End If
 
         If SQLWhere <> "" Then
@@ -199,12 +199,12 @@ err_handler:
         End If
 
         Try
-            CommentRecordset.Open("SELECT ALL * FROM COMMENTS WHERE LOCAL_DATE = #" & inCommentData.Local_Date & "# And LOCAL_TIME = #" & inCommentData.Local_Time & "#" & CommentString, DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
+            CommentRecordset.Open("SELECT ALL * FROM COMMENTS WHERE LOCAL_DATE = #" & Format(inCommentData.Local_Date, "MM\/dd\/yyyy") & "# And LOCAL_TIME = #" & Format(inCommentData.Local_Time, "HH\:mm\:ss") & "#" & CommentString, DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
 
         Catch ex As Exception
             ' If the query with the comment filter fails, it is rerun without that filter, so any
             ' comment at that date and time matches.
-            CommentRecordset.Open("SELECT ALL * FROM COMMENTS WHERE LOCAL_DATE = #" & inCommentData.Local_Date & "# And LOCAL_TIME = #" & inCommentData.Local_Time & "#", DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
+            CommentRecordset.Open("SELECT ALL * FROM COMMENTS WHERE LOCAL_DATE = #" & Format(inCommentData.Local_Date, "MM\/dd\/yyyy") & "# And LOCAL_TIME = #" & Format(inCommentData.Local_Time, "HH\:mm\:ss") & "#", DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
 
         End Try
 
@@ -241,11 +241,11 @@ err_handler:
         End If
 
         Try
-            CommentRecordset.Open("SELECT ALL * FROM COMMENTS WHERE LOCAL_DATE = #" & inOldData.Local_Date & "# And LOCAL_TIME = #" & inOldData.Local_Time & "#" & CommentString, DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
+            CommentRecordset.Open("SELECT ALL * FROM COMMENTS WHERE LOCAL_DATE = #" & Format(inOldData.Local_Date, "MM\/dd\/yyyy") & "# And LOCAL_TIME = #" & Format(inOldData.Local_Time, "HH\:mm\:ss") & "#" & CommentString, DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
 
         Catch ex As Exception
             ' If the query with the comment filter fails, it is rerun on date and time only.
-            CommentRecordset.Open("SELECT ALL * FROM COMMENTS WHERE LOCAL_DATE = #" & inOldData.Local_Date & "# And LOCAL_TIME = #" & inOldData.Local_Time & "#", DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
+            CommentRecordset.Open("SELECT ALL * FROM COMMENTS WHERE LOCAL_DATE = #" & Format(inOldData.Local_Date, "MM\/dd\/yyyy") & "# And LOCAL_TIME = #" & Format(inOldData.Local_Time, "HH\:mm\:ss") & "#", DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
 
         End Try
 
@@ -280,9 +280,9 @@ err_handler:
         Try
             ' Unlike the lookup and the edit, the comment is always part of the condition here,
             ' even when it is empty.
-            CommentRecordSet.Open("SELECT ALL * FROM COMMENTS WHERE LOCAL_DATE = #" & inCommentData.Local_Date & "# And LOCAL_TIME = #" & inCommentData.Local_Time & "# And COMMENT = '" & Replace(inCommentData.Comment, "'", "''") & "'", DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
+            CommentRecordSet.Open("SELECT ALL * FROM COMMENTS WHERE LOCAL_DATE = #" & Format(inCommentData.Local_Date, "MM\/dd\/yyyy") & "# And LOCAL_TIME = #" & Format(inCommentData.Local_Time, "HH\:mm\:ss") & "# And COMMENT = '" & Replace(inCommentData.Comment, "'", "''") & "'", DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
         Catch ex As Exception
-            CommentRecordSet.Open("SELECT ALL * FROM COMMENTS WHERE LOCAL_DATE = #" & inCommentData.Local_Date & "# And LOCAL_TIME = #" & inCommentData.Local_Time & "#", DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
+            CommentRecordSet.Open("SELECT ALL * FROM COMMENTS WHERE LOCAL_DATE = #" & Format(inCommentData.Local_Date, "MM\/dd\/yyyy") & "# And LOCAL_TIME = #" & Format(inCommentData.Local_Time, "HH\:mm\:ss") & "#", DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
         End Try
 
         If CommentRecordSet.RecordCount <> Nothing Then
@@ -414,10 +414,10 @@ err_handler:
         ' ToOADate of 28 Dec 1899 is -2, because OLE Automation dates count days from 30 Dec 1899.
         ' TheDate is therefore two days before inToday. With inToday = 10 March, TheDate is 8
         ' March, and the strict > below returns rows from 9 March onward.
-        TheDate = Date.FromOADate(inToday.ToOADate + CDate("12/28/1899").ToOADate)
+        TheDate = Date.FromOADate(inToday.ToOADate + #12/28/1899#.ToOADate)
 
 
-        RecordSet.Open("SELECT ALL * FROM SHIP_LOG WHERE LOCAL_DATE > #" & TheDate & "# ORDER BY LEG_ID, LOCAL_DATE, LOCAL_TIME", DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
+        RecordSet.Open("SELECT ALL * FROM SHIP_LOG WHERE LOCAL_DATE > #" & Format(TheDate, "MM\/dd\/yyyy") & "# ORDER BY LEG_ID, LOCAL_DATE, LOCAL_TIME", DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
         ' With no matching rows the result still has one element holding default values, never an
         ' empty array.
         ReDim ShipPositions(0)

@@ -19,7 +19,7 @@ Partial Public Class DataDBB
         ' A date filter is added only when inToday parses as a date. Empty or unparseable
         ' input returns the whole ship log.
         If inToday <> "" And IsDate(inToday) Then
-            tString = " WHERE LOCAL_DATE = #" & CDate(inToday) & "#"
+            tString = " WHERE LOCAL_DATE = #" & Format(CDate(inToday), "MM\/dd\/yyyy") & "#"
         End If
 
         ' The static cursor is what makes RecordCount a real row count, which the ReDim below
@@ -92,7 +92,7 @@ Partial Public Class DataDBB
         ReturnDataTable.Columns.Add(New DataColumn("Bearing", GetType(Double)))
 
         If inLocalDate <> "" And IsDate(inLocalDate) Then
-            datestring = "LOCAL_DATE = #" & CDate(inLocalDate) & "#"
+            datestring = "LOCAL_DATE = #" & Format(CDate(inLocalDate), "MM\/dd\/yyyy") & "#"
             sqlstring = datestring
         End If
 
@@ -143,8 +143,8 @@ Partial Public Class DataDBB
             tEffortString = " And Effort_Status = '" & Replace(inEffortData.Effort_Msg, "'", "''") & "'"
         End If
 
-        EffortDBRS.Open("SELECT ALL * FROM EFFORT WHERE LOCAL_DATE = #" & inEffortData.Local_Date _
-            & "# And LOCAL_TIME = #" & inEffortData.Local_Time & "#" & tEffortString, DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
+        EffortDBRS.Open("SELECT ALL * FROM EFFORT WHERE LOCAL_DATE = #" & Format(inEffortData.Local_Date, "MM\/dd\/yyyy") _
+            & "# And LOCAL_TIME = #" & Format(inEffortData.Local_Time, "HH\:mm\:ss") & "#" & tEffortString, DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
 
         If EffortDBRS.RecordCount <> 0 Then
 
@@ -188,8 +188,8 @@ Partial Public Class DataDBB
             tEffortString = " And Effort_Status = '" & Replace(inOldEffortData.Effort_Msg, "'", "''") & "'"
         End If
 
-        EffortDBRS.Open("SELECT ALL * FROM EFFORT WHERE LOCAL_DATE = #" & inOldEffortData.Local_Date _
-            & "# And LOCAL_TIME = #" & inOldEffortData.Local_Time & "#" & tEffortString, DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
+        EffortDBRS.Open("SELECT ALL * FROM EFFORT WHERE LOCAL_DATE = #" & Format(inOldEffortData.Local_Date, "MM\/dd\/yyyy") _
+            & "# And LOCAL_TIME = #" & Format(inOldEffortData.Local_Time, "HH\:mm\:ss") & "#" & tEffortString, DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
 
         If EffortDBRS.RecordCount <> 0 Then
             If EffortDBRS.RecordCount > 1 Then
@@ -261,8 +261,8 @@ ERROR_HANDLER:
 
         On Error GoTo ERROR_HANDLER
 
-        EffortData.Open("SELECT ALL * FROM EFFORT WHERE LOCAL_DATE = #" & inLocalDate _
-            & "# And LOCAL_TIME = #" & inLocalTime & "# And Effort_Status = '" & Replace(inEffortStatus, "'", "''") & "'", DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
+        EffortData.Open("SELECT ALL * FROM EFFORT WHERE LOCAL_DATE = #" & Format(inLocalDate, "MM\/dd\/yyyy") _
+            & "# And LOCAL_TIME = #" & Format(inLocalTime, "HH\:mm\:ss") & "# And Effort_Status = '" & Replace(inEffortStatus, "'", "''") & "'", DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
 
         If EffortData.RecordCount <> 0 Then
             ' With duplicates the user is asked once and only the first match is deleted. With
@@ -313,7 +313,7 @@ ERROR_HANDLER:
         Dim datestring As String
 
         If inLocalDate <> "" And IsDate(inLocalDate) Then
-            datestring = "LOCAL_DATE = #" & CDate(inLocalDate) & "#"
+            datestring = "LOCAL_DATE = #" & Format(CDate(inLocalDate), "MM\/dd\/yyyy") & "#"
             sqlstring = datestring
         End If
 
@@ -454,7 +454,7 @@ ERROR_HANDLER:
 
         On Error GoTo ERROR_HANDLER
 
-        AcousticsData.Open("SELECT ALL * FROM ACOUSTICS WHERE LOCAL_DATE = #" & inLocalDate _
+        AcousticsData.Open("SELECT ALL * FROM ACOUSTICS WHERE LOCAL_DATE = #" & Format(inLocalDate, "MM\/dd\/yyyy") _
             & "# And CONTACT_ID = '" & Replace(inContactID, "'", "''") & "' And CONTACT_TYPE = '" & Replace(inContactType, "'", "''") & "'", DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
 
         If AcousticsData.RecordCount <> 0 Then

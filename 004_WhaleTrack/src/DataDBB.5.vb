@@ -20,10 +20,10 @@ Partial Public Class DataDBB
         Dim AcoustCommand As ADODB.Command
         AcoustCommand = New ADODB.Command
         AcoustCommand.ActiveConnection = DATADB
-        ' Date and time go into the SQL text through VB's default Date-to-String conversion
-        ' between # marks. Only contact ID and type are bound. The ? markers are positional, so
+        ' Date and time go into the SQL text between # marks, month first as Jet reads them
+        ' whatever the locale. Only contact ID and type are bound. The ? markers are positional, so
         ' the two Appends must stay in this order.
-        AcoustCommand.CommandText = "SELECT ALL * FROM ACOUSTICS WHERE LOCAL_DATE = #" & inLocalDate & "# And LOCAL_TIME = #" & inLocalTime & "# And CONTACT_ID = ? And CONTACT_TYPE = ?"
+        AcoustCommand.CommandText = "SELECT ALL * FROM ACOUSTICS WHERE LOCAL_DATE = #" & Format(inLocalDate, "MM\/dd\/yyyy") & "# And LOCAL_TIME = #" & Format(inLocalTime, "HH\:mm\:ss") & "# And CONTACT_ID = ? And CONTACT_TYPE = ?"
         ' Appending "" turns a Nothing argument into an empty string, so Len gives 0 and the
         ' parameter size is 1 rather than failing.
         AcoustCommand.Parameters.Append(AcoustCommand.CreateParameter("CONTACT_ID", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, Len(inContactID) + 1, inContactID & ""))
@@ -64,7 +64,7 @@ ErrorHandler:
         Dim AcoustCommand As ADODB.Command
         AcoustCommand = New ADODB.Command
         AcoustCommand.ActiveConnection = DATADB
-        AcoustCommand.CommandText = "SELECT ALL * FROM ACOUSTICS WHERE LOCAL_DATE = #" & inLocalDate & "# And LOCAL_TIME = #" & inLocalTime & "# And CONTACT_ID = ? And CONTACT_TYPE = ?"
+        AcoustCommand.CommandText = "SELECT ALL * FROM ACOUSTICS WHERE LOCAL_DATE = #" & Format(inLocalDate, "MM\/dd\/yyyy") & "# And LOCAL_TIME = #" & Format(inLocalTime, "HH\:mm\:ss") & "# And CONTACT_ID = ? And CONTACT_TYPE = ?"
         AcoustCommand.Parameters.Append(AcoustCommand.CreateParameter("CONTACT_ID", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, Len(inContactID) + 1, inContactID & ""))
         AcoustCommand.Parameters.Append(AcoustCommand.CreateParameter("CONTACT_TYPE", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, Len(inContactType) + 1, inContactType & ""))
 
@@ -114,7 +114,7 @@ ErrorHandler:
         AcoustCommand = New ADODB.Command
         AcoustCommand.ActiveConnection = DATADB
         ' The lookup uses the old data only; the new key values are written below.
-        AcoustCommand.CommandText = "SELECT ALL * FROM ACOUSTICS WHERE LOCAL_DATE = #" & inOldAcoustData.DateNow & "# And LOCAL_TIME = #" & inOldAcoustData.TimeNow & "# And CONTACT_ID = ? And CONTACT_TYPE = ?"
+        AcoustCommand.CommandText = "SELECT ALL * FROM ACOUSTICS WHERE LOCAL_DATE = #" & Format(inOldAcoustData.DateNow, "MM\/dd\/yyyy") & "# And LOCAL_TIME = #" & Format(inOldAcoustData.TimeNow, "HH\:mm\:ss") & "# And CONTACT_ID = ? And CONTACT_TYPE = ?"
         AcoustCommand.Parameters.Append(AcoustCommand.CreateParameter("CONTACT_ID", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, Len(inOldAcoustData.ContactID) + 1, inOldAcoustData.ContactID & ""))
         AcoustCommand.Parameters.Append(AcoustCommand.CreateParameter("CONTACT_TYPE", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, Len(inOldAcoustData.ContactType) + 1, inOldAcoustData.ContactType & ""))
         'Edit record
@@ -229,7 +229,7 @@ ErrorHandler:
         tmLocalTime = Format(inLocalTime, "HH:mm:ss")
 
         Dim sql As String
-        sql = "SELECT ALL * FROM ACOUSTICS WHERE LOCAL_DATE = #" & CDate(tmLocalDate) & "# And LOCAL_TIME = #" & CDate(tmLocalTime) & "# And CONTACT_ID = ? And CONTACT_TYPE = ?"
+        sql = "SELECT ALL * FROM ACOUSTICS WHERE LOCAL_DATE = #" & Format(CDate(tmLocalDate), "MM\/dd\/yyyy") & "# And LOCAL_TIME = #" & Format(CDate(tmLocalTime), "HH\:mm\:ss") & "# And CONTACT_ID = ? And CONTACT_TYPE = ?"
         Dim AcoustCommand As ADODB.Command
         AcoustCommand = New ADODB.Command
         AcoustCommand.ActiveConnection = DATADB

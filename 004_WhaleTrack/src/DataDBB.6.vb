@@ -14,7 +14,7 @@ Partial Public Class DataDBB
         Dim S As String = ""
         Dim Temp_ACOUSTIC() As ACOUST_PARAM
         'build search string
-        If inLocalDate <> "" And IsDate(inLocalDate) Then S = "LOCAL_DATE = #" & CDate(inLocalDate) & "#"
+        If inLocalDate <> "" And IsDate(inLocalDate) Then S = "LOCAL_DATE = #" & Format(CDate(inLocalDate), "MM\/dd\/yyyy") & "#"
         If inContactID <> "" Then
             If S <> "" Then S = S & " And "
             ' Single quotes are doubled so an apostrophe in the ID cannot end the string literal
@@ -139,7 +139,7 @@ Partial Public Class DataDBB
         Dim aRS As New ADODB.Recordset
         Dim Temp_ACOUST() As Acoustic_UniIDs
 
-        If inLocalDate <> "" And IsDate(inLocalDate) Then S = "LOCAL_DATE = #" & CDate(inLocalDate) & "#"
+        If inLocalDate <> "" And IsDate(inLocalDate) Then S = "LOCAL_DATE = #" & Format(CDate(inLocalDate), "MM\/dd\/yyyy") & "#"
         If S <> "" Then S = " WHERE " & S
         ReDim Temp_ACOUST(0)
         'open table
@@ -177,7 +177,7 @@ Partial Public Class DataDBB
 
         ' Starts with "And" because the fixed TRACK = True clause always precedes it; the trailing
         ' space in the query string separates the two.
-        If inLocalDate <> "" And IsDate(inLocalDate) Then S = "And LOCAL_DATE = #" & CDate(inLocalDate) & "#"
+        If inLocalDate <> "" And IsDate(inLocalDate) Then S = "And LOCAL_DATE = #" & Format(CDate(inLocalDate), "MM\/dd\/yyyy") & "#"
         ReDim Temp_ACOUST(0)
         'open table
         aRS.Open("SELECT DISTINCT LOCAL_DATE, CONTACT_TYPE, CONTACT_ID, TRACK FROM ACOUSTICS WHERE TRACK = True " & S, DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)

@@ -13,9 +13,9 @@ Partial Public Class DataDBB
         Dim srchStr As String = ""
         'create search string
         If inLocalDate <> "" And IsDate(inLocalDate) Then
-            ' The date is parsed and re-rendered by CDate, so any string IsDate accepts reaches
-            ' the query in the current short-date form.
-            srchStr = "LOCAL_DATE = #" & CStr(CDate(inLocalDate)) & "#"
+            ' The date is parsed by CDate and written month first, as Jet reads a # date, so any
+            ' string IsDate accepts reaches the query as the same day.
+            srchStr = "LOCAL_DATE = #" & Format(CDate(inLocalDate), "MM\/dd\/yyyy") & "#"
         End If
         If inCType <> "" Then
             If srchStr <> "" Then srchStr = srchStr & " And "
@@ -175,10 +175,9 @@ ModifyError:
         Dim srchStr As String
         If inToday <> "" Then
             If IsDate(inToday) Then
-                ' The inToday string is placed between the # delimiters exactly as given. It is
-                ' not re-rendered through CDate, so it must already be in a form the database
-                ' reads as a date.
-                srchStr = " WHERE LOCAL_DATE = #" & inToday & "#"
+                ' The inToday string is read as a date and written month first between the #
+                ' delimiters, as Jet reads it whatever the locale.
+                srchStr = " WHERE LOCAL_DATE = #" & Format(CDate(inToday), "MM\/dd\/yyyy") & "#"
             End If
         End If
         POSRecord.Open("SELECT ALL * FROM POSITIONS" & srchStr & " ORDER BY LOCAL_DATE, LOCAL_TIME", DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
@@ -321,7 +320,7 @@ DoesDataFieldExistErr:
         inList.Items.Clear()
         ' A date is only used when IsDate accepts it. Anything else lists types across all dates.
         If inDate <> "" And IsDate(inDate) Then
-            strExt = " WHERE LOCAL_DATE = #" & CStr(CDate(inDate)) & "#"
+            strExt = " WHERE LOCAL_DATE = #" & Format(CDate(inDate), "MM\/dd\/yyyy") & "#"
         End If
         Dim strDate As String
         If strExt <> "" Then

@@ -30,7 +30,7 @@ Partial Public Class DataDBB
         ' field is read by those names.
         CheckAndAddFields("ENVIRONMENTAL", GetEnv.UserParam)
 
-        Env.Open("SELECT ALL * FROM ENVIRONMENTAL WHERE LOCAL_DATE = #" & inLocalDate & "# And LOCAL_TIME = #" & inLocalTime & "#", DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
+        Env.Open("SELECT ALL * FROM ENVIRONMENTAL WHERE LOCAL_DATE = #" & Format(inLocalDate, "MM\/dd\/yyyy") & "# And LOCAL_TIME = #" & Format(inLocalTime, "HH\:mm\:ss") & "#", DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
         ' A static cursor is opened so RecordCount is an actual count and can be tested for zero
         ' and duplicates.
         If Env.RecordCount <> 0 Then
@@ -92,7 +92,7 @@ Partial Public Class DataDBB
         Dim EnvTable As New DataTable
         Dim QStr As String
         ' An empty or unparsable date leaves QStr empty, and every row is returned.
-        If inLocalDate <> "" And IsDate(inLocalDate) Then QStr = "LOCAL_DATE = #" & CDate(inLocalDate) & "#"
+        If inLocalDate <> "" And IsDate(inLocalDate) Then QStr = "LOCAL_DATE = #" & Format(CDate(inLocalDate), "MM\/dd\/yyyy") & "#"
         If QStr <> "" Then QStr = " WHERE " & QStr
         Env.Open("SELECT ALL * FROM ENVIRONMENTAL " & QStr & " ORDER BY LOCAL_DATE DESC, LOCAL_TIME DESC", DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
         For i = 0 To Env.Fields.Count - 1
@@ -232,7 +232,7 @@ Partial Public Class DataDBB
     Public Sub Delete_Environmental(ByVal inLocalDate As Date, ByVal inLocalTime As Date)
         Dim Env As New Recordset
         On Error GoTo ErrHand
-        Env.Open("SELECT ALL * FROM ENVIRONMENTAL WHERE LOCAL_DATE = #" & inLocalDate & "# And LOCAL_TIME = #" & inLocalTime & "#", DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
+        Env.Open("SELECT ALL * FROM ENVIRONMENTAL WHERE LOCAL_DATE = #" & Format(inLocalDate, "MM\/dd\/yyyy") & "# And LOCAL_TIME = #" & Format(inLocalTime, "HH\:mm\:ss") & "#", DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
         If Env.RecordCount <> 0 Then
             If Env.RecordCount > 1 Then
                 ' Only the first of the duplicates is deleted when the user answers Yes.
@@ -320,7 +320,7 @@ ErrHand:
     Public Sub Visual_ComboSightingIDs(ByVal inCombo As ComboBox, Optional ByVal inLocalDate As String = "")
         Dim QStr As String = ""
         Dim Vis As New Recordset
-        If inLocalDate <> "" And IsDate(inLocalDate) Then QStr = "LOCAL_DATE = #" & inLocalDate & "#"
+        If inLocalDate <> "" And IsDate(inLocalDate) Then QStr = "LOCAL_DATE = #" & Format(CDate(inLocalDate), "MM\/dd\/yyyy") & "#"
         If QStr <> "" Then QStr = " WHERE " & QStr
         inCombo.Items.Clear()
         ' LOCAL_DATE is part of DISTINCT, so without a date filter the same species and ID appear
@@ -350,7 +350,7 @@ ErrHand:
         On Error Resume Next
         ' Quotes are doubled so a species such as Risso's becomes 'Risso''s' inside the SQL
         ' literal.
-        Vis.Open("SELECT ALL * FROM VISUAL WHERE LOCAL_DATE = #" & inLocalDate & "# And SPECIES = '" & Replace(inSpecies, "'", "''") & "' And SIGHTING_ID = " & CStr(inSightingID) & " ORDER BY LOCAL_TIME", DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
+        Vis.Open("SELECT ALL * FROM VISUAL WHERE LOCAL_DATE = #" & Format(inLocalDate, "MM\/dd\/yyyy") & "# And SPECIES = '" & Replace(inSpecies, "'", "''") & "' And SIGHTING_ID = " & CStr(inSightingID) & " ORDER BY LOCAL_TIME", DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
         If Vis.RecordCount <> 0 Then
             ' Rows are ordered by LOCAL_TIME, so the last one is the latest report of the
             ' sighting.
@@ -368,8 +368,8 @@ ErrHand:
         Dim Vis As New Recordset
         Dim QStr As String
         On Error GoTo ErrHand
-        QStr = "LOCAL_DATE = #" & inLocalDate & "#"
-        QStr = QStr & " And LOCAL_TIME = #" & inLocalTime & "#"
+        QStr = "LOCAL_DATE = #" & Format(inLocalDate, "MM\/dd\/yyyy") & "#"
+        QStr = QStr & " And LOCAL_TIME = #" & Format(inLocalTime, "HH\:mm\:ss") & "#"
         QStr = QStr & " And SPECIES = '" & Replace(inSpecies, "'", "''") & "'"
         QStr = QStr & " And SIGHTING_ID = " & CStr(inSightingID)
         Vis.Open("SELECT ALL * FROM VISUAL WHERE " & QStr & " ORDER BY LOCAL_DATE, LOCAL_TIME", DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)

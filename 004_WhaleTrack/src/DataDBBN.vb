@@ -343,7 +343,7 @@ ErrCheckEnv:
             ' The old local date and time are the only way to find the row, because the table has
             ' no key column. Every row sharing that pair matches. The # marks make them Jet date
             ' literals.
-            .Open("SELECT ALL * FROM ENVIRONMENTAL WHERE LOCAL_DATE = #" & OldEnvData.LocalDate & "# And LOCAL_TIME = #" & OldEnvData.LocalTime & "#", DATADB, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
+            .Open("SELECT ALL * FROM ENVIRONMENTAL WHERE LOCAL_DATE = #" & Format(OldEnvData.LocalDate, "MM\/dd\/yyyy") & "# And LOCAL_TIME = #" & Format(OldEnvData.LocalTime, "HH\:mm\:ss") & "#", DATADB, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
 		End With
 
 		' The static cursor gives an exact RecordCount, so 0 here reliably means no row matched.

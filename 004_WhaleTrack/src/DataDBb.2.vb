@@ -11,10 +11,10 @@ Partial Public Class DataDBB
     Public Function Get_VisualData(ByVal inLocalDate As Date, ByVal inLocalTime As Date, ByVal inSpecies As String, ByVal inSightingID As Single) As Visual_Dataa
         Dim rs As New ADODB.Recordset
         Dim X As String
-        ' The # delimiters mark a date literal in the query. The Date value is turned into text by
-        ' plain string concatenation.
-        X = "LOCAL_DATE = #" & inLocalDate & "#"
-        X = X & " And LOCAL_TIME = #" & inLocalTime & "#"
+        ' The # delimiters mark a date literal in the query, which Jet reads month first, so the
+        ' date and time are written in that form whatever the locale.
+        X = "LOCAL_DATE = #" & Format(inLocalDate, "MM\/dd\/yyyy") & "#"
+        X = X & " And LOCAL_TIME = #" & Format(inLocalTime, "HH\:mm\:ss") & "#"
         ' Single quotes are doubled so that a species name with an apostrophe stays inside the SQL
         ' string literal.
         X = X & " And SPECIES = '" & Replace(inSpecies, "'", "''") & "'"
@@ -76,7 +76,7 @@ Partial Public Class DataDBB
         ' Text that is not a date is skipped without an error, and that search widens to all
         ' dates.
         If inLocalDate <> "" And IsDate(inLocalDate) Then
-            X = "LOCAL_DATE = #" & CDate(inLocalDate) & "#"
+            X = "LOCAL_DATE = #" & Format(CDate(inLocalDate), "MM\/dd\/yyyy") & "#"
         End If
         If inSpecies <> "" Then
             Q1 = "SPECIES = '" & Replace(inSpecies, "'", "''") & "'"
@@ -159,7 +159,7 @@ Partial Public Class DataDBB
     Public Function Get_Visual_Last(ByVal inLocalDate As String, ByVal inSpecies As String, ByVal inSightingID As Single) As Visual_Dataa
         Dim rs As New ADODB.Recordset
         On Error Resume Next
-        rs.Open("SELECT ALL * FROM VISUAL WHERE LOCAL_DATE = #" & CDate(inLocalDate) & "# And SPECIES = '" & Replace(inSpecies, "'", "''") & "' And SIGHTING_ID = " & inSightingID & " ORDER BY LOCAL_TIME", DATADB, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
+        rs.Open("SELECT ALL * FROM VISUAL WHERE LOCAL_DATE = #" & Format(CDate(inLocalDate), "MM\/dd\/yyyy") & "# And SPECIES = '" & Replace(inSpecies, "'", "''") & "' And SIGHTING_ID = " & inSightingID & " ORDER BY LOCAL_TIME", DATADB, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         If rs.RecordCount Then
             ' The rows are sorted by LOCAL_TIME, so the last row is the latest one.
             rs.MoveLast()
@@ -207,8 +207,8 @@ Partial Public Class DataDBB
 		Dim Azimuth As Double
 		Dim G As GeoRtn
 		X = ""
-		X = "LOCAL_DATE = #" & inOldData.LocalDate & "#"
-		X = X & " And LOCAL_TIME = #" & inOldData.LocalTime & "#"
+		X = "LOCAL_DATE = #" & Format(inOldData.LocalDate, "MM\/dd\/yyyy") & "#"
+		X = X & " And LOCAL_TIME = #" & Format(inOldData.LocalTime, "HH\:mm\:ss") & "#"
 		X = X & " And SPECIES = '" & Replace(inOldData.Species, "'", "''") & "'"
 		X = X & " And SIGHTING_ID = " & inOldData.Sighting_ID
 		rs.Open("SELECT ALL * FROM VISUAL WHERE " & X & " ORDER BY LOCAL_DATE, LOCAL_TIME", DATADB, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)

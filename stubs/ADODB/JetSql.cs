@@ -56,7 +56,7 @@ namespace ADODB
                 {
                     int j = sql.IndexOf('#', i + 1);
                     if (j < 0) throw new FormatException("Syntax error in date in query expression.");
-                    sb.Append(ParseDate(sql.Substring(i + 1, j - i - 1)).ToString("R", Inv));
+                    sb.Append(ParseDate(sql.Substring(i + 1, j - i - 1), true).ToString("R", Inv));
                     i = j;
                 }
                 else if (ch == '[')
@@ -174,14 +174,16 @@ namespace ADODB
             return JetType.Other;
         }
 
-        /// <summary>Text to an OLE Automation date; a time alone lands on 1899-12-30 as in Jet. The text
-        /// comes from VB's Date to String (current culture), so that culture is tried first, then
-        /// month first (Jet's own reading of #literals#).</summary>
-        internal static double ParseDate(string s)
+        /// <summary>Text to an OLE Automation date; a time alone lands on 1899-12-30 as in Jet. Text written
+        /// to a field comes from VB's Date to String (current culture), so that culture is tried first,
+        /// then month first. A #literal# is read as Jet reads it whatever the locale: month first
+        /// (m/d/yyyy), and only where that is impossible by the current culture.</summary>
+        internal static double ParseDate(string s, bool literal = false)
         {
             const DateTimeStyles st = DateTimeStyles.AllowWhiteSpaces | DateTimeStyles.NoCurrentDateDefault;
+            CultureInfo first = literal ? Inv : CultureInfo.CurrentCulture, then = literal ? CultureInfo.CurrentCulture : Inv;
             DateTime d;
-            if (DateTime.TryParse(s, CultureInfo.CurrentCulture, st, out d) || DateTime.TryParse(s, Inv, st, out d))
+            if (DateTime.TryParse(s, first, st, out d) || DateTime.TryParse(s, then, st, out d))
                 return d.ToOADate();
             throw new InvalidCastException("Data type mismatch: '" + s + "' is not a date.");
         }

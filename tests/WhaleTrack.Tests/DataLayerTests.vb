@@ -278,6 +278,41 @@ Public Class DataLayerTests
     End Sub
 
     <Fact>
+    Public Sub DayFirstCulture_TheRecordsOfTheGivenDayAreFoundEditedAndDeleted()
+        InTemp(Sub(dir, s, db)
+                   Dim was As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+                   Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+                   Try
+                       ' 5 January shows as 05/01/2024 here, which read month first is 1 May.
+                       Dim jan As Date = #1/5/2024#, may As Date = #5/1/2024#
+                       Dim a As DataDBB.ACOUST_PARAM
+                       a.TimeNow = #10:00:00 AM# : a.ContactID = "A1" : a.ContactType = "Sperm"
+                       For Each d As Date In {jan, may}
+                           db.Add_Environmental(d, #8:00:00 AM#, d, #10:00:00 AM#, 10, 20, "None", "Blue", "Good", d.ToString("MMM"), 50, 3, 20, "N", 1, "S", 15, 1010, New String(,) {{"SEA_STATE"}, {"calm"}})
+                           a.DateNow = d : a.CallType = d.ToString("MMM")
+                           db.ADD_ACOUSTICS(a)
+                           db.Add_Ship_Point(0, d, #8:00:00 AM#, d, #10:00:00 AM#, 10, -20, 12, 90)
+                       Next
+                       Dim e As DataDBB.Env_Data = db.Get_Environmental(jan, #10:00:00 AM#, {"SEA_STATE"})
+                       Assert.Equal("Jan", e.Weather)
+                       Dim n As DataDBB.Env_Data = e
+                       n.Weather = "Rain"
+                       db.Edit_Environmental(e, n)
+                       Assert.Equal({"Rain"}, db.Environmental_Table(CStr(jan)).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Weather"))).ToArray())
+                       UiHelper.Answer(MsgBoxResult.Yes, MsgBoxResult.Yes)
+                       db.Delete_Environmental(jan, #10:00:00 AM#)
+                       Assert.Equal("May", db.Environmental_Table().Rows(0)("Weather"))
+                       Assert.Equal("Jan", db.Get_Acoustics(jan, #10:00:00 AM#, "A1", "Sperm").CallType)
+                       db.Delete_Acoustics(jan, #10:00:00 AM#, "A1", "Sperm")
+                       Assert.Equal({may}, db.Get_AcousticsMultiple().Select(Function(x) x.DateNow).ToArray())
+                       Assert.Equal(2, db.Get_Past_Ship_Positions(jan).Length)
+                   Finally
+                       Threading.Thread.CurrentThread.CurrentCulture = was
+                   End Try
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Lists_DatesTypesAndIds_WithATextContactId()
         InTemp(Sub(dir, s, db)
                    db.Add_Sighting(1, D, #8:03:00 AM#, D, #10:03:00 AM#, 10.0, -20.0, 30.0, 12.0, True, "Obs", "Bridge", 10.0F, "Binoculars", 0.1F, "Sperm Whales", "N", 1, 2, 3, "Travel", 1.0F, 60.0F, False, 20.0F, 1000.0F)

@@ -76,12 +76,12 @@ Partial Public Class DataDBB
       If rs.RecordCount <> 0 Then
         rs.MoveFirst()
         Do While rs.EOF = False
-          Adder = True
+          ' A null or empty ID is never added.
+          Adder = IsDBNull(rs.Fields("CONTACT_ID").Value) = False AndAlso rs.Fields("CONTACT_ID").Value <> ""
           ' A contact ID already in the list, for example one shared with a sighting, is skipped
           ' so it appears only once.
           For i = 0 To inList.Items.Count - 1
-            ' A null or empty ID clears Adder, but only while the list has items to loop over.
-            If IsDBNull(rs.Fields("CONTACT_ID").Value) = False And rs.Fields("CONTACT_ID").Value <> "" Then
+            If IsDBNull(rs.Fields("CONTACT_ID").Value) = False AndAlso rs.Fields("CONTACT_ID").Value <> "" Then
               ' Compared as text: a sighting ID in the list is a number, a contact ID need not be.
               If rs.Fields("CONTACT_ID").Value = CStr(inList.Items(i)) Then
                 Adder = False

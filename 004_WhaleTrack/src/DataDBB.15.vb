@@ -200,8 +200,8 @@ Partial Public Class DataDBB
     End Function
 
     ''' <summary>
-    ''' Builds a field definition. Every field has width 12. Precision 12 is set only for double
-    ''' fields.
+    ''' Builds a field definition. Every field has width 12. Precision 6 is set only for double
+    ''' fields; the width holds the decimals, so sign and integer digits keep 5 places (-179.123456).
     ''' </summary>
     Private Function ADDMAPField(ByVal inFieldName As String, ByVal FieldType As MapWinGIS.FieldType) As MapWinGIS.Field
         Dim FtmpFieldMap As MapWinGIS.Field = Nothing
@@ -211,7 +211,7 @@ Partial Public Class DataDBB
         FtmpFieldMap.Type = FieldType
         Select Case FieldType
             Case MapWinGIS.FieldType.DOUBLE_FIELD
-                FtmpFieldMap.Precision = 12
+                FtmpFieldMap.Precision = 6
         End Select
         FtmpFieldMap.Width = 12
         Return FtmpFieldMap

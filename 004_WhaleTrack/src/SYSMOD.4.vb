@@ -30,7 +30,7 @@ Partial Module SYSMOD
                     ShipField.Type = MapWinGIS.FieldType.STRING_FIELD
                 Case Else
                     ShipField.Type = MapWinGIS.FieldType.DOUBLE_FIELD
-                    ShipField.Precision = 12
+                    ShipField.Precision = 6
             End Select
             ShipShp.EditInsertField(ShipField, n)
         Next

@@ -252,6 +252,7 @@ err_handler:
         If CommentRecordset.RecordCount <> Nothing Then
             If CommentRecordset.RecordCount > 1 Then
                 If MsgBox("There are multiple records with the same date, time, and comment!" & vbNewLine & "Do you want to edit the first entry?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
+                    CommentRecordset.Close()
                     Exit Sub
                 End If
             End If
@@ -290,18 +291,29 @@ err_handler:
             ' first is deleted, and only if the user agrees.
             If CommentRecordSet.RecordCount > 1 Then
                 If MsgBox("There are multiple records with the same date, time, and comment!" & vbNewLine & "Do you want to delete one of these records?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
+                    CommentRecordSet.Close()
                     Exit Sub
                 End If
             Else
                 If MsgBox("Are you sure you want to delete this record?" & vbNewLine & "Date: " & inCommentData.Local_Date & vbNewLine & "Time: " & inCommentData.Local_Time & vbNewLine & "Comment: " & inCommentData.Comment, MsgBoxStyle.YesNo) = MsgBoxResult.No Then
+                    CommentRecordSet.Close()
                     Exit Sub
                 End If
             End If
 
             CommentRecordSet.MoveFirst()
+            ' Rows found on date and time alone (the second query above) are passed over up to the
+            ' one with the comment's own text, so no other comment at that time is deleted.
+            Do Until CommentRecordSet.EOF OrElse StrComp(CommentRecordSet.Fields("COMMENT").Value & "", inCommentData.Comment & "", CompareMethod.Text) = 0
+                CommentRecordSet.MoveNext()
+            Loop
 
-            CommentRecordSet.Delete(AffectEnum.adAffectCurrent)
-            CommentRecordSet.Update()
+            If CommentRecordSet.EOF Then
+                MsgBox("Unable to find record!")
+            Else
+                CommentRecordSet.Delete(AffectEnum.adAffectCurrent)
+                CommentRecordSet.Update()
+            End If
         Else
             MsgBox("Unable to find record!")
         End If

@@ -229,6 +229,7 @@ Partial Public Class DataDBB
             RSOUT.Close()
             RSIN.Close()
         Next i
+        IMPORTDATADB.Close()
     End Function
 
 #End Region

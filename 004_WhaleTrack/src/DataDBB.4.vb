@@ -195,6 +195,7 @@ Partial Public Class DataDBB
             If EffortDBRS.RecordCount > 1 Then
                 If (MsgBox("There are multiple records with the same date, time, and effort message!" _
                 & vbNewLine & "Do you want to edit the first entry?", MsgBoxStyle.YesNo)) = MsgBoxResult.No Then
+                    EffortDBRS.Close()
                     Exit Sub
                 End If
             End If
@@ -270,6 +271,7 @@ ERROR_HANDLER:
             If EffortData.RecordCount > 1 Then
                 If (MsgBox("There are multiple records with the same date, time, and effort message!" _
                 & vbNewLine & "Do you want to delete one of these records?", MsgBoxStyle.YesNo)) = MsgBoxResult.No Then
+                    EffortData.Close()
                     Exit Sub
                 End If
             Else
@@ -277,6 +279,7 @@ ERROR_HANDLER:
                 & vbNewLine & "Date: " & inLocalDate _
                 & vbNewLine & "Time: " & inLocalTime _
                 & vbNewLine & "Effort Status: " & inEffortStatus, MsgBoxStyle.YesNo)) = MsgBoxResult.No Then
+                    EffortData.Close()
                     Exit Sub
                 End If
             End If
@@ -475,6 +478,7 @@ ERROR_HANDLER:
         Exit Sub
 
 ERROR_HANDLER:
+        MsgBox("Unable to change acoustics color!" & vbNewLine & Err.Description)
 
     End Sub
 

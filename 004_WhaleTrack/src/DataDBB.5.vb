@@ -14,8 +14,7 @@ Partial Public Class DataDBB
         Dim AcoustRecord As ADODB.Recordset
         AcoustRecord = New ADODB.Recordset
 
-        ' ErrorHandler holds no statements, so any failure here returns to the caller silently,
-        ' with no message or error raised.
+        ' Any failure here is shown in a message box and not raised to the caller.
         On Error GoTo ErrorHandler
         Dim AcoustCommand As ADODB.Command
         AcoustCommand = New ADODB.Command
@@ -49,7 +48,7 @@ Partial Public Class DataDBB
         End With
         Exit Sub
 ErrorHandler:
-
+        MsgBox("Unable to change acoustics color!" & Chr(13) & Chr(10) & Err.Description)
     End Sub
 
     ''' <summary>
@@ -80,10 +79,12 @@ ErrorHandler:
                 ' lists the key values so the user can check them.
                 If .RecordCount > 1 Then
                     If (MsgBox("There are multiple records with the same date, time, contact type and contact id!" & Chr(13) & Chr(10) & "Do you want to delete one of these records?", MsgBoxStyle.YesNo)) = MsgBoxResult.No Then
+                        .Close()
                         Exit Sub
                     End If
                 Else
                     If (MsgBox("Are you sure you want to delete this record?" & Chr(13) & Chr(10) & "Date: " & inLocalDate & Chr(13) & Chr(10) & "Time: " & inLocalTime & Chr(13) & Chr(10) & "Contact Type: " & inContactType & Chr(13) & Chr(10) & "Contact ID: " & inContactID, MsgBoxStyle.YesNo)) = MsgBoxResult.No Then
+                        .Close()
                         Exit Sub
                     End If
                 End If
@@ -97,7 +98,7 @@ ErrorHandler:
         End With
         Exit Sub
 ErrorHandler:
-        ' Unlike the colour change, failures here are reported with the provider's error text.
+        ' As in the colour change, failures are reported with the provider's error text.
         MsgBox("Unable to delete acoustics data!" & Chr(13) & Chr(10) & Err.Description)
     End Sub
 
@@ -128,6 +129,7 @@ ErrorHandler:
                 If .RecordCount > 1 Then
                     ' Only the first duplicate is edited; the others keep their old values.
                     If (MsgBox("There are multiple records with the same date, time, contact type, and contact id!" & Chr(13) & Chr(10) & "Do you want to edit the first entry?", MsgBoxStyle.YesNo)) = MsgBoxResult.No Then
+                        .Close()
                         Exit Sub
                     End If
                 End If

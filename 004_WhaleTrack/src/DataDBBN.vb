@@ -360,6 +360,7 @@ ErrCheckEnv:
 		If TabEnv.RecordCount > 1 Then
             If MsgBox("There are multiple records with the same date and time!" & vbCrLf & _
             "Would you like to continue?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
+                TabEnv.Close()
                 Exit Sub
             End If
 		End If

@@ -215,7 +215,7 @@ Partial Public Class DataDBB
 		If rs.RecordCount Then
 			If rs.RecordCount > 1 Then
 				' Answering No leaves the record unchanged.
-				If MsgBox("There are multiple records with the same date, time, species and sighing id!" & vbCrLf & "Do you want to edit the first entry?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
+				If MsgBox("There are multiple records with the same date, time, species and sighing id!" & vbCrLf & "Do you want to edit the first entry?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then rs.Close() : Exit Sub
 			End If
 			rs.MoveFirst()
 			' True bearing is vessel heading plus relative bearing, brought into 0 to under 360.

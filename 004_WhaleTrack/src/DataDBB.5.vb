@@ -14,16 +14,15 @@ Partial Public Class DataDBB
         Dim AcoustRecord As ADODB.Recordset
         AcoustRecord = New ADODB.Recordset
 
-        ' ErrorHandler holds no statements, so any failure here returns to the caller silently,
-        ' with no message or error raised.
+        ' Any failure here is shown in a message box and not raised to the caller.
         On Error GoTo ErrorHandler
         Dim AcoustCommand As ADODB.Command
         AcoustCommand = New ADODB.Command
         AcoustCommand.ActiveConnection = DATADB
-        ' Date and time go into the SQL text through VB's default Date-to-String conversion
-        ' between # marks. Only contact ID and type are bound. The ? markers are positional, so
+        ' Date and time go into the SQL text between # marks, month first as Jet reads them
+        ' whatever the locale. Only contact ID and type are bound. The ? markers are positional, so
         ' the two Appends must stay in this order.
-        AcoustCommand.CommandText = "SELECT ALL * FROM ACOUSTICS WHERE LOCAL_DATE = #" & inLocalDate & "# And LOCAL_TIME = #" & inLocalTime & "# And CONTACT_ID = ? And CONTACT_TYPE = ?"
+        AcoustCommand.CommandText = "SELECT ALL * FROM ACOUSTICS WHERE LOCAL_DATE = #" & Format(inLocalDate, "MM\/dd\/yyyy") & "# And LOCAL_TIME = #" & Format(inLocalTime, "HH\:mm\:ss") & "# And CONTACT_ID = ? And CONTACT_TYPE = ?"
         ' Appending "" turns a Nothing argument into an empty string, so Len gives 0 and the
         ' parameter size is 1 rather than failing.
         AcoustCommand.Parameters.Append(AcoustCommand.CreateParameter("CONTACT_ID", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, Len(inContactID) + 1, inContactID & ""))
@@ -49,7 +48,7 @@ Partial Public Class DataDBB
         End With
         Exit Sub
 ErrorHandler:
-
+        MsgBox("Unable to change acoustics color!" & Chr(13) & Chr(10) & Err.Description)
     End Sub
 
     ''' <summary>
@@ -64,7 +63,7 @@ ErrorHandler:
         Dim AcoustCommand As ADODB.Command
         AcoustCommand = New ADODB.Command
         AcoustCommand.ActiveConnection = DATADB
-        AcoustCommand.CommandText = "SELECT ALL * FROM ACOUSTICS WHERE LOCAL_DATE = #" & inLocalDate & "# And LOCAL_TIME = #" & inLocalTime & "# And CONTACT_ID = ? And CONTACT_TYPE = ?"
+        AcoustCommand.CommandText = "SELECT ALL * FROM ACOUSTICS WHERE LOCAL_DATE = #" & Format(inLocalDate, "MM\/dd\/yyyy") & "# And LOCAL_TIME = #" & Format(inLocalTime, "HH\:mm\:ss") & "# And CONTACT_ID = ? And CONTACT_TYPE = ?"
         AcoustCommand.Parameters.Append(AcoustCommand.CreateParameter("CONTACT_ID", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, Len(inContactID) + 1, inContactID & ""))
         AcoustCommand.Parameters.Append(AcoustCommand.CreateParameter("CONTACT_TYPE", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, Len(inContactType) + 1, inContactType & ""))
 
@@ -80,10 +79,12 @@ ErrorHandler:
                 ' lists the key values so the user can check them.
                 If .RecordCount > 1 Then
                     If (MsgBox("There are multiple records with the same date, time, contact type and contact id!" & Chr(13) & Chr(10) & "Do you want to delete one of these records?", MsgBoxStyle.YesNo)) = MsgBoxResult.No Then
+                        .Close()
                         Exit Sub
                     End If
                 Else
                     If (MsgBox("Are you sure you want to delete this record?" & Chr(13) & Chr(10) & "Date: " & inLocalDate & Chr(13) & Chr(10) & "Time: " & inLocalTime & Chr(13) & Chr(10) & "Contact Type: " & inContactType & Chr(13) & Chr(10) & "Contact ID: " & inContactID, MsgBoxStyle.YesNo)) = MsgBoxResult.No Then
+                        .Close()
                         Exit Sub
                     End If
                 End If
@@ -97,7 +98,7 @@ ErrorHandler:
         End With
         Exit Sub
 ErrorHandler:
-        ' Unlike the colour change, failures here are reported with the provider's error text.
+        ' As in the colour change, failures are reported with the provider's error text.
         MsgBox("Unable to delete acoustics data!" & Chr(13) & Chr(10) & Err.Description)
     End Sub
 
@@ -114,7 +115,7 @@ ErrorHandler:
         AcoustCommand = New ADODB.Command
         AcoustCommand.ActiveConnection = DATADB
         ' The lookup uses the old data only; the new key values are written below.
-        AcoustCommand.CommandText = "SELECT ALL * FROM ACOUSTICS WHERE LOCAL_DATE = #" & inOldAcoustData.DateNow & "# And LOCAL_TIME = #" & inOldAcoustData.TimeNow & "# And CONTACT_ID = ? And CONTACT_TYPE = ?"
+        AcoustCommand.CommandText = "SELECT ALL * FROM ACOUSTICS WHERE LOCAL_DATE = #" & Format(inOldAcoustData.DateNow, "MM\/dd\/yyyy") & "# And LOCAL_TIME = #" & Format(inOldAcoustData.TimeNow, "HH\:mm\:ss") & "# And CONTACT_ID = ? And CONTACT_TYPE = ?"
         AcoustCommand.Parameters.Append(AcoustCommand.CreateParameter("CONTACT_ID", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, Len(inOldAcoustData.ContactID) + 1, inOldAcoustData.ContactID & ""))
         AcoustCommand.Parameters.Append(AcoustCommand.CreateParameter("CONTACT_TYPE", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, Len(inOldAcoustData.ContactType) + 1, inOldAcoustData.ContactType & ""))
         'Edit record
@@ -128,6 +129,7 @@ ErrorHandler:
                 If .RecordCount > 1 Then
                     ' Only the first duplicate is edited; the others keep their old values.
                     If (MsgBox("There are multiple records with the same date, time, contact type, and contact id!" & Chr(13) & Chr(10) & "Do you want to edit the first entry?", MsgBoxStyle.YesNo)) = MsgBoxResult.No Then
+                        .Close()
                         Exit Sub
                     End If
                 End If
@@ -229,7 +231,7 @@ ErrorHandler:
         tmLocalTime = Format(inLocalTime, "HH:mm:ss")
 
         Dim sql As String
-        sql = "SELECT ALL * FROM ACOUSTICS WHERE LOCAL_DATE = #" & CDate(tmLocalDate) & "# And LOCAL_TIME = #" & CDate(tmLocalTime) & "# And CONTACT_ID = ? And CONTACT_TYPE = ?"
+        sql = "SELECT ALL * FROM ACOUSTICS WHERE LOCAL_DATE = #" & Format(CDate(tmLocalDate), "MM\/dd\/yyyy") & "# And LOCAL_TIME = #" & Format(CDate(tmLocalTime), "HH\:mm\:ss") & "# And CONTACT_ID = ? And CONTACT_TYPE = ?"
         Dim AcoustCommand As ADODB.Command
         AcoustCommand = New ADODB.Command
         AcoustCommand.ActiveConnection = DATADB

@@ -349,8 +349,12 @@ Public Class ChartJobsTests
                      Assert.Equal(New Object() {True, tracked, False}, rows("TRACK").ToArray())
                      Assert.Equal(tracked, Drawn(f).Contains(Item(1, Color.Magenta, 2, -52.6, 47.6)))
                  Next
-                 ' Change Color gives B2 the colour the colour dialog holds (closed unchanged).
+                 ' Change Color gives B2 the colour the colour dialog holds (closed with OK); a cancelled one changes nothing.
                  f.ColorDialog1.Color = Color.Green
+                 UiHelper.Answer(DialogResult.OK)
+                 f.MenuItem112.PerformClick()
+                 Click(f, MouseButtons.Left, -52.51, 47.56)
+                 f.ColorDialog1.Color = Color.Red
                  f.MenuItem112.PerformClick()
                  Click(f, MouseButtons.Left, -52.51, 47.56)
                  Assert.Equal(Color.Green.ToArgb(), CInt(rows("DRAW_COLOR")(2)))

@@ -95,8 +95,8 @@ Public Class ExcelTests
         Return lines
     End Function
 
-    ''' <summary>The import as the menu starts it: XLS_TABLESS lists the sheets, and name is picked.</summary>
-    Private Shared Sub ImportSheet(ByVal file As String, ByVal kind As XLS_TABLESS.DType, ByVal name As String)
+    ''' <summary>The import as the menu starts it (or the menu item given): XLS_TABLESS lists the sheets, and name is picked.</summary>
+    Private Shared Sub ImportSheet(ByVal file As String, ByVal kind As XLS_TABLESS.DType, ByVal name As String, Optional ByVal menu As MenuItem = Nothing)
         Dim t As New Timer With {.Interval = 50}
         AddHandler t.Tick, Sub()
                                Dim f As XLS_TABLESS = Application.OpenForms.OfType(Of XLS_TABLESS)().FirstOrDefault()
@@ -106,8 +106,12 @@ Public Class ExcelTests
                                CType(f.Controls("Button1"), Button).PerformClick()
                            End Sub
         t.Start()
-        Dim XLS As New XLS_TABLESS
-        XLS.Set_ExcelFile(file, kind)
+        If menu IsNot Nothing Then
+            menu.PerformClick()
+        Else
+            Dim XLS As New XLS_TABLESS
+            XLS.Set_ExcelFile(file, kind)
+        End If
         t.Dispose()
     End Sub
 
@@ -226,6 +230,21 @@ Public Class ExcelTests
                    Assert.Matches("# Imported: 1 .*\n.*# Failed: 1 ", UiHelper.Messages.Last())
                    Assert.Equal(1, RowCount(table))
                End Sub)
+    End Sub
+
+    ''' <summary>J52 from the main window's menu, then again with the file dialog cancelled: the rows come in once.</summary>
+    <Fact>
+    Public Sub ImportFromTheMenu_ACancelledDialogImportsNothing()
+        MainWindowTests.WithWindow(Sub(f, dir)
+                                       Dim file As String = Path.Combine(dir, "in.xls")
+                                       SYSMOD.DataDB.ADD_COMMENT(D, #8:00:00 AM#, D, #10:00:00 AM#, "first")
+                                       SYSMOD.DataDB.Export_Data_Excel(file, ExportType.Comments)
+                                       For Each answer As String In {file, Nothing}
+                                           UiHelper.Answer(answer)
+                                           ImportSheet(file, XLS_TABLESS.DType.Comments, "COMMENTS", f.MenuItem77)
+                                       Next
+                                       Assert.Equal(2, RowCount("COMMENTS"))
+                                   End Sub)
     End Sub
 
     ''' <summary>A user parameter of ENVIRONMENTAL is exported after the 18 fixed columns, and imported back as a column.</summary>

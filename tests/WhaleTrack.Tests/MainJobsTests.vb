@@ -241,8 +241,11 @@ Public Class MainJobsTests
                  Dim it As ListViewItem = f.ListView1.Items(f.ListView1.Items.Count - 1)
                  it.Focused = True : it.Selected = True
                  Assert.Equal("Click A1", f.ComboBox7.Text & " " & f.TextBox24.Text)
-                 ' The colour dialog is closed unchanged, so the colour it holds is the one applied.
+                 ' The colour dialog is closed with OK on the colour it holds; then a cancelled one changes nothing.
                  f.ColorDialog1.Color = Color.Green
+                 UiHelper.Answer(DialogResult.OK)
+                 f.MenuItem65.PerformClick()
+                 f.ColorDialog1.Color = Color.Red
                  f.MenuItem65.PerformClick()
                  Assert.Equal(Color.Green.ToArgb, it.BackColor.ToArgb)
                  Assert.Equal(Color.Green.ToArgb, CInt(Rows("SELECT * FROM ACOUSTICS", "DRAW_COLOR").Single()(0)))

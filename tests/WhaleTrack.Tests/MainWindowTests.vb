@@ -97,6 +97,23 @@ Public Class MainWindowTests
                    End Sub)
     End Sub
 
+    ''' <summary>Import WhaleTrack Database twice, the second time cancelled: the rows come in once.</summary>
+    <Fact>
+    Public Sub ImportDatabaseCancelledImportsNothing()
+        WithWindow(Sub(f, dir)
+                       Dim other As String = Path.Combine(dir, "other.mdb"), db As New DataDBB
+                       db.CreateDataDB(other)
+                       db.OpenDataDB(other)
+                       db.ADD_COMMENT(Today, #8:00:00 AM#, Today, #10:00:00 AM#, "there")
+                       db.CloseDataDB()
+                       For Each answer As String In {other, Nothing}
+                           UiHelper.Answer(answer)
+                           f.MenuItem76.PerformClick()
+                       Next
+                       Assert.Equal(1, SYSMOD.DataDB.Comment_Table().Rows.Count)
+                   End Sub)
+    End Sub
+
     <Fact>
     Public Sub ClosingTheWindowShutsDownItsPartsAndItsClientServerWindow()
         WithWindow(Sub(f, dir)

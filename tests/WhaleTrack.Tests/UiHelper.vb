@@ -8,8 +8,9 @@ Option Explicit On
 ''' Test helper: runs test code on one long-lived STA thread with a WinForms message loop, and answers
 ''' the program's message boxes and file dialogs as a person would, recording each message box text.
 ''' Queue answers with Answer before the action that shows them: a MsgBoxResult for a message box,
-''' a String path for a file dialog, Nothing to cancel a file dialog. An unexpected message box is
-''' answered with its most cautious button (No, Cancel, else OK); an unexpected file dialog is cancelled.
+''' a String path for a file dialog, Nothing to cancel a file dialog, a DialogResult to close a colour
+''' dialog with it. An unexpected message box is answered with its most cautious button (No, Cancel,
+''' else OK); an unexpected file or colour dialog is cancelled.
 ''' </summary>
 Public NotInheritable Class UiHelper
     Private Shared UiThread As Threading.Thread
@@ -154,6 +155,10 @@ Public NotInheritable Class UiHelper
 
     Private Shared Sub AnswerFileDialog(ByVal f As Form)
         Dim a As Object = NextAnswer()
+        If TypeOf a Is DialogResult Then
+            f.DialogResult = a
+            Return
+        End If
         If Not TypeOf a Is String OrElse CStr(a) = "(none)" Then
             f.DialogResult = DialogResult.Cancel
             Return

@@ -403,7 +403,7 @@ Partial Public Class WhaleTrack
         On Error Resume Next
 
         If ListView1.FocusedItem.Text <> "" Then
-            ColorDialog1.ShowDialog()
+            If ColorDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
             ListView1.FocusedItem.BackColor = ColorDialog1.Color
 
             ' The ID (column 1) is passed before the type (column 0). Only today's records are

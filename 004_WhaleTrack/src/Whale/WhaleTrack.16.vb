@@ -354,7 +354,7 @@ Partial Public Class WhaleTrack
         Dim XLS As New XLS_TABLESS
 
         OpenFileDialog1.Filter = "Comment Excel File (*.xls)|*.xls"
-        OpenFileDialog1.ShowDialog()
+        If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         ' An import starts only for a name that exists on disk; otherwise a message is shown.
         If OpenFileDialog1.FileName <> Nothing Then
             If File.Exists(OpenFileDialog1.FileName) = True Then
@@ -369,7 +369,7 @@ Partial Public Class WhaleTrack
         Dim XLS As New XLS_TABLESS
 
         OpenFileDialog1.Filter = "Effort Excel File (*.xls)|*.xls"
-        OpenFileDialog1.ShowDialog()
+        If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         If OpenFileDialog1.FileName <> Nothing Then
             If File.Exists(OpenFileDialog1.FileName) = True Then
                 XLS.Set_ExcelFile(OpenFileDialog1.FileName, XLS_TABLESS.DType.Effort)
@@ -383,7 +383,7 @@ Partial Public Class WhaleTrack
         Dim XLS As New XLS_TABLESS
 
         OpenFileDialog1.Filter = "Ship Log Excel File (*.xls)|*.xls"
-        OpenFileDialog1.ShowDialog()
+        If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         If OpenFileDialog1.FileName <> Nothing Then
             If File.Exists(OpenFileDialog1.FileName) = True Then
                 XLS.Set_ExcelFile(OpenFileDialog1.FileName, XLS_TABLESS.DType.Ship_Log)
@@ -397,7 +397,7 @@ Partial Public Class WhaleTrack
         Dim XLS As New XLS_TABLESS
 
         OpenFileDialog1.Filter = "Ship Log Excel File (*.xls)|*.xls"
-        OpenFileDialog1.ShowDialog()
+        If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         If OpenFileDialog1.FileName <> Nothing Then
             If File.Exists(OpenFileDialog1.FileName) = True Then
                 XLS.Set_ExcelFile(OpenFileDialog1.FileName, XLS_TABLESS.DType.Environmental)
@@ -411,7 +411,7 @@ Partial Public Class WhaleTrack
         Dim XLS As New XLS_TABLESS
 
         OpenFileDialog1.Filter = "Visual Excel File (*.xls)|*.xls"
-        OpenFileDialog1.ShowDialog()
+        If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         If OpenFileDialog1.FileName <> Nothing Then
             If File.Exists(OpenFileDialog1.FileName) = True Then
                 XLS.Set_ExcelFile(OpenFileDialog1.FileName, XLS_TABLESS.DType.Visual)
@@ -425,7 +425,7 @@ Partial Public Class WhaleTrack
         Dim XLS As New XLS_TABLESS
 
         OpenFileDialog1.Filter = "Visual Excel File (*.xls)|*.xls"
-        OpenFileDialog1.ShowDialog()
+        If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         If OpenFileDialog1.FileName <> Nothing Then
             If File.Exists(OpenFileDialog1.FileName) = True Then
                 XLS.Set_ExcelFile(OpenFileDialog1.FileName, XLS_TABLESS.DType.Acoustics)
@@ -441,7 +441,7 @@ Partial Public Class WhaleTrack
     ''' </summary>
     Private Sub MenuItem82_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem82.Click
         SaveFileDialog1.Filter = "Excel File (*.xls)|*.xls"
-        SaveFileDialog1.ShowDialog()
+        If SaveFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
 
         If SaveFileDialog1.FileName <> Nothing Then
             ' An existing file is never overwritten; the user must pick a new name.
@@ -454,7 +454,7 @@ Partial Public Class WhaleTrack
     End Sub
     Private Sub MenuItem83_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem83.Click
         SaveFileDialog1.Filter = "Excel File (*.xls)|*.xls"
-        SaveFileDialog1.ShowDialog()
+        If SaveFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
 
         If SaveFileDialog1.FileName <> Nothing Then
             If File.Exists(SaveFileDialog1.FileName) = False Then
@@ -466,7 +466,7 @@ Partial Public Class WhaleTrack
     End Sub
     Private Sub MenuItem79_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem79.Click
         SaveFileDialog1.Filter = "Excel File (*.xls)|*.xls"
-        SaveFileDialog1.ShowDialog()
+        If SaveFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
 
         If SaveFileDialog1.FileName <> Nothing Then
             If File.Exists(SaveFileDialog1.FileName) = False Then
@@ -478,7 +478,7 @@ Partial Public Class WhaleTrack
     End Sub
     Private Sub MenuItem80_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem80.Click
         SaveFileDialog1.Filter = "Excel File (*.xls)|*.xls"
-        SaveFileDialog1.ShowDialog()
+        If SaveFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
 
         If SaveFileDialog1.FileName <> Nothing Then
             If File.Exists(SaveFileDialog1.FileName) = False Then
@@ -490,7 +490,7 @@ Partial Public Class WhaleTrack
     End Sub
     Private Sub MenuItem81_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem81.Click
         SaveFileDialog1.Filter = "Excel File (*.xls)|*.xls"
-        SaveFileDialog1.ShowDialog()
+        If SaveFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
 
         If SaveFileDialog1.FileName <> Nothing Then
             If File.Exists(SaveFileDialog1.FileName) = False Then
@@ -503,7 +503,7 @@ Partial Public Class WhaleTrack
     End Sub
     Private Sub MenuItem84_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem84.Click
         SaveFileDialog1.Filter = "Excel File (*.xls)|*.xls"
-        SaveFileDialog1.ShowDialog()
+        If SaveFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
 
         If SaveFileDialog1.FileName <> Nothing Then
             If File.Exists(SaveFileDialog1.FileName) = False Then
@@ -515,7 +515,7 @@ Partial Public Class WhaleTrack
     End Sub
     Private Sub MenuItem85_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem85.Click
         SaveFileDialog1.Filter = "Excel File (*.xls)|*.xls"
-        SaveFileDialog1.ShowDialog()
+        If SaveFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
 
         If SaveFileDialog1.FileName <> Nothing Then
             If File.Exists(SaveFileDialog1.FileName) = False Then

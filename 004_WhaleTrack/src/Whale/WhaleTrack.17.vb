@@ -44,7 +44,7 @@ Partial Public Class WhaleTrack
 
     Private Sub MenuItem93_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem93.Click
         SaveFileDialog1.Filter = "ESRI Shapefile (*.shp)|*.shp"
-        SaveFileDialog1.ShowDialog()
+        If SaveFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         ' VB compares Nothing as equal to an empty string, so this catches an empty file name as
         ' well.
         If Not SaveFileDialog1.FileName = Nothing Then
@@ -83,7 +83,7 @@ Partial Public Class WhaleTrack
     End Sub
     Private Sub MenuItem76_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem76.Click
         OpenFileDialog1.Filter = "Whaletrack Access File (*.mdb)|*.mdb"
-        OpenFileDialog1.ShowDialog()
+        If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         If Not OpenFileDialog1.FileName = Nothing Then
             If File.Exists(OpenFileDialog1.FileName) Then
                 SYSMOD.DataDB.IMPORTDB(OpenFileDialog1.FileName)

@@ -44,14 +44,16 @@ Partial Public Class WhaleTrack
                 'Data file does not exist
                 If MsgBox("Data file does not exist!" & vbCrLf & "Would you like to create one?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                     SaveFileDialog1.Filter = "Access (*.mdb)|*.mdb"
-                    SaveFileDialog1.ShowDialog()
-                    ' An existing file is not overwritten and is not opened as the data database.
-                    If Not System.IO.File.Exists(SaveFileDialog1.FileName) Then         'file to save to, does not exist
-                        Call DataDB.CreateDataDB(SaveFileDialog1.FileName)       'create database
-                        SysDB.Edit_PREFS_STRING(SysDBB.PREFS_TYPE_STRING.DATAFILE, SaveFileDialog1.FileName) 'update preferences to new location
-                        Call DataDB.OpenDataDB(SysDB.Get_PREFS_STRING(SysDBB.PREFS_TYPE_STRING.DATAFILE))
-                    Else                                                                'file already existed
-                        MsgBox("File already exists!")
+                    ' A cancelled dialog creates and opens nothing, as if the answer had been No.
+                    If SaveFileDialog1.ShowDialog() = DialogResult.OK Then
+                        ' An existing file is not overwritten and is not opened as the data database.
+                        If Not System.IO.File.Exists(SaveFileDialog1.FileName) Then         'file to save to, does not exist
+                            Call DataDB.CreateDataDB(SaveFileDialog1.FileName)       'create database
+                            SysDB.Edit_PREFS_STRING(SysDBB.PREFS_TYPE_STRING.DATAFILE, SaveFileDialog1.FileName) 'update preferences to new location
+                            Call DataDB.OpenDataDB(SysDB.Get_PREFS_STRING(SysDBB.PREFS_TYPE_STRING.DATAFILE))
+                        Else                                                                'file already existed
+                            MsgBox("File already exists!")
+                        End If
                     End If
                 End If
             End If

@@ -120,10 +120,10 @@ Partial Public Class WhaleTrack
                 PTSizeChange = False
             End If
             If CColor = True Then
-                If Z21 <> 1000000 Then
+                ' A cancelled colour dialog changes nothing.
+                If Z21 <> 1000000 AndAlso ColorDialog1.ShowDialog() = DialogResult.OK Then
                     NewAco = DataDB.Get_Acoustics(AHand(SpSelect).AcoDate, AHand(SpSelect).AcoTime, AHand(SpSelect).ContactID, AHand(SpSelect).ContactType)
 
-                    ColorDialog1.ShowDialog()
                     TheColor = ColorDialog1.Color
                     NewAco.Color = TheColor.ToArgb
                     DataDB.Change_Acoustics_Color_Single(NewAco.DateNow, NewAco.TimeNow, NewAco.ContactID, NewAco.ContactType, NewAco.Color)
@@ -146,8 +146,7 @@ Partial Public Class WhaleTrack
                     OldAco = DataDB.Get_Acoustics(AHand(SpSelect).AcoDate, AHand(SpSelect).AcoTime, AHand(SpSelect).ContactID, AHand(SpSelect).ContactType)
 
                     OpenFileDialog1.Filter = "Bitmap (*.bmp)|*.bmp|Jpeg|*.jpg"
-                    OpenFileDialog1.ShowDialog()
-                    If Not (OpenFileDialog1.FileName = vbNullString) Then
+                    If OpenFileDialog1.ShowDialog() = DialogResult.OK AndAlso Not (OpenFileDialog1.FileName = vbNullString) Then
                         temp = New MapWinGIS.Image
                         temp.Open(OpenFileDialog1.FileName)
                         ' Only the map symbol changes here; nothing is written back to the

@@ -358,6 +358,24 @@ Public Class MainJobsTests
              End Sub)
     End Sub
 
+    ''' <summary>J17-J19 in Sydney: each entry's UTC time is the clock's, whatever the local hour and daylight saving.</summary>
+    <Fact>
+    Public Sub J18_Effort_UtcTimeIsTheClocksUtcTime()
+        UiHelper.InZone("Australia/Sydney", Sub() Open(Sub(f)
+                                                            f.TabControl2.SelectedTab = f.Effort_Tab
+                                                            f.CheckBox5.Checked = True
+                                                            f.Button6.PerformClick()
+                                                            f.CheckedListBox1.SetItemChecked(0, True)
+                                                            f.Button4.PerformClick()
+                                                            Dim r = Rows("SELECT * FROM EFFORT", "UTC_TIME")
+                                                            Assert.Equal(3, r.Count)
+                                                            For Each t As Object() In r
+                                                                Dim s As Double = Math.Abs((Date.UtcNow.TimeOfDay - CDate(t(0)).TimeOfDay).TotalSeconds)
+                                                                Assert.InRange(Math.Min(s, 86400 - s), 0, 30)
+                                                            Next
+                                                        End Sub))
+    End Sub
+
     <Fact>
     Public Sub J19_EffortStatus_SingleChoiceLoggedWithNote()
         Open(Sub(f)

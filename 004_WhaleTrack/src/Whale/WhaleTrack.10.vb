@@ -384,10 +384,10 @@ Partial Public Class WhaleTrack
         If CheckBox5.Checked = True Then
             CheckBox5.Text = "ON"
             ' Every change of Checked logs a row, including changes made from code.
-            DataDB.ADD_Effort_Status(CDate(Date.UtcNow.Date), CType(TimeOfDay.ToUniversalTime.ToLongTimeString, DateTime), Today, TimeOfDay, "ON EFFORT")
+            DataDB.ADD_Effort_Status(CDate(Date.UtcNow.Date), CType(Date.UtcNow.ToLongTimeString, DateTime), Today, TimeOfDay, "ON EFFORT")
         Else
             CheckBox5.Text = "OFF"
-            DataDB.ADD_Effort_Status(CDate(Date.UtcNow.Date), CType(TimeOfDay.ToUniversalTime.ToLongTimeString, DateTime), Today, TimeOfDay, "OFF EFFORT")
+            DataDB.ADD_Effort_Status(CDate(Date.UtcNow.Date), CType(Date.UtcNow.ToLongTimeString, DateTime), Today, TimeOfDay, "OFF EFFORT")
         End If
         ' Refresh to today's effort rows so the new status appears at once.
         DataGrid4.DataSource = DataDB.Effort_Table(Today)

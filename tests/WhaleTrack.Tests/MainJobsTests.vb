@@ -394,6 +394,8 @@ Public Class MainJobsTests
     Public Sub J20_ObserverRotation_LogsEachCheckedObserversStation()
         Open(Sub(f)
                  f.TabControl2.SelectedTab = f.Effort_Tab
+                 ' A position checked before any observer is selected goes to no one.
+                 f.CheckedListBox3.SetItemChecked(1, True) : f.CheckedListBox3.SelectedIndex = 1
                  f.CheckedListBox2.SetItemChecked(0, True) : f.CheckedListBox2.SelectedIndex = 0
                  f.CheckedListBox3.SetItemChecked(2, True) : f.CheckedListBox3.SelectedIndex = 2
                  f.Button5.PerformClick()

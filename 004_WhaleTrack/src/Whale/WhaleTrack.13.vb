@@ -484,7 +484,7 @@ Partial Public Class WhaleTrack
         Dim myrow As Integer
         myrow = Me.DataGrid6.CurrentRowIndex
         ' Column 2 is the contact type and column 3 the ID.
-        CheckNewUniID(CStr(Me.DataGrid6.Item(myrow, 2)), CStr(Me.DataGrid6.Item(myrow, 3)))
+        If myrow >= 0 Then CheckNewUniID(CStr(Me.DataGrid6.Item(myrow, 2)), CStr(Me.DataGrid6.Item(myrow, 3)))
     End Sub
 
     Private Sub MenuItem68_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem68.Click

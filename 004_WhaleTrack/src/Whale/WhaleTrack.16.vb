@@ -237,6 +237,8 @@ Partial Public Class WhaleTrack
     Private Sub CheckedListBox3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckedListBox3.SelectedIndexChanged
         Dim i As Integer
 
+        ' With no observer selected there is no one to give the position to.
+        If CheckedListBox2.SelectedIndex < 0 Then Exit Sub
         If CheckedListBox3.GetItemChecked(CheckedListBox3.SelectedIndex) = False Then
             SetBeobactPosition(CheckedListBox2.Items(CheckedListBox2.SelectedIndex), "")
             ' Leaving here means unchecking does not touch the other position items.

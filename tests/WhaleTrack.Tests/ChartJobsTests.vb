@@ -89,9 +89,10 @@ Public Class ChartJobsTests
         GetType(Control).GetMethod("OnMouseUp", NonPublic).Invoke(f.AxMap1, New Object() {args})
     End Sub
 
-    Private Shared Sub Key(ByVal f As Whale.WhaleTrack, ByVal k As Keys)
-        GetType(Form).GetMethod("ProcessCmdKey", NonPublic).Invoke(f, New Object() {New Message(), k})
-    End Sub
+    ''' <summary>Key k pressed on the window; True when it was handled.</summary>
+    Private Shared Function Key(ByVal f As Whale.WhaleTrack, ByVal k As Keys) As Boolean
+        Return GetType(Form).GetMethod("ProcessCmdKey", NonPublic).Invoke(f, New Object() {New Message(), k})
+    End Function
 
     Private Shared Function ViewKm(ByVal f As Whale.WhaleTrack) As Single
         Dim e As MapWinGIS.Extents = f.AxMap1.Extents
@@ -419,10 +420,15 @@ Public Class ChartJobsTests
                      Key(f, Keys.Control Or k(0))
                      Assert.Equal(k(1), f.AxMap1.CursorMode)
                  Next
+                 Assert.True(Key(f, Keys.Control Or Keys.B))
                  For i As Integer = 7 To 0 Step -1
-                     Key(f, Keys.Alt Or (Keys.D1 + i))
+                     Assert.True(Key(f, Keys.Alt Or (Keys.D1 + i)))
                      Assert.Equal(i, f.TabControl2.SelectedIndex)
                  Next
+                 ' Other keys reach the menus: a menu item's shortcut clicks it.
+                 f.MenuItem7.Shortcut = Shortcut.F7
+                 Assert.True(Key(f, Keys.F7))
+                 Assert.Equal(MapWinGIS.tkCursorMode.cmPan, f.AxMap1.CursorMode)
              End Sub)
     End Sub
 

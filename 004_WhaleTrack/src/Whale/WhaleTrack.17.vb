@@ -131,15 +131,20 @@ Partial Public Class WhaleTrack
     Protected Overrides Function ProcessCmdKey(ByRef msg As System.Windows.Forms.Message, ByVal keyData As System.Windows.Forms.Keys) As Boolean
         Select Case keyData
             ' Ctrl+Z, X, C, V and B switch the map cursor between zoom in, zoom out, selection,
-            ' pan and none.
+            ' pan and none. Ctrl+Z, X, C and V also go on, so a text box with the focus still
+            ' undoes, cuts, copies and pastes.
             Case Keys.Control Or Keys.Z 'map cursor manipulation
                 AxMap1.CursorMode = MapWinGIS.tkCursorMode.cmZoomIn
+                Return MyBase.ProcessCmdKey(msg, keyData)
             Case Keys.Control Or Keys.X
                 AxMap1.CursorMode = MapWinGIS.tkCursorMode.cmZoomOut
+                Return MyBase.ProcessCmdKey(msg, keyData)
             Case Keys.Control Or Keys.C
                 AxMap1.CursorMode = MapWinGIS.tkCursorMode.cmSelection
+                Return MyBase.ProcessCmdKey(msg, keyData)
             Case Keys.Control Or Keys.V
                 AxMap1.CursorMode = MapWinGIS.tkCursorMode.cmPan
+                Return MyBase.ProcessCmdKey(msg, keyData)
             Case Keys.Control Or Keys.B
                 AxMap1.CursorMode = MapWinGIS.tkCursorMode.cmNone
 
@@ -161,8 +166,9 @@ Partial Public Class WhaleTrack
             Case Keys.Alt Or Keys.D8
                 TabControl2.SelectedIndex = 7
             Case Else
-
+                Return MyBase.ProcessCmdKey(msg, keyData)
         End Select
+        Return True
     End Function
 
     'cap the number of items in the list

@@ -88,13 +88,15 @@ Partial Public Class WhaleTrack
                 End If
             End If
             If tpt = True Then
-                NewAco = DataDB.Get_Acoustics(AHand(SpSelect).AcoDate, AHand(SpSelect).AcoTime, AHand(SpSelect).ContactID, AHand(SpSelect).ContactType)
-                OldAco = NewAco
-                ' Sets Track to the result of (Track = False), which flips it, so each click
-                ' toggles tracking of the picked contact.
-                NewAco.Track = NewAco.Track = False
-                DataDB.Edit_Acoustics(OldAco, NewAco)
-                Update_Redraw_AcoustTrack(NewAco.ContactType, NewAco.ContactID)
+                If Z21 <> 1000000 Then
+                    NewAco = DataDB.Get_Acoustics(AHand(SpSelect).AcoDate, AHand(SpSelect).AcoTime, AHand(SpSelect).ContactID, AHand(SpSelect).ContactType)
+                    OldAco = NewAco
+                    ' Sets Track to the result of (Track = False), which flips it, so each click
+                    ' toggles tracking of the picked contact.
+                    NewAco.Track = NewAco.Track = False
+                    DataDB.Edit_Acoustics(OldAco, NewAco)
+                    Update_Redraw_AcoustTrack(NewAco.ContactType, NewAco.ContactID)
+                End If
                 tpt = False
             End If
             If PTSizeChange = True Then

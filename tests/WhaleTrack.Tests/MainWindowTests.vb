@@ -115,6 +115,14 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub AnErrorLeftUncaughtOnTheWindowsThreadIsShown()
+        WithWindow(Sub(f, dir)
+                       Application.OnThreadException(New IOException("Disk full"))
+                       Assert.Contains("Disk full", UiHelper.Messages)
+                   End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ClosingTheWindowShutsDownItsPartsAndItsClientServerWindow()
         WithWindow(Sub(f, dir)
                        Dim client As ServClient = f.SClient

@@ -157,7 +157,7 @@ ErrHandle:
     Sub OnThreadException(ByVal sender As Object, ByVal t As System.Threading.ThreadExceptionEventArgs)
 
         Try
-
+            MsgBox(t.Exception.Message)
         Catch ex As Exception
 
         Finally

@@ -241,8 +241,11 @@ Public Class MainJobsTests
                  Dim it As ListViewItem = f.ListView1.Items(f.ListView1.Items.Count - 1)
                  it.Focused = True : it.Selected = True
                  Assert.Equal("Click A1", f.ComboBox7.Text & " " & f.TextBox24.Text)
-                 ' The colour dialog is closed unchanged, so the colour it holds is the one applied.
+                 ' The colour dialog is closed with OK on the colour it holds; then a cancelled one changes nothing.
                  f.ColorDialog1.Color = Color.Green
+                 UiHelper.Answer(DialogResult.OK)
+                 f.MenuItem65.PerformClick()
+                 f.ColorDialog1.Color = Color.Red
                  f.MenuItem65.PerformClick()
                  Assert.Equal(Color.Green.ToArgb, it.BackColor.ToArgb)
                  Assert.Equal(Color.Green.ToArgb, CInt(Rows("SELECT * FROM ACOUSTICS", "DRAW_COLOR").Single()(0)))
@@ -355,6 +358,24 @@ Public Class MainJobsTests
              End Sub)
     End Sub
 
+    ''' <summary>J17-J19 in Sydney: each entry's UTC time is the clock's, whatever the local hour and daylight saving.</summary>
+    <Fact>
+    Public Sub J18_Effort_UtcTimeIsTheClocksUtcTime()
+        UiHelper.InZone("Australia/Sydney", Sub() Open(Sub(f)
+                                                            f.TabControl2.SelectedTab = f.Effort_Tab
+                                                            f.CheckBox5.Checked = True
+                                                            f.Button6.PerformClick()
+                                                            f.CheckedListBox1.SetItemChecked(0, True)
+                                                            f.Button4.PerformClick()
+                                                            Dim r = Rows("SELECT * FROM EFFORT", "UTC_TIME")
+                                                            Assert.Equal(3, r.Count)
+                                                            For Each t As Object() In r
+                                                                Dim s As Double = Math.Abs((Date.UtcNow.TimeOfDay - CDate(t(0)).TimeOfDay).TotalSeconds)
+                                                                Assert.InRange(Math.Min(s, 86400 - s), 0, 30)
+                                                            Next
+                                                        End Sub))
+    End Sub
+
     <Fact>
     Public Sub J19_EffortStatus_SingleChoiceLoggedWithNote()
         Open(Sub(f)
@@ -373,6 +394,8 @@ Public Class MainJobsTests
     Public Sub J20_ObserverRotation_LogsEachCheckedObserversStation()
         Open(Sub(f)
                  f.TabControl2.SelectedTab = f.Effort_Tab
+                 ' A position checked before any observer is selected goes to no one.
+                 f.CheckedListBox3.SetItemChecked(1, True) : f.CheckedListBox3.SelectedIndex = 1
                  f.CheckedListBox2.SetItemChecked(0, True) : f.CheckedListBox2.SelectedIndex = 0
                  f.CheckedListBox3.SetItemChecked(2, True) : f.CheckedListBox3.SelectedIndex = 2
                  f.Button5.PerformClick()

@@ -129,9 +129,9 @@ Partial Public Class WhaleTrack
                 ' The UTC time goes through a long-time string and back. This keeps only the time
                 ' of day in whole seconds, which is the form the delete and edit lookups compare
                 ' against.
-                DataDB.ADD_Effort_Status(CDate(System.DateTime.UtcNow.Date), CDate(TimeOfDay.ToUniversalTime.ToLongTimeString), Today(), TimeOfDay(), Msg)
+                DataDB.ADD_Effort_Status(CDate(System.DateTime.UtcNow.Date), CDate(System.DateTime.UtcNow.ToLongTimeString), Today(), TimeOfDay(), Msg)
                 EffData.UTC_Date = System.DateTime.UtcNow.Date
-                EffData.UTC_Time = CDate(TimeOfDay.ToUniversalTime.ToLongTimeString)
+                EffData.UTC_Time = CDate(System.DateTime.UtcNow.ToLongTimeString)
                 EffData.Local_Date = Today()
                 EffData.Local_Time = TimeOfDay()
                 EffData.Effort_Msg = Msg
@@ -158,9 +158,9 @@ Partial Public Class WhaleTrack
     Private Sub AddCurrentEffort(ByVal inEffortStatus As String)
         Dim Effort As DataDBB.Effort_Data
 
-        DataDB.ADD_Effort_Status(CDate(System.DateTime.UtcNow.Date), CDate(TimeOfDay.ToUniversalTime.ToLongTimeString), Today(), TimeOfDay(), inEffortStatus)
+        DataDB.ADD_Effort_Status(CDate(System.DateTime.UtcNow.Date), CDate(System.DateTime.UtcNow.ToLongTimeString), Today(), TimeOfDay(), inEffortStatus)
         Effort.UTC_Date = System.DateTime.UtcNow.Date
-        Effort.UTC_Time = CDate(TimeOfDay.ToUniversalTime.ToLongTimeString)
+        Effort.UTC_Time = CDate(System.DateTime.UtcNow.ToLongTimeString)
         Effort.Local_Date = Today()
         Effort.Local_Time = TimeOfDay()
         Effort.Effort_Msg = inEffortStatus
@@ -237,6 +237,8 @@ Partial Public Class WhaleTrack
     Private Sub CheckedListBox3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckedListBox3.SelectedIndexChanged
         Dim i As Integer
 
+        ' With no observer selected there is no one to give the position to.
+        If CheckedListBox2.SelectedIndex < 0 Then Exit Sub
         If CheckedListBox3.GetItemChecked(CheckedListBox3.SelectedIndex) = False Then
             SetBeobactPosition(CheckedListBox2.Items(CheckedListBox2.SelectedIndex), "")
             ' Leaving here means unchecking does not touch the other position items.
@@ -354,7 +356,7 @@ Partial Public Class WhaleTrack
         Dim XLS As New XLS_TABLESS
 
         OpenFileDialog1.Filter = "Comment Excel File (*.xls)|*.xls"
-        OpenFileDialog1.ShowDialog()
+        If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         ' An import starts only for a name that exists on disk; otherwise a message is shown.
         If OpenFileDialog1.FileName <> Nothing Then
             If File.Exists(OpenFileDialog1.FileName) = True Then
@@ -369,7 +371,7 @@ Partial Public Class WhaleTrack
         Dim XLS As New XLS_TABLESS
 
         OpenFileDialog1.Filter = "Effort Excel File (*.xls)|*.xls"
-        OpenFileDialog1.ShowDialog()
+        If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         If OpenFileDialog1.FileName <> Nothing Then
             If File.Exists(OpenFileDialog1.FileName) = True Then
                 XLS.Set_ExcelFile(OpenFileDialog1.FileName, XLS_TABLESS.DType.Effort)
@@ -383,7 +385,7 @@ Partial Public Class WhaleTrack
         Dim XLS As New XLS_TABLESS
 
         OpenFileDialog1.Filter = "Ship Log Excel File (*.xls)|*.xls"
-        OpenFileDialog1.ShowDialog()
+        If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         If OpenFileDialog1.FileName <> Nothing Then
             If File.Exists(OpenFileDialog1.FileName) = True Then
                 XLS.Set_ExcelFile(OpenFileDialog1.FileName, XLS_TABLESS.DType.Ship_Log)
@@ -397,7 +399,7 @@ Partial Public Class WhaleTrack
         Dim XLS As New XLS_TABLESS
 
         OpenFileDialog1.Filter = "Ship Log Excel File (*.xls)|*.xls"
-        OpenFileDialog1.ShowDialog()
+        If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         If OpenFileDialog1.FileName <> Nothing Then
             If File.Exists(OpenFileDialog1.FileName) = True Then
                 XLS.Set_ExcelFile(OpenFileDialog1.FileName, XLS_TABLESS.DType.Environmental)
@@ -411,7 +413,7 @@ Partial Public Class WhaleTrack
         Dim XLS As New XLS_TABLESS
 
         OpenFileDialog1.Filter = "Visual Excel File (*.xls)|*.xls"
-        OpenFileDialog1.ShowDialog()
+        If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         If OpenFileDialog1.FileName <> Nothing Then
             If File.Exists(OpenFileDialog1.FileName) = True Then
                 XLS.Set_ExcelFile(OpenFileDialog1.FileName, XLS_TABLESS.DType.Visual)
@@ -425,7 +427,7 @@ Partial Public Class WhaleTrack
         Dim XLS As New XLS_TABLESS
 
         OpenFileDialog1.Filter = "Visual Excel File (*.xls)|*.xls"
-        OpenFileDialog1.ShowDialog()
+        If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         If OpenFileDialog1.FileName <> Nothing Then
             If File.Exists(OpenFileDialog1.FileName) = True Then
                 XLS.Set_ExcelFile(OpenFileDialog1.FileName, XLS_TABLESS.DType.Acoustics)
@@ -441,7 +443,7 @@ Partial Public Class WhaleTrack
     ''' </summary>
     Private Sub MenuItem82_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem82.Click
         SaveFileDialog1.Filter = "Excel File (*.xls)|*.xls"
-        SaveFileDialog1.ShowDialog()
+        If SaveFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
 
         If SaveFileDialog1.FileName <> Nothing Then
             ' An existing file is never overwritten; the user must pick a new name.
@@ -454,7 +456,7 @@ Partial Public Class WhaleTrack
     End Sub
     Private Sub MenuItem83_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem83.Click
         SaveFileDialog1.Filter = "Excel File (*.xls)|*.xls"
-        SaveFileDialog1.ShowDialog()
+        If SaveFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
 
         If SaveFileDialog1.FileName <> Nothing Then
             If File.Exists(SaveFileDialog1.FileName) = False Then
@@ -466,7 +468,7 @@ Partial Public Class WhaleTrack
     End Sub
     Private Sub MenuItem79_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem79.Click
         SaveFileDialog1.Filter = "Excel File (*.xls)|*.xls"
-        SaveFileDialog1.ShowDialog()
+        If SaveFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
 
         If SaveFileDialog1.FileName <> Nothing Then
             If File.Exists(SaveFileDialog1.FileName) = False Then
@@ -478,7 +480,7 @@ Partial Public Class WhaleTrack
     End Sub
     Private Sub MenuItem80_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem80.Click
         SaveFileDialog1.Filter = "Excel File (*.xls)|*.xls"
-        SaveFileDialog1.ShowDialog()
+        If SaveFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
 
         If SaveFileDialog1.FileName <> Nothing Then
             If File.Exists(SaveFileDialog1.FileName) = False Then
@@ -490,7 +492,7 @@ Partial Public Class WhaleTrack
     End Sub
     Private Sub MenuItem81_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem81.Click
         SaveFileDialog1.Filter = "Excel File (*.xls)|*.xls"
-        SaveFileDialog1.ShowDialog()
+        If SaveFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
 
         If SaveFileDialog1.FileName <> Nothing Then
             If File.Exists(SaveFileDialog1.FileName) = False Then
@@ -503,7 +505,7 @@ Partial Public Class WhaleTrack
     End Sub
     Private Sub MenuItem84_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem84.Click
         SaveFileDialog1.Filter = "Excel File (*.xls)|*.xls"
-        SaveFileDialog1.ShowDialog()
+        If SaveFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
 
         If SaveFileDialog1.FileName <> Nothing Then
             If File.Exists(SaveFileDialog1.FileName) = False Then
@@ -515,7 +517,7 @@ Partial Public Class WhaleTrack
     End Sub
     Private Sub MenuItem85_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem85.Click
         SaveFileDialog1.Filter = "Excel File (*.xls)|*.xls"
-        SaveFileDialog1.ShowDialog()
+        If SaveFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
 
         If SaveFileDialog1.FileName <> Nothing Then
             If File.Exists(SaveFileDialog1.FileName) = False Then

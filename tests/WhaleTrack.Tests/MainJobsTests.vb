@@ -395,6 +395,19 @@ Public Class MainJobsTests
              End Sub)
     End Sub
 
+    ''' <summary>J21 west of UTC: a comment for 21:30 on 6/15/25 in New York is stored at 01:30 UTC on 6/16/25.</summary>
+    <Fact>
+    Public Sub J21_AddComment_UtcDateIsTheDateOfTheEnteredMoment()
+        UiHelper.InZone("America/New_York", Sub() Open(Sub(f)
+                                                            f.TabControl2.SelectedTab = f.TabPage6
+                                                            f.TextBox6.Text = "15-Jun-25" : f.TextBox7.Text = "21:30:00" : f.TextBox1.Text = "Blow at dusk"
+                                                            f.Button1.PerformClick()
+                                                            Dim r = Rows("SELECT * FROM COMMENTS", "UTC_DATE", "UTC_TIME").Single()
+                                                            Assert.Equal(#6/16/2025#, CDate(r(0)))
+                                                            Assert.Equal("01:30:00", Format(r(1), "HH:mm:ss"))
+                                                        End Sub))
+    End Sub
+
     ''' <summary>West of UTC the UTC date is the date of the UTC time: 21:30 on 12/15 in New York is 02:30 on 12/16.</summary>
     <Fact>
     Public Sub J5_SaveSighting_UtcDateIsTheDateOfTheUtcTime()

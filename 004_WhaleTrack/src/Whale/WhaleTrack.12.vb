@@ -111,11 +111,11 @@ Partial Public Class WhaleTrack
             Exit Sub
         End If
         CurTime = CDate(TextBox6.Text & " " & TextBox7.Text)
-        ' UTC time is the entered local moment converted to UTC, with its date dropped by passing
-        ' through a time string. UTC date comes from the clock, not from the entered date.
-        DataDB.ADD_COMMENT(Date.UtcNow.Date, CDate(CurTime.ToUniversalTime.ToLongTimeString), CDate(TextBox6.Text), CDate(TextBox7.Text), TextBox1.Text)
+        ' UTC date and time are the entered local moment converted to UTC; the time drops its date
+        ' by passing through a time string.
+        DataDB.ADD_COMMENT(CurTime.ToUniversalTime.Date, CDate(CurTime.ToUniversalTime.ToLongTimeString), CDate(TextBox6.Text), CDate(TextBox7.Text), TextBox1.Text)
         ' cd repeats the stored values so networked stations get the same record.
-        cd.UTC_Date = Date.UtcNow.Date
+        cd.UTC_Date = CurTime.ToUniversalTime.Date
         cd.UTC_Time = CDate(CurTime.ToUniversalTime.ToLongTimeString)
         cd.Local_Date = CDate(TextBox6.Text)
         cd.Local_Time = CDate(TextBox7.Text)

@@ -295,6 +295,23 @@ Public Class MainJobsTests
                                             End Sub))
     End Sub
 
+    ''' <summary>J12 with AVG_HEAD: headings either side of north (350, then 10) average near north, so the array is astern, south of the ship.</summary>
+    <Fact>
+    Public Sub J12_HeadingAverage_AcrossNorth_KeepsTheArrayAstern()
+        Open(Sub(f)
+                 f.CheckBox11.Checked = True
+                 Fix(f, Date.UtcNow, New Devices.GpsShip(47.5, -52.7, 350, 10))
+                 Assert.True(UiHelper.WaitFor(Function() f.TextBox60.Text = "350", 8000), f.TextBox60.Text)
+                 Fix(f, Date.UtcNow, New Devices.GpsShip(47.5, -52.7, 10, 10))
+                 Assert.True(UiHelper.WaitFor(Function() f.TextBox60.Text <> "350", 8000), f.TextBox60.Text)
+                 Assert.InRange(CDbl(f.TextBox61.Text), 170.0, 190.0)
+                 Assert.True(CDbl(f.TextBox58.Text) < 47.5, f.TextBox58.Text)
+             End Sub, Sub(s)
+                          s.Edit_PREFS_BOOLEAN(PREFS_TYPE_BOOLEAN.AVG_HEAD, True)
+                          s.Edit_PREFS_INTEGER(PREFS_TYPE_INTEGER.AVG_HEADING, 10)
+                      End Sub)
+    End Sub
+
     <Fact>
     Public Sub J14_SaveEnvironmental_StoresFieldsAndUserParameter()
         Open(Sub(f)

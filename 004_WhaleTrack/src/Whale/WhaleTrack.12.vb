@@ -404,7 +404,7 @@ Partial Public Class WhaleTrack
 
         Dim i As Integer
         Dim AvgCurHead As Boolean
-        Dim CurHeadav, AvgCurHead2, CurHeadtot As Double
+        Dim CurHeadav, AvgCurHead2, CurHeadtot, CurHeadSin As Double
         Dim CurTime, HeadTime As Date
         Dim headingav As Integer
         Dim ArrayDist As Single
@@ -440,14 +440,17 @@ Partial Public Class WhaleTrack
                         HeadTime = Date.FromOADate(Now.ToOADate)
                         NumPoints = 0
                         CurHeadtot = 0
+                        CurHeadSin = 0
                         ' Each pass gives the current heading to the first stale slot and blanks
                         ' every other stale slot, so AB holds at most one sample per pass inside
                         ' the window. New slots have Time_Head at Date.MinValue and count as
-                        ' stale.
+                        ' stale. The headings are summed as directions, cosines in CurHeadtot and
+                        ' sines in CurHeadSin.
                         For i = 0 To UBound(AB)
                             If AB(i).Time_Head >= CurTime Then
                                 If IsNumeric(AB(i).Ship_Head) And Not AB(i).Ship_Head = "" Then
-                                    CurHeadtot = CurHeadtot + CDbl(AB(i).Ship_Head)
+                                    CurHeadtot = CurHeadtot + Math.Cos(CDbl(AB(i).Ship_Head) * Math.PI / 180)
+                                    CurHeadSin = CurHeadSin + Math.Sin(CDbl(AB(i).Ship_Head) * Math.PI / 180)
                                     NumPoints = NumPoints + 1
                                 End If
                             Else
@@ -457,16 +460,20 @@ Partial Public Class WhaleTrack
                                 If AvgCurHead And (HeadTime >= CurTime) Then
                                     AB(i).Time_Head = HeadTime
                                     AB(i).Ship_Head = AvgCurHead2
-                                    CurHeadtot = CurHeadtot + AvgCurHead2
+                                    CurHeadtot = CurHeadtot + Math.Cos(AvgCurHead2 * Math.PI / 180)
+                                    CurHeadSin = CurHeadSin + Math.Sin(AvgCurHead2 * Math.PI / 180)
                                     NumPoints = NumPoints + 1
                                 End If
                                 AvgCurHead = False
                             End If
                         Next
-                        ' NumPoints is nonzero whenever CurHeadtot is, so this keeps the division
-                        ' from running with no samples.
+                        ' NumPoints is nonzero whenever CurHeadtot is, so this keeps the mean from
+                        ' being taken with no samples.
                         If Not (CurHeadtot = 0) Or Not (NumPoints = 0) Then
-                            CurHeadav = CurHeadtot / NumPoints
+                            ' The mean direction, 0 to 360: 350 and 010 give 000, not 180. Rounded to
+                            ' 6 places, so a steady heading is shown as it came.
+                            CurHeadav = Math.Round(Math.Atan2(CurHeadSin, CurHeadtot) * 180 / Math.PI, 6)
+                            If CurHeadav < 0 Then CurHeadav = CurHeadav + 360
                             ' The array trails astern, so the mean heading is reversed: 090
                             ' becomes 270, and 030 gives -150, wrapped to 210.
                             AvgCurHead2 = CurHeadav - 180

@@ -15,7 +15,8 @@ Partial Public Class WhaleTrack
 
     ''' <summary>
     ''' Every 800 ms this refreshes distance, true and magnetic bearing and time to the selected
-    ''' sighting. It never returns, so it needs its own thread.
+    ''' sighting. It never returns, so it needs its own thread; the grid is read and the labels are
+    ''' set on the window's thread.
     ''' </summary>
     Private Sub Update_Objects()
         Dim Brg, MagVariation As Double
@@ -27,11 +28,12 @@ Partial Public Class WhaleTrack
         ' ending the loop.
         On Error Resume Next
         Do
-            Dim SelVal2 As Integer = DataGrid3.CurrentRowIndex
+            Dim SelRow As Object() = Get_Selected_Sighting()
+            Dim SelVal2 As Integer = SelRow(0)
             If SelVal2 >= 0 Then
-                If IsNumeric(DataGrid3.Item(SelVal2, 6)) Then
-                    LL.Latitude.DecimalDegrees = CDbl(DataGrid3.Item(SelVal2, 6))
-                    LL.Longitude.DecimalDegrees = CDbl(DataGrid3.Item(SelVal2, 7))
+                If IsNumeric(SelRow(1)) Then
+                    LL.Latitude.DecimalDegrees = CDbl(SelRow(1))
+                    LL.Longitude.DecimalDegrees = CDbl(SelRow(2))
                 End If
                 ' A coordinate of exactly 0 on either axis counts as no sighting.
                 If (LL.Latitude.DecimalDegrees <> 0) And (LL.Longitude.DecimalDegrees <> 0) Then
@@ -41,21 +43,20 @@ Partial Public Class WhaleTrack
                     If CheckBox9.Checked = False Then
                         If GpsReceiver.IsFixObtained Then
 
-                            Label65.Text = "Distance: " & Format((GpsReceiver.Position.DistanceTo(LL).ToKilometers).Value, "0.000") & " km"
+                            Set_Thread_Text(Label65, "Distance: " & Format((GpsReceiver.Position.DistanceTo(LL).ToKilometers).Value, "0.000") & " km")
                             Brg = GpsReceiver.Position.InitialBearingTo(LL).DecimalDegrees
-                            Label66.Text = "Bearing (True): " & Format(Brg, "000.0") & " °"
+                            Set_Thread_Text(Label66, "Bearing (True): " & Format(Brg, "000.0") & " °")
                             ' The sum is wrapped into 0–360: true 350 with variation 15 gives 365,
                             ' shown as 005.
                             CurHead = Brg + MagVariation
                             If CurHead < 0 Then CurHead = CurHead + 360
                             If CurHead >= 360 Then CurHead = CurHead - 360
-                            Label67.Text = "Bearing (Mag) : " & Format(CurHead, "000.0") & " °"
+                            Set_Thread_Text(Label67, "Bearing (Mag) : " & Format(CurHead, "000.0") & " °")
 
                             Dim TimeSP As TimeSpan = GpsReceiver.Position.TimeTo(LL)
                             ' TimeSpan.Hours is only the hours component, 0 to 23, so whole days
                             ' are not shown.
-                            Label68.Text = "Time to : " & TimeSP.Hours.ToString("000") & ":" & TimeSP.Minutes.ToString("00") & ":" & TimeSP.Seconds.ToString("00")
-                            Label68.Visible = True
+                            Set_Thread_Text(Label68, "Time to : " & TimeSP.Hours.ToString("000") & ":" & TimeSP.Minutes.ToString("00") & ":" & TimeSP.Seconds.ToString("00"), True)
                         End If
                     Else
 
@@ -66,29 +67,29 @@ Partial Public Class WhaleTrack
                         CurPosition.Latitude.DecimalDegrees = Visual_GEO_Obj.Latitude
                         CurPosition.Longitude.DecimalDegrees = Visual_GEO_Obj.Longitude
 
-                        Label65.Text = "Distance: " & Format((Position.DistanceTo(CurPosition, LL).ToKilometers).Value, "0.000") & " km"
+                        Set_Thread_Text(Label65, "Distance: " & Format((Position.DistanceTo(CurPosition, LL).ToKilometers).Value, "0.000") & " km")
                         Brg = Position.InitialBearingTo(CurPosition, LL).DecimalDegrees
-                        Label66.Text = "Bearing (True): " & Format(Brg, "000.0") & " °"
+                        Set_Thread_Text(Label66, "Bearing (True): " & Format(Brg, "000.0") & " °")
                         CurHead = Brg + MagVariation
                         If CurHead < 0 Then CurHead = CurHead + 360
                         If CurHead >= 360 Then CurHead = CurHead - 360
-                        Label67.Text = "Bearing (Mag) : " & Format(CurHead, "000.0") & " °"
-                        Label68.Visible = False
+                        Set_Thread_Text(Label67, "Bearing (Mag) : " & Format(CurHead, "000.0") & " °")
+                        Set_Thread_Text(Label68, Nothing, False)
 
                     End If
 
                 Else
-                    Label65.Text = "Distance: -.--- km"
-                    Label66.Text = "Bearing (True): ---.- °"
-                    Label67.Text = "Bearing (Mag) : ---.- °"
-                    Label68.Text = "Time To: --:--:--"
+                    Set_Thread_Text(Label65, "Distance: -.--- km")
+                    Set_Thread_Text(Label66, "Bearing (True): ---.- °")
+                    Set_Thread_Text(Label67, "Bearing (Mag) : ---.- °")
+                    Set_Thread_Text(Label68, "Time To: --:--:--")
                 End If
 
             Else
-                Label65.Text = "Distance: -.--- km"
-                Label66.Text = "Bearing (True): ---.- °"
-                Label67.Text = "Bearing (Mag) : ---.- °"
-                Label68.Text = "Time To: --:--:--"
+                Set_Thread_Text(Label65, "Distance: -.--- km")
+                Set_Thread_Text(Label66, "Bearing (True): ---.- °")
+                Set_Thread_Text(Label67, "Bearing (Mag) : ---.- °")
+                Set_Thread_Text(Label68, "Time To: --:--:--")
             End If
 
 
@@ -415,7 +416,7 @@ Partial Public Class WhaleTrack
         Dim NumPoints As Integer
         Dim AB() As AcousticHead
 
-        GroupBox15.Text = "Array"
+        Set_Thread_Text(GroupBox15, "Array")
         Try
             Do While 1
 
@@ -483,12 +484,7 @@ Partial Public Class WhaleTrack
                             ArrayPos.Bearing = CurHeadav
                             Set_Array_Boxes(ArrayPos.Latitude, ArrayPos.Longitude, CurHeadav, AvgCurHead2)
                             If UsePosition Then
-                                If Not (ArrayMapHandle = -999) Then
-                                    AxMap1.ClearDrawing(ArrayMapHandle)
-                                End If
-                                ArrayMapHandle = AxMap1.NewDrawing(tkDrawReferenceList.dlSpatiallyReferencedList)
-                                AxMap1.DrawLine(ArrayPos.Longitude, ArrayPos.Latitude, GpsReceiver.Position.Longitude.DecimalDegrees, GpsReceiver.Position.Latitude.DecimalDegrees, 1, ArrayColor)
-                                AxMap1.DrawPoint(ArrayPos.Longitude, ArrayPos.Latitude, 3, ArrayColor)
+                                ArrayMapHandle = Draw_Array_Line(ArrayMapHandle, ArrayPos.Latitude, ArrayPos.Longitude, ArrayColor)
                             End If
                         End If
 
@@ -505,7 +501,7 @@ Partial Public Class WhaleTrack
             Loop
 
         Catch ex As Exception
-            Me.ListBox2.Items.Add("AVG ARRAY EXCEPTION: " & ex.Message)
+            Add_Thread_Line("AVG ARRAY EXCEPTION: " & ex.Message)
         End Try
 
     End Sub
@@ -525,6 +521,56 @@ Partial Public Class WhaleTrack
             TextBox61.Text = inBrg
         End If
     End Sub
+
+    ' Update_Objects and Array_Position run on their own threads; the text they give a control is
+    ' set on the window's thread. Text Nothing leaves the control's text, and inShow, when given,
+    ' shows or hides the control.
+    Private Sub Set_Thread_Text(ByVal inControl As Control, ByVal inText As String, Optional ByVal inShow As Object = Nothing)
+        If inControl.InvokeRequired Then
+            ' Once the window has closed its handle is gone, and the text is not shown.
+            Try
+                inControl.BeginInvoke(New Action(Of Control, String, Object)(AddressOf Set_Thread_Text), inControl, inText, inShow)
+            Catch ex As InvalidOperationException
+            End Try
+        Else
+            If inText IsNot Nothing Then inControl.Text = inText
+            If inShow IsNot Nothing Then inControl.Visible = inShow
+        End If
+    End Sub
+
+    ' The drawing and heading threads add their lines to ListBox2 on the window's thread.
+    Private Sub Add_Thread_Line(ByVal inLine As String)
+        If ListBox2.InvokeRequired Then
+            ' Once the window has closed its handle is gone, and the line has no list to go to.
+            Try
+                ListBox2.BeginInvoke(New Action(Of String)(AddressOf Add_Thread_Line), inLine)
+            Catch ex As InvalidOperationException
+            End Try
+        Else
+            ListBox2.Items.Add(inLine)
+        End If
+    End Sub
+
+    ' Array_Position draws the array line on the window's thread, in place of the one drawn as
+    ' inHandle (-999 when none is drawn yet), and gets the new drawing's handle back.
+    Private Function Draw_Array_Line(ByVal inHandle As Integer, ByVal inLat As Double, ByVal inLong As Double, ByVal inColor As UInt32) As Integer
+        If AxMap1.InvokeRequired Then Return AxMap1.Invoke(New Func(Of Integer, Double, Double, UInt32, Integer)(AddressOf Draw_Array_Line), inHandle, inLat, inLong, inColor)
+        If Not (inHandle = -999) Then
+            AxMap1.ClearDrawing(inHandle)
+        End If
+        Draw_Array_Line = AxMap1.NewDrawing(tkDrawReferenceList.dlSpatiallyReferencedList)
+        AxMap1.DrawLine(inLong, inLat, GpsReceiver.Position.Longitude.DecimalDegrees, GpsReceiver.Position.Latitude.DecimalDegrees, 1, inColor)
+        AxMap1.DrawPoint(inLong, inLat, 3, inColor)
+    End Function
+
+    ' Update_Objects reads the sighting grid on the window's thread: the selected row's index, then
+    ' its column 6 and 7 values (Nothing when no row is selected).
+    Private Function Get_Selected_Sighting() As Object()
+        If DataGrid3.InvokeRequired Then Return DataGrid3.Invoke(New Func(Of Object())(AddressOf Get_Selected_Sighting))
+        Dim SelVal2 As Integer = DataGrid3.CurrentRowIndex
+        If SelVal2 < 0 Then Return New Object() {SelVal2, Nothing, Nothing}
+        Return New Object() {SelVal2, DataGrid3.Item(SelVal2, 6), DataGrid3.Item(SelVal2, 7)}
+    End Function
 
 End Class
 End Namespace

@@ -304,14 +304,14 @@ Partial Public Class WhaleTrack
                 System.Threading.Thread.Sleep(ShipPlotUpdate)
             Loop
         Catch exABORT As Threading.ThreadAbortException
-            ListBox2.Items.Add("ABORT SHIP> " & exABORT.Message)
+            Add_Thread_Line("ABORT SHIP> " & exABORT.Message)
             Thread.ResetAbort()
             DrawShip = New System.Threading.Thread(AddressOf Draw_Current_Ship)
             DrawShip.Name = "Drawing Ship"
             DrawShip.IsBackground = True
             DrawShip.Start()
         Catch exABORT As Exception
-            ListBox2.Items.Add("SHIP Exception> " & exABORT.Message)
+            Add_Thread_Line("SHIP Exception> " & exABORT.Message)
 
             DrawShip = New System.Threading.Thread(AddressOf Draw_Current_Ship)
             DrawShip.Name = "Drawing Ship"

@@ -312,6 +312,9 @@ Partial Public Class WhaleTrack
             DrawShip.Start()
         Catch exABORT As Exception
             Add_Thread_Line("SHIP Exception> " & exABORT.Message)
+            ' The new thread starts after one plot interval, so an error that stays is met once an
+            ' interval and not in a tight loop.
+            System.Threading.Thread.Sleep(ShipPlotUpdate)
 
             DrawShip = New System.Threading.Thread(AddressOf Draw_Current_Ship)
             DrawShip.Name = "Drawing Ship"

@@ -298,6 +298,23 @@ Public Class MainJobsTests
                                             End Sub))
     End Sub
 
+    ''' <summary>J12 with AVG_HEAD: headings either side of north (350, then 10) average near north, so the array is astern, south of the ship.</summary>
+    <Fact>
+    Public Sub J12_HeadingAverage_AcrossNorth_KeepsTheArrayAstern()
+        Open(Sub(f)
+                 f.CheckBox11.Checked = True
+                 Fix(f, Date.UtcNow, New Devices.GpsShip(47.5, -52.7, 350, 10))
+                 Assert.True(UiHelper.WaitFor(Function() f.TextBox60.Text = "350", 8000), f.TextBox60.Text)
+                 Fix(f, Date.UtcNow, New Devices.GpsShip(47.5, -52.7, 10, 10))
+                 Assert.True(UiHelper.WaitFor(Function() f.TextBox60.Text <> "350", 8000), f.TextBox60.Text)
+                 Assert.InRange(CDbl(f.TextBox61.Text), 170.0, 190.0)
+                 Assert.True(CDbl(f.TextBox58.Text) < 47.5, f.TextBox58.Text)
+             End Sub, Sub(s)
+                          s.Edit_PREFS_BOOLEAN(PREFS_TYPE_BOOLEAN.AVG_HEAD, True)
+                          s.Edit_PREFS_INTEGER(PREFS_TYPE_INTEGER.AVG_HEADING, 10)
+                      End Sub)
+    End Sub
+
     <Fact>
     Public Sub J14_SaveEnvironmental_StoresFieldsAndUserParameter()
         Open(Sub(f)
@@ -416,6 +433,19 @@ Public Class MainJobsTests
                  Assert.Equal(1, GridRows(f.DataGrid1))
                  Assert.Equal("", f.TextBox1.Text)
              End Sub)
+    End Sub
+
+    ''' <summary>J21 west of UTC: a comment for 21:30 on 6/15/25 in New York is stored at 01:30 UTC on 6/16/25.</summary>
+    <Fact>
+    Public Sub J21_AddComment_UtcDateIsTheDateOfTheEnteredMoment()
+        UiHelper.InZone("America/New_York", Sub() Open(Sub(f)
+                                                            f.TabControl2.SelectedTab = f.TabPage6
+                                                            f.TextBox6.Text = "15-Jun-25" : f.TextBox7.Text = "21:30:00" : f.TextBox1.Text = "Blow at dusk"
+                                                            f.Button1.PerformClick()
+                                                            Dim r = Rows("SELECT * FROM COMMENTS", "UTC_DATE", "UTC_TIME").Single()
+                                                            Assert.Equal(#6/16/2025#, CDate(r(0)))
+                                                            Assert.Equal("01:30:00", Format(r(1), "HH:mm:ss"))
+                                                        End Sub))
     End Sub
 
     ''' <summary>West of UTC the UTC date is the date of the UTC time: 21:30 on 12/15 in New York is 02:30 on 12/16.</summary>

@@ -328,7 +328,7 @@ L0:
         i = AxMap1.SnapShot(exts)
 
         SaveFileDialog1.Filter = "GIF (*.gif)|*.gif|Bitmap (*.bmp)|*.bmp"
-        SaveFileDialog1.ShowDialog()
+        If SaveFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         If SaveFileDialog1.FileName = Nothing Then
             Exit Sub
         Else

@@ -397,6 +397,9 @@ Public Class ChartJobsTests
                  UiHelper.Answer(file)
                  f.MenuItem106.PerformClick()
                  Assert.Equal("File Already Exists!", UiHelper.Messages.Single())
+                 ' Cancelled (no answer queued): nothing more is said.
+                 f.MenuItem106.PerformClick()
+                 Assert.Equal(1, UiHelper.Messages.Count)
                  Assert.Equal(New String() {"1 "}, Labels(f))
                  f.MenuItem64.PerformClick()
                  Assert.Empty(Drawn(f))

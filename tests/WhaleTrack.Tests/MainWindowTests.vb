@@ -94,6 +94,12 @@ Public Class MainWindowTests
                        UiHelper.Answer(other, MsgBoxResult.Yes)
                        f.MenuItem107.PerformClick()
                        Assert.Equal(other, DefaultDataFile())
+                       ' Cancelled (no answer queued), New and Open ask nothing and leave the default as it is.
+                       Dim asked As Integer = UiHelper.Messages.Count
+                       f.MenuItem14.PerformClick()
+                       f.MenuItem107.PerformClick()
+                       Assert.Equal(asked, UiHelper.Messages.Count)
+                       Assert.Equal(other, DefaultDataFile())
                    End Sub)
     End Sub
 

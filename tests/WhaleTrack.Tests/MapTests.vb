@@ -222,6 +222,9 @@ Public Class MapTests
                    Using g As New Bitmap(file)
                        Assert.Equal(f.Controls.OfType(Of AxMapWinGIS.AxMap)().Single().Size, g.Size)
                    End Using
+                   ' A cancelled dialog (no answer queued) saves nothing and says nothing.
+                   Ctl(Of Button)(f, "Button1").PerformClick()
+                   Assert.Empty(UiHelper.Messages)
                End Sub)
     End Sub
 

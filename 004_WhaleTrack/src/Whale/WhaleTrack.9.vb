@@ -362,8 +362,8 @@ Partial Public Class WhaleTrack
         On Error GoTo L1
 
         SaveFileDialog1.Filter = "ACCESS DATA (*.mdb)|*.mdb"
-        SaveFileDialog1.ShowDialog()
-        ' An empty file name, as from a cancelled dialog, exits without creating anything.
+        If SaveFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
+        ' A cancelled dialog, or an empty file name, exits without creating anything.
         If SaveFileDialog1.FileName() = Nothing Then
             Exit Sub
         Else
@@ -394,7 +394,7 @@ L1:
     Private Sub MenuItem107_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem107.Click
         On Error GoTo L1
         OpenFileDialog1.Filter = "ACCESS DATA (*.mdb)|*.mdb"
-        OpenFileDialog1.ShowDialog()
+        If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         If OpenFileDialog1.FileName() = Nothing Then
             Exit Sub
         Else
@@ -425,7 +425,7 @@ L1:
         SnapPic = AxMap1.SnapShot(Ext)
 
         SaveFileDialog1.Filter = "GIF (*.gif)|*.gif|Bitmap (*.bmp)|*.bmp"
-        SaveFileDialog1.ShowDialog()
+        If SaveFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         If SaveFileDialog1.FileName() = Nothing Then
             Exit Sub
         Else

@@ -319,6 +319,20 @@ Public Class NetworkTests
                        End Sub)
     End Sub
 
+    ''' <summary>J43: two records in one send are both stored, also when the second ends only in the next send.</summary>
+    <Fact>
+    Public Sub RecordsArrivingTogetherOrInPartsAreAllStored()
+        Station(47007, Sub(f)
+                           Using c As TcpClient = Join(f, 47007)
+                               Send(c, "comments;;;" & Today & ";10:00:00;blow ahead;" & vbCrLf & "efforts;;;" & Today)
+                               UiHelper.Pump(300)
+                               Send(c, ";10:00:00;Searching;" & vbCrLf)
+                               Assert.True(UiHelper.WaitFor(Function() Has(SYSMOD.DataDB.Effort_Table(Today), "Searching")))
+                               Assert.True(Has(SYSMOD.DataDB.Comment_Table(Today), "blow ahead"))
+                           End Using
+                       End Sub)
+    End Sub
+
     <Fact>
     Public Sub ChatGoesBothWays()
         Dim peer As New TcpListener(IPAddress.Loopback, 47061)

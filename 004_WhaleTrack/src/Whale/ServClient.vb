@@ -528,6 +528,7 @@ skip:
         Dim sockData As ClientData = dataHolder(realId)
         Dim Readed As Integer = 0
         Dim tSocket As Socket = sockData.structSocket
+        Dim rest As String = "" 'a message not yet ended when the last receive stopped
         Do
             If tSocket.Connected Then
                 Dim ibytes(10000) As Byte
@@ -537,22 +538,27 @@ skip:
                         UpdateServerStatus("Reading Data")
                         Dim tcr As String = vbCrLf
                         'Read in from TCP/IP
-                        Dim operbuf As String = System.Text.Encoding.ASCII.GetString(ibytes, 0, Readed)
-                        ' The bytes received go to ReadIncoming as one string. That includes any
-                        ' further messages. strlist(0) alone picks the message type.
-                        Dim outString As String = ReadIncoming(operbuf, realId)
-                        If outString <> "" Then
-                            Dim tstr As String = outString
-                            Select Case tstr
-                                ' "disconnected" is ReadIncoming's close marker and is not sent
-                                ' back.
-                                Case "disconnected"
-                                    Exit Do 'Close this thread
-                                Case Else
-                                    Dim tData() As Byte = System.Text.Encoding.ASCII.GetBytes(outString)
-                                    tSocket.Send(tData, tData.Length, SocketFlags.None)
-                            End Select
-                        End If
+                        Dim operbuf As String = rest & System.Text.Encoding.ASCII.GetString(ibytes, 0, Readed)
+                        ' Every sender ends a message with Delim and CRLF (a comment may hold a CRLF
+                        ' of its own). Each message received goes to ReadIncoming whole, with its
+                        ' end; the piece after the last end waits for the next receive.
+                        Dim buff() As String = Split(operbuf, Delim & EndStr)
+                        rest = buff(UBound(buff))
+                        For i As Integer = 0 To UBound(buff) - 1
+                            Dim outString As String = ReadIncoming(buff(i) & Delim & EndStr, realId)
+                            If outString <> "" Then
+                                Dim tstr As String = outString
+                                Select Case tstr
+                                    ' "disconnected" is ReadIncoming's close marker and is not sent
+                                    ' back.
+                                    Case "disconnected"
+                                        Exit Do 'Close this thread
+                                    Case Else
+                                        Dim tData() As Byte = System.Text.Encoding.ASCII.GetBytes(outString)
+                                        tSocket.Send(tData, tData.Length, SocketFlags.None)
+                                End Select
+                            End If
+                        Next
                     Else
                         ' Receive returns 0 once the peer closes.
                         Exit Do

@@ -135,6 +135,19 @@ Public Class NetworkTests
                        End Sub)
     End Sub
 
+    ''' <summary>J43: three stations joining at once are each read and answered on their own socket.</summary>
+    <Fact>
+    Public Sub StationsJoiningAtOnceAreEachAnswered()
+        Station(47006, Sub(f)
+                           Using a As New TcpClient(ServerIP(f), 47006), b As New TcpClient(ServerIP(f), 47006), c3 As New TcpClient(ServerIP(f), 47006)
+                               For Each c As TcpClient In {a, b, c3}
+                                   Send(c, "cc;peer;47099;" & vbCrLf)
+                                   Assert.StartsWith("connected;", Receive(c))
+                               Next
+                           End Using
+                       End Sub)
+    End Sub
+
     <Fact>
     Public Sub ConnectsAndDisconnectsAPeerFromTheStationsGrid()
         Dim peer As New TcpListener(IPAddress.Loopback, 47011)

@@ -524,7 +524,9 @@ skip:
 
     Public Sub ReadSocket()
         'Reads incoming sockets and installs it onto a thread
-        Dim realId As Long = connectId
+        ' WaitingForClient names the thread with its own connect id; connectId itself may have moved
+        ' on to a client accepted since.
+        Dim realId As Long = CLng(Thread.CurrentThread.Name)
         Dim sockData As ClientData = dataHolder(realId)
         Dim Readed As Integer = 0
         Dim tSocket As Socket = sockData.structSocket

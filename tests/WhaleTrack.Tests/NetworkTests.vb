@@ -265,6 +265,31 @@ Public Class NetworkTests
         End Try
     End Sub
 
+    ''' <summary>J43: a record reaches the second peer when the link to the first has dropped while shown connected; the first then shows disconnected.</summary>
+    <Fact>
+    Public Sub ARecordReachesTheNextPeerWhenALinkHasDropped()
+        Dim p1 As New TcpListener(IPAddress.Loopback, 47033), p2 As New TcpListener(IPAddress.Loopback, 47034)
+        p1.Start() : p2.Start()
+        Try
+            Station(47032, Sub(f)
+                               Using c1 As TcpClient = AcceptPeer(f, p1), c2 As TcpClient = AcceptPeer(f, p2)
+                                   Assert.True(UiHelper.WaitFor(Function() CStr(f.DataGrid2.Item(1, 3)) = "True"))
+                                   SYSMOD.Servs(0).structSocket.Client.Shutdown(SocketShutdown.Send)
+                                   Dim c As DataDBB.Comment_Data
+                                   c.Comment = "blow ahead"
+                                   f.SClient.Send_Comment_To_Clients(c)
+                                   Assert.StartsWith("comments;", Receive(c2))
+                                   Assert.True(UiHelper.WaitFor(Function() CStr(f.DataGrid2.Item(0, 3)) = "False"))
+                               End Using
+                           End Sub, Sub(s)
+                                        AddPeer(s, 47033, PARA_TYPE_BOOLEAN.SEND_COMMENT)
+                                        AddPeer(s, 47034, PARA_TYPE_BOOLEAN.SEND_COMMENT)
+                                    End Sub)
+        Finally
+            p1.Stop() : p2.Stop()
+        End Try
+    End Sub
+
     ''' <summary>
     ''' The window plays both stations: each record it sends to the peer (the test) is passed on to its
     ''' own server as another station's record, and lands in its data file and on its map.

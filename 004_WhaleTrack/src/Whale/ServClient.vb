@@ -584,8 +584,11 @@ skip:
         Try
             Dim Data() As Byte = System.Text.Encoding.ASCII.GetBytes(inString) 'Output buffer
             For Each tSock As ClientData In dataHolder.Values
-                ' Any failed Send ends the loop through the Catch, so later clients get nothing.
-                If tSock.Connected Then tSock.structSocket.Send(Data, Data.Length, SocketFlags.None)
+                ' A failed Send skips only that client; later clients still get the message.
+                Try
+                    If tSock.Connected Then tSock.structSocket.Send(Data, Data.Length, SocketFlags.None)
+                Catch ex As Exception
+                End Try
             Next
         Catch ex As Exception
 
@@ -1070,9 +1073,13 @@ skip:
                             Case Else
                                 sendToMe = True
                         End Select
-                        ' One failing Write ends the loop through the Catch, so later entries miss
-                        ' the message.
-                        If sendToMe Then Servs(X).structSocket.GetStream.Write(tData, 0, tData.Length)
+                        ' A failing Write means the link has dropped: it is closed, and the later
+                        ' entries still get the message.
+                        Try
+                            If sendToMe Then Servs(X).structSocket.GetStream.Write(tData, 0, tData.Length)
+                        Catch ex As Exception
+                            CloseServThread(X)
+                        End Try
                     End If
                 End If
             Next

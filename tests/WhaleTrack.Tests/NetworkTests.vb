@@ -226,6 +226,24 @@ Public Class NetworkTests
         End Try
     End Sub
 
+    ''' <summary>J43: a station joining while the link to a peer waits for the peer's answer starts no second link to it.</summary>
+    <Fact>
+    Public Sub AStationJoiningDuringALinksHandshakeStartsNoSecondLink()
+        Dim peer As New TcpListener(IPAddress.Loopback, 47015)
+        peer.Start()
+        Try
+            Station(47014, Sub(f)
+                               Assert.True(UiHelper.WaitFor(Function() peer.Pending()))
+                               Using link As TcpClient = peer.AcceptTcpClient(), other As TcpClient = Join(f, 47014)
+                                   UiHelper.Pump(1000)
+                                   Assert.False(peer.Pending())
+                               End Using
+                           End Sub, Sub(s) AddPeer(s, 47015))
+        Finally
+            peer.Stop()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub ClickingAFlagCellOfTheStationsGridStoresIt()
         Station(47020, Sub(f)

@@ -615,7 +615,7 @@ skip:
             Select Case LCase(strlist(0))
                 ' "cc;name;port;" is a peer's StartClient handshake, and the reply is matched in
                 ' that peer's ReadServers. CheckTheServers then retries every outgoing link that
-                ' is not yet connected.
+                ' is neither connected nor still waiting for its peer's answer.
                 Case "cc"
                     tSock.Name = strlist(1)
                     tSock.IP = MyIP
@@ -857,7 +857,9 @@ skip:
         Dim startedThreads(UBound(Servs)) As Integer
         Dim tstartthrd As ThreadStart
         For i As Integer = 0 To UBound(Servs)
-            If Servs(i).Connected = False Then
+            ' A link whose thread still runs is waiting for the peer's "connected" answer, and keeps
+            ' its socket and thread.
+            If Servs(i).Connected = False AndAlso (Servs(i).structThread Is Nothing OrElse Not Servs(i).structThread.IsAlive) Then
                 tstartthrd = New ThreadStart(AddressOf StartClient)
                 Servs(i).structThread = Nothing
                 Servs(i).structThread = New Thread(tstartthrd)

@@ -409,6 +409,21 @@ Public Class NetworkTests
         End Try
     End Sub
 
+    ''' <summary>J43, J50: the server status and a joined station's chat line are shown from the window's own thread.</summary>
+    <Fact>
+    Public Sub AJoinedStationsStatusAndChatShowOnTheWindowsThread()
+        Station(47005, Sub(f)
+                           Dim ui As Threading.Thread = Threading.Thread.CurrentThread, others As Integer = 0
+                           AddHandler f.SClient.Label1.TextChanged, Sub() If Threading.Thread.CurrentThread IsNot ui Then others += 1
+                           AddHandler f.ListBox2.SelectedIndexChanged, Sub() If Threading.Thread.CurrentThread IsNot ui Then others += 1
+                           Using c As TcpClient = Join(f, 47005)
+                               Send(c, "chat;peer;seen it;" & vbCrLf)
+                               Assert.True(UiHelper.WaitFor(Function() Lines(f.ListBox2).Contains("peer> seen it")))
+                           End Using
+                           Assert.Equal(0, others)
+                       End Sub)
+    End Sub
+
     <Fact>
     Public Sub IshmaelLinksUpAndTakesUtcUntilItSaysOk()
         Using ish As New Devices.IshmaelHost(47071, 2.5)

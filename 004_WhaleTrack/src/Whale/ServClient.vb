@@ -497,7 +497,15 @@ skip:
     End Sub
 
     Private Sub UpdateServerStatus(ByVal inSTring As String)
-        Label1.Text = "Server Status: " & inSTring
+        ' The network threads call it too: as in AddToLog, the label is set on the window's thread.
+        If Label1.InvokeRequired Then
+            Try
+                Label1.BeginInvoke(New Action(Of String)(AddressOf UpdateServerStatus), inSTring)
+            Catch ex As InvalidOperationException
+            End Try
+        Else
+            Label1.Text = "Server Status: " & inSTring
+        End If
     End Sub
 
     Public Sub WaitingForClient()
@@ -625,7 +633,7 @@ skip:
                     CheckTheServers() 'start server connections
                 Case "chat"
                     AddToLog(strlist(1) & "> " & strlist(2))
-                    WT_II.AddToChat(strlist(1), strlist(2))
+                    WT_II.BeginInvoke(New Action(Of String, String)(AddressOf WT_II.AddToChat), strlist(1), strlist(2))
                 Case "disconnected"
                     Dim Hostport() As String = Split(strlist(1), " ")
                     outString = "disconnected"

@@ -135,6 +135,19 @@ Public Class NetworkTests
                        End Sub)
     End Sub
 
+    ''' <summary>J43: three stations joining at once are each read and answered on their own socket.</summary>
+    <Fact>
+    Public Sub StationsJoiningAtOnceAreEachAnswered()
+        Station(47006, Sub(f)
+                           Using a As New TcpClient(ServerIP(f), 47006), b As New TcpClient(ServerIP(f), 47006), c3 As New TcpClient(ServerIP(f), 47006)
+                               For Each c As TcpClient In {a, b, c3}
+                                   Send(c, "cc;peer;47099;" & vbCrLf)
+                                   Assert.StartsWith("connected;", Receive(c))
+                               Next
+                           End Using
+                       End Sub)
+    End Sub
+
     <Fact>
     Public Sub ConnectsAndDisconnectsAPeerFromTheStationsGrid()
         Dim peer As New TcpListener(IPAddress.Loopback, 47011)
@@ -213,6 +226,24 @@ Public Class NetworkTests
         End Try
     End Sub
 
+    ''' <summary>J43: a station joining while the link to a peer waits for the peer's answer starts no second link to it.</summary>
+    <Fact>
+    Public Sub AStationJoiningDuringALinksHandshakeStartsNoSecondLink()
+        Dim peer As New TcpListener(IPAddress.Loopback, 47015)
+        peer.Start()
+        Try
+            Station(47014, Sub(f)
+                               Assert.True(UiHelper.WaitFor(Function() peer.Pending()))
+                               Using link As TcpClient = peer.AcceptTcpClient(), other As TcpClient = Join(f, 47014)
+                                   UiHelper.Pump(1000)
+                                   Assert.False(peer.Pending())
+                               End Using
+                           End Sub, Sub(s) AddPeer(s, 47015))
+        Finally
+            peer.Stop()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub ClickingAFlagCellOfTheStationsGridStoresIt()
         Station(47020, Sub(f)
@@ -249,6 +280,31 @@ Public Class NetworkTests
                            End Sub, Sub(s) AddPeer(s, 47031, PARA_TYPE_BOOLEAN.SEND_COMMENT))
         Finally
             peer.Stop()
+        End Try
+    End Sub
+
+    ''' <summary>J43: a record reaches the second peer when the link to the first has dropped while shown connected; the first then shows disconnected.</summary>
+    <Fact>
+    Public Sub ARecordReachesTheNextPeerWhenALinkHasDropped()
+        Dim p1 As New TcpListener(IPAddress.Loopback, 47033), p2 As New TcpListener(IPAddress.Loopback, 47034)
+        p1.Start() : p2.Start()
+        Try
+            Station(47032, Sub(f)
+                               Using c1 As TcpClient = AcceptPeer(f, p1), c2 As TcpClient = AcceptPeer(f, p2)
+                                   Assert.True(UiHelper.WaitFor(Function() CStr(f.DataGrid2.Item(1, 3)) = "True"))
+                                   SYSMOD.Servs(0).structSocket.Client.Shutdown(SocketShutdown.Send)
+                                   Dim c As DataDBB.Comment_Data
+                                   c.Comment = "blow ahead"
+                                   f.SClient.Send_Comment_To_Clients(c)
+                                   Assert.StartsWith("comments;", Receive(c2))
+                                   Assert.True(UiHelper.WaitFor(Function() CStr(f.DataGrid2.Item(0, 3)) = "False"))
+                               End Using
+                           End Sub, Sub(s)
+                                        AddPeer(s, 47033, PARA_TYPE_BOOLEAN.SEND_COMMENT)
+                                        AddPeer(s, 47034, PARA_TYPE_BOOLEAN.SEND_COMMENT)
+                                    End Sub)
+        Finally
+            p1.Stop() : p2.Stop()
         End Try
     End Sub
 
@@ -319,6 +375,20 @@ Public Class NetworkTests
                        End Sub)
     End Sub
 
+    ''' <summary>J43: two records in one send are both stored, also when the second ends only in the next send.</summary>
+    <Fact>
+    Public Sub RecordsArrivingTogetherOrInPartsAreAllStored()
+        Station(47007, Sub(f)
+                           Using c As TcpClient = Join(f, 47007)
+                               Send(c, "comments;;;" & Today & ";10:00:00;blow ahead;" & vbCrLf & "efforts;;;" & Today)
+                               UiHelper.Pump(300)
+                               Send(c, ";10:00:00;Searching;" & vbCrLf)
+                               Assert.True(UiHelper.WaitFor(Function() Has(SYSMOD.DataDB.Effort_Table(Today), "Searching")))
+                               Assert.True(Has(SYSMOD.DataDB.Comment_Table(Today), "blow ahead"))
+                           End Using
+                       End Sub)
+    End Sub
+
     <Fact>
     Public Sub ChatGoesBothWays()
         Dim peer As New TcpListener(IPAddress.Loopback, 47061)
@@ -337,6 +407,21 @@ Public Class NetworkTests
         Finally
             peer.Stop()
         End Try
+    End Sub
+
+    ''' <summary>J43, J50: the server status and a joined station's chat line are shown from the window's own thread.</summary>
+    <Fact>
+    Public Sub AJoinedStationsStatusAndChatShowOnTheWindowsThread()
+        Station(47005, Sub(f)
+                           Dim ui As Threading.Thread = Threading.Thread.CurrentThread, others As Integer = 0
+                           AddHandler f.SClient.Label1.TextChanged, Sub() If Threading.Thread.CurrentThread IsNot ui Then others += 1
+                           AddHandler f.ListBox2.SelectedIndexChanged, Sub() If Threading.Thread.CurrentThread IsNot ui Then others += 1
+                           Using c As TcpClient = Join(f, 47005)
+                               Send(c, "chat;peer;seen it;" & vbCrLf)
+                               Assert.True(UiHelper.WaitFor(Function() Lines(f.ListBox2).Contains("peer> seen it")))
+                           End Using
+                           Assert.Equal(0, others)
+                       End Sub)
     End Sub
 
     <Fact>

@@ -497,7 +497,15 @@ skip:
     End Sub
 
     Private Sub UpdateServerStatus(ByVal inSTring As String)
-        Label1.Text = "Server Status: " & inSTring
+        ' The network threads call it too: as in AddToLog, the label is set on the window's thread.
+        If Label1.InvokeRequired Then
+            Try
+                Label1.BeginInvoke(New Action(Of String)(AddressOf UpdateServerStatus), inSTring)
+            Catch ex As InvalidOperationException
+            End Try
+        Else
+            Label1.Text = "Server Status: " & inSTring
+        End If
     End Sub
 
     Public Sub WaitingForClient()
@@ -524,10 +532,13 @@ skip:
 
     Public Sub ReadSocket()
         'Reads incoming sockets and installs it onto a thread
-        Dim realId As Long = connectId
+        ' WaitingForClient names the thread with its own connect id; connectId itself may have moved
+        ' on to a client accepted since.
+        Dim realId As Long = CLng(Thread.CurrentThread.Name)
         Dim sockData As ClientData = dataHolder(realId)
         Dim Readed As Integer = 0
         Dim tSocket As Socket = sockData.structSocket
+        Dim rest As String = "" 'a message not yet ended when the last receive stopped
         Do
             If tSocket.Connected Then
                 Dim ibytes(10000) As Byte
@@ -537,22 +548,27 @@ skip:
                         UpdateServerStatus("Reading Data")
                         Dim tcr As String = vbCrLf
                         'Read in from TCP/IP
-                        Dim operbuf As String = System.Text.Encoding.ASCII.GetString(ibytes, 0, Readed)
-                        ' The bytes received go to ReadIncoming as one string. That includes any
-                        ' further messages. strlist(0) alone picks the message type.
-                        Dim outString As String = ReadIncoming(operbuf, realId)
-                        If outString <> "" Then
-                            Dim tstr As String = outString
-                            Select Case tstr
-                                ' "disconnected" is ReadIncoming's close marker and is not sent
-                                ' back.
-                                Case "disconnected"
-                                    Exit Do 'Close this thread
-                                Case Else
-                                    Dim tData() As Byte = System.Text.Encoding.ASCII.GetBytes(outString)
-                                    tSocket.Send(tData, tData.Length, SocketFlags.None)
-                            End Select
-                        End If
+                        Dim operbuf As String = rest & System.Text.Encoding.ASCII.GetString(ibytes, 0, Readed)
+                        ' Every sender ends a message with Delim and CRLF (a comment may hold a CRLF
+                        ' of its own). Each message received goes to ReadIncoming whole, with its
+                        ' end; the piece after the last end waits for the next receive.
+                        Dim buff() As String = Split(operbuf, Delim & EndStr)
+                        rest = buff(UBound(buff))
+                        For i As Integer = 0 To UBound(buff) - 1
+                            Dim outString As String = ReadIncoming(buff(i) & Delim & EndStr, realId)
+                            If outString <> "" Then
+                                Dim tstr As String = outString
+                                Select Case tstr
+                                    ' "disconnected" is ReadIncoming's close marker and is not sent
+                                    ' back.
+                                    Case "disconnected"
+                                        Exit Do 'Close this thread
+                                    Case Else
+                                        Dim tData() As Byte = System.Text.Encoding.ASCII.GetBytes(outString)
+                                        tSocket.Send(tData, tData.Length, SocketFlags.None)
+                                End Select
+                            End If
+                        Next
                     Else
                         ' Receive returns 0 once the peer closes.
                         Exit Do
@@ -576,8 +592,11 @@ skip:
         Try
             Dim Data() As Byte = System.Text.Encoding.ASCII.GetBytes(inString) 'Output buffer
             For Each tSock As ClientData In dataHolder.Values
-                ' Any failed Send ends the loop through the Catch, so later clients get nothing.
-                If tSock.Connected Then tSock.structSocket.Send(Data, Data.Length, SocketFlags.None)
+                ' A failed Send skips only that client; later clients still get the message.
+                Try
+                    If tSock.Connected Then tSock.structSocket.Send(Data, Data.Length, SocketFlags.None)
+                Catch ex As Exception
+                End Try
             Next
         Catch ex As Exception
 
@@ -604,7 +623,7 @@ skip:
             Select Case LCase(strlist(0))
                 ' "cc;name;port;" is a peer's StartClient handshake, and the reply is matched in
                 ' that peer's ReadServers. CheckTheServers then retries every outgoing link that
-                ' is not yet connected.
+                ' is neither connected nor still waiting for its peer's answer.
                 Case "cc"
                     tSock.Name = strlist(1)
                     tSock.IP = MyIP
@@ -614,7 +633,7 @@ skip:
                     CheckTheServers() 'start server connections
                 Case "chat"
                     AddToLog(strlist(1) & "> " & strlist(2))
-                    WT_II.AddToChat(strlist(1), strlist(2))
+                    WT_II.BeginInvoke(New Action(Of String, String)(AddressOf WT_II.AddToChat), strlist(1), strlist(2))
                 Case "disconnected"
                     Dim Hostport() As String = Split(strlist(1), " ")
                     outString = "disconnected"
@@ -846,7 +865,9 @@ skip:
         Dim startedThreads(UBound(Servs)) As Integer
         Dim tstartthrd As ThreadStart
         For i As Integer = 0 To UBound(Servs)
-            If Servs(i).Connected = False Then
+            ' A link whose thread still runs is waiting for the peer's "connected" answer, and keeps
+            ' its socket and thread.
+            If Servs(i).Connected = False AndAlso (Servs(i).structThread Is Nothing OrElse Not Servs(i).structThread.IsAlive) Then
                 tstartthrd = New ThreadStart(AddressOf StartClient)
                 Servs(i).structThread = Nothing
                 Servs(i).structThread = New Thread(tstartthrd)
@@ -1062,9 +1083,13 @@ skip:
                             Case Else
                                 sendToMe = True
                         End Select
-                        ' One failing Write ends the loop through the Catch, so later entries miss
-                        ' the message.
-                        If sendToMe Then Servs(X).structSocket.GetStream.Write(tData, 0, tData.Length)
+                        ' A failing Write means the link has dropped: it is closed, and the later
+                        ' entries still get the message.
+                        Try
+                            If sendToMe Then Servs(X).structSocket.GetStream.Write(tData, 0, tData.Length)
+                        Catch ex As Exception
+                            CloseServThread(X)
+                        End Try
                     End If
                 End If
             Next

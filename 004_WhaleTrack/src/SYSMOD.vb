@@ -3,7 +3,8 @@ Option Explicit On
 
 ''' <summary>
 ''' Globals shared by every form. The geodesy helpers, GPS globals, NEW_SHIP_FILE and the network
-''' link arrays are in SYSMOD.2.vb to SYSMOD.5.vb.
+''' link arrays are in SYSMOD.Geodesy.vb, SYSMOD.GpsDevice.vb, SYSMOD.ShipFile.vb and
+''' SYSMOD.NetworkLinks.vb.
 ''' </summary>
 Partial Module SYSMOD
 

@@ -17,6 +17,12 @@ Imports System.Web
 Imports System.Web.Mail
 Imports System.Web.Mail.MailEncoding
 Imports System.Web.HttpUtility
+#Region " Imports "
+Imports AxMapWinGIS.AxMap
+Imports Microsoft.Office.Core
+#End Region
+Imports Microsoft.VisualBasic
+Imports WhaleTrack.Whale.WhaleTrack
 Namespace Whale
 Partial Public Class WhaleTrack
     Inherits System.Windows.Forms.Form

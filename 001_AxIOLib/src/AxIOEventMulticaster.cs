@@ -1,6 +1,5 @@
 using IOLib;
 using System;
-using AxIOLib;
 
 namespace AxIOLib
 {
@@ -26,30 +25,26 @@ namespace AxIOLib
 
         public virtual void IOPeriodicEvent()
         {
-            EventArgs e = new EventArgs();
             // Sender is the hosting control rather than this object, so listeners see the control
             // they subscribed to.
-            parent.RaiseOnIOPeriodicEvent(parent, e);
+            parent.RaiseOnIOPeriodicEvent(parent, new EventArgs());
         }
 
         public virtual void IOQueueEvent(int numCharsInputQue, int numCharsOutputQue)
         {
             // A new argument object per callback keeps one listener's changes from reaching later
             // notifications.
-            _DIOEvents_IOQueueEventEvent e = new _DIOEvents_IOQueueEventEvent(numCharsInputQue, numCharsOutputQue);
-            parent.RaiseOnIOQueueEvent(parent, e);
+            parent.RaiseOnIOQueueEvent(parent, new _DIOEvents_IOQueueEventEvent(numCharsInputQue, numCharsOutputQue));
         }
 
         public virtual void IOCompleteEvent(int jobType, int jobId, int jobResult)
         {
-            _DIOEvents_IOCompleteEventEvent e = new _DIOEvents_IOCompleteEventEvent(jobType, jobId, jobResult);
-            parent.RaiseOnIOCompleteEvent(parent, e);
+            parent.RaiseOnIOCompleteEvent(parent, new _DIOEvents_IOCompleteEventEvent(jobType, jobId, jobResult));
         }
 
         public virtual void IOStatusEvent(int statusType, int iOStatus)
         {
-            _DIOEvents_IOStatusEventEvent e = new _DIOEvents_IOStatusEventEvent(statusType, iOStatus);
-            parent.RaiseOnIOStatusEvent(parent, e);
+            parent.RaiseOnIOStatusEvent(parent, new _DIOEvents_IOStatusEventEvent(statusType, iOStatus));
         }
     }
 }

@@ -1,5 +1,3 @@
-using AxIOLib;
-
 namespace AxIOLib
 {
     /// <summary>

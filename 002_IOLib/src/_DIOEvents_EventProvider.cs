@@ -24,10 +24,10 @@ namespace IOLib
 		{
 			System.Runtime.InteropServices.UCOMIConnectionPoint pPoint = null;
 			
-			Guid IID_IDKFrwOEvents = new Guid(new byte[] {0xE3, 0x4D, 0x3B, 0x9F, 0x29, 0xAA, 0xD1, 0x11, 0xA3, 0xD9, 0xFD, 0xA4, 0xE3, 0x5D, 0x1D, 0x25});
+			Guid IID__DIOEvents = typeof(_DIOEvents).GUID;
 			
-			m_ConnectionPointContainer.FindConnectionPoint(ref IID_IDKFrwOEvents, out pPoint);
-			m_ConnectionPoint = (System.Runtime.InteropServices.UCOMIConnectionPoint)pPoint;
+			m_ConnectionPointContainer.FindConnectionPoint(ref IID__DIOEvents, out pPoint);
+			m_ConnectionPoint = pPoint;
 			m_aEventSinkHelpers = new ArrayList();
 		}
 		

@@ -1,5 +1,4 @@
 using System.Runtime.InteropServices;
-using System.Runtime.InteropServices.Expando;
 namespace IOLib
 {
     /// <summary>
@@ -23,33 +22,33 @@ namespace IOLib
         {
             // An event that arrives with no handler attached is dropped instead of throwing a
             // NullReferenceException. Each event below is guarded the same way.
-            if ((m_IOPeriodicEventDelegate != null))
+            if (m_IOPeriodicEventDelegate != null)
             {
                 m_IOPeriodicEventDelegate();
             }
         }
 
-        public void IOQueueEvent(int Port, int Count)
+        public void IOQueueEvent(int NumCharsInputQue, int NumCharsOutputQue)
         {
-            if ((m_IOQueueEventDelegate != null))
+            if (m_IOQueueEventDelegate != null)
             {
-                m_IOQueueEventDelegate(Port, Count);
+                m_IOQueueEventDelegate(NumCharsInputQue, NumCharsOutputQue);
             }
         }
 
-        public void IOCompleteEvent(int Port, int Length, int State)
+        public void IOCompleteEvent(int JobType, int JobId, int JobResult)
         {
-            if ((m_IOCompleteEventDelegate != null))
+            if (m_IOCompleteEventDelegate != null)
             {
-                m_IOCompleteEventDelegate(Port, Length, State);
+                m_IOCompleteEventDelegate(JobType, JobId, JobResult);
             }
         }
 
-        public void IOStatusEvent(int Port, int StatusCode)
+        public void IOStatusEvent(int StatusType, int IOStatus)
         {
-            if ((m_IOStatusEventDelegate != null))
+            if (m_IOStatusEventDelegate != null)
             {
-                m_IOStatusEventDelegate(Port, StatusCode);
+                m_IOStatusEventDelegate(StatusType, IOStatus);
             }
         }
 

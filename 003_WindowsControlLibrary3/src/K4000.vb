@@ -77,7 +77,7 @@ Public Class K4000
         ' [Continue] is cleared so the IOQueueEvent handler does not read the reply meant for this
         ' request. TmpContinue is a single field, so these methods must not be nested.
         [Continue] = False
-        SetDateTime = SendToKerstel("D" & NumSeconds(inDate, inTime))
+        SetDateTime = SendToKestrel("D" & NumSeconds(inDate, inTime))
         [Continue] = TmpContinue
     End Function
     Public Function SetDateTimeNOW() As String
@@ -94,7 +94,7 @@ Public Class K4000
         ' Today and TimeOfDay are read again on each attempt, so every retry sends the current
         ' second. The loop makes at most 6 attempts.
         For I = 0 To 5
-            Response = SendToKerstel_OK("D" & NumSeconds((Today), (TimeOfDay)))
+            Response = SendToKestrel_OK("D" & NumSeconds((Today), (TimeOfDay)))
             If Strings.Right(Response, 2) = "ok" Then Exit For
         Next
         strReturn = Response
@@ -112,7 +112,7 @@ Public Class K4000
         ' At most 6 attempts are made. If none gives "D=" followed by a number, inDate and inTime
         ' are left unchanged and the last raw reply is returned.
         For I = 0 To 5
-            Response = SendToKerstel("D?")
+            Response = SendToKestrel("D?")
             If Strings.Left(Response, 2) = "D=" AndAlso IsNumeric(Strings.Right(Response, Len(Response) - 2)) Then
                 'Check to see if the data returned is valid
                 SecondsToDateTime(inDate, inTime, Strings.Right(Response, Len(Response) - 2))
@@ -136,7 +136,7 @@ Public Class K4000
         Dim Response As String
         Dim aryIdent() As String
         For I = 0 To 5
-            Response = SendToKerstel("I?")
+            Response = SendToKestrel("I?")
             ' The split uses the textual "<13><10>" because the reply has already passed through
             ' ConvertFromBin. Another attempt is made while the first line is empty.
             aryIdent = Split(Response, "<13><10>")
@@ -170,7 +170,7 @@ Public Class K4000
 
         Call Axio1.SerialGetPortDefaults("COM" & C_Port & ":")
 
-        strTempData = SendToKerstelDOWN("B")
+        strTempData = SendToKestrelDOWN("B")
 
         If strTempData <> "" Then
 
@@ -222,7 +222,7 @@ Public Class K4000
         Dim I As Object
         Dim Response As String
         For I = 0 To 5
-            Response = SendToKerstel_OK("A")
+            Response = SendToKestrel_OK("A")
             If LCase(Strings.Right(Response, 2)) = "ok" Then Exit For
         Next
         ClearDataLog = Response
@@ -309,7 +309,7 @@ Public Class K4000
 #Region "Private Note Methods"
     'The following private methods are for use by other public methods they are not for direct access
 
-    Private Function SendToKerstel_OK(ByRef Strng As Object) As String
+    Private Function SendToKestrel_OK(ByRef Strng As Object) As String
         'Subroutine which given a string input, will send that value to the Kestrel
         ' It will then read anything that is returned for 1.5 seconds, and either returns the string ("no instrument present" is printed to text box if no response)
         ' This subroutine assumes that a "> " prompt is issued after the response, it removes this before sending anything back.
@@ -343,10 +343,10 @@ Public Class K4000
             Response = Strings.Left(Response, Len(Response) - Len(KPrompt))
         End If
 
-        SendToKerstel_OK = Response
+        SendToKestrel_OK = Response
 
     End Function
-    Private Function SendToKerstel(ByRef Strng As Object) As String
+    Private Function SendToKestrel(ByRef Strng As Object) As String
         'Subroutine which given a string input, will send that value to the Kestrel
         '       It will then read anything that is returned for 4 seconds, and either returns the string ("no instrument present" is printed to text box if no response)
         '    This subroutine assumes that a "> " prompt is issued after the response, it removes this before sending anything back.
@@ -380,11 +380,11 @@ Public Class K4000
             Response = Strings.Left(Response, Len(Response) - Len(KPrompt))
         End If
 
-        SendToKerstel = Response
+        SendToKestrel = Response
         [Continue] = WasContinue
 
     End Function
-    Private Function SendToKerstelDOWN(ByRef Strng As Object) As String
+    Private Function SendToKestrelDOWN(ByRef Strng As Object) As String
         'Subroutine which given a string input, will send that value to the Kestrel
         ' It will then read anything that is returned for 1.5 seconds, and either returns the string ("no instrument present" is printed to text box if no response)
         ' This subroutine assumes that a "> " prompt is issued after the response, it removes this before sending anything back.
@@ -414,7 +414,7 @@ Public Class K4000
             Response = Strings.Left(Response, Len(Response) - Len(KPrompt))
         End If
 
-        SendToKerstelDOWN = Response
+        SendToKestrelDOWN = Response
 
     End Function
     Private Function NumSeconds(ByRef inDate As Date, ByRef inTime As Date) As Integer
@@ -626,50 +626,50 @@ Public Class K4000
     End Function
     Public Function Reset_Humidity_To_Default() As String
         'Procedure to reset the humidity condition back to default 
-        Reset_Humidity_To_Default = SendToKerstel("N&H")
+        Reset_Humidity_To_Default = SendToKestrel("N&H")
     End Function
     Public Function Reset_Pressure_To_Default() As String
         'Procedure to reset the pressure condition back to default - USD calibration
-        Reset_Pressure_To_Default = SendToKerstel("N&P")
+        Reset_Pressure_To_Default = SendToKestrel("N&P")
     End Function
     Public Function Calibrate_RH_Point1(ByRef inValue As Single) As String
         'Procedure to calibrate the kestrel for zero humidity point Point 1
         'Assumes that the humidity sensor is in the 0% humidity atmosphere already.
-        Calibrate_RH_Point1 = SendToKerstel("Y" & inValue)
+        Calibrate_RH_Point1 = SendToKestrel("Y" & inValue)
     End Function
     Public Function Calibrate_RH_Point2(ByRef inValue As Single) As String
         'Procedure to calibrate the kestrel for a 3% humidity point Point 2
         'Assumes that the humidity sensor is in the 3% humidity atmosphere already.
-        Calibrate_RH_Point2 = SendToKerstel("Y" & inValue)
+        Calibrate_RH_Point2 = SendToKestrel("Y" & inValue)
     End Function
     Public Function Calibrate_Pressure(ByRef PressureValue As Single) As String
         ' Example: Calibrate_Pressure( 102.36 )
         '          ^ calibrates Kestrel pressure to 102.36 kPa
         'Procedure to calibrate the Kestrel for the pressure. Input value for PressureValue must be in kPa
-        Calibrate_Pressure = SendToKerstel("T" & PressureValue)
+        Calibrate_Pressure = SendToKestrel("T" & PressureValue)
     End Function
     Public Function ReadLocation(ByRef LoCationn As String) As String
         'Procedure to point to a certain calibration location in memory
-        ReadLocation = SendToKerstel("ER" & LoCationn)
+        ReadLocation = SendToKestrel("ER" & LoCationn)
     End Function
     Public Function WriteLocation(ByRef Loc As String, ByRef Value As String) As String
         ' Procedure to write a value to a certain location in memory
         ' Follow the same procedure as Periodic Query: Ex 123-345
-        WriteLocation = SendToKerstel("EW" & Loc & "," & Value)
+        WriteLocation = SendToKestrel("EW" & Loc & "," & Value)
     End Function
     Public Function Parameters_Metric_NonUSDATE() As String
         ' Set the Unit configuration to be in metric and set as a non-US
         ' date format dd-mmm-yyyy. 
-        Parameters_Metric_NonUSDATE = SendToKerstel("R0")
+        Parameters_Metric_NonUSDATE = SendToKestrel("R0")
     End Function
     Public Function Parameters_Imperial_USDate() As String
         ' Set the Unit configuration to be in imperial and set as a US
         ' date format mm-dd-yyyy. 
-        Parameters_Imperial_USDate = SendToKerstel("R1")
+        Parameters_Imperial_USDate = SendToKestrel("R1")
     End Function
     Public Function Parameters_Restore_Calibration_Data() As String
         ' will reset all calibration data
-        Parameters_Restore_Calibration_Data = SendToKerstel("R&C")
+        Parameters_Restore_Calibration_Data = SendToKestrel("R&C")
     End Function
     Private Sub Axaxio1_IOStatusEvent(ByVal sender As Object, ByVal e As AxIOLib._DIOEvents_IOStatusEventEvent) Handles Axio1.IOStatusEvent
 

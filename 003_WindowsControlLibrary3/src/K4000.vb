@@ -576,7 +576,7 @@ Public Class K4000
     ''' RTValues. The fields are used in order: 0 seconds since 2000, 1 wind, 2 temperature, 3
     ''' humidity, 4 pressure.
     ''' </summary>
-    Private Sub axio1_IOQueueEvent1(ByVal sender As Object, ByVal e As AxIOLib._DIOEvents_IOQueueEventEvent) Handles Axio1.IOQueueEvent
+    Private Sub Axio1_IOQueueEvent(ByVal sender As Object, ByVal e As AxIOLib._DIOEvents_IOQueueEventEvent) Handles Axio1.IOQueueEvent
         'Event procedure that will be fired whenever data is present at the input serial port.
         'Any data will be read and placed into the RTValues variable
         On Error Resume Next
@@ -648,9 +648,9 @@ Public Class K4000
         'Procedure to calibrate the Kestrel for the pressure. Input value for PressureValue must be in kPa
         Calibrate_Pressure = SendToKestrel("T" & PressureValue)
     End Function
-    Public Function ReadLocation(ByRef LoCationn As String) As String
+    Public Function ReadLocation(ByRef Loc As String) As String
         'Procedure to point to a certain calibration location in memory
-        ReadLocation = SendToKestrel("ER" & LoCationn)
+        ReadLocation = SendToKestrel("ER" & Loc)
     End Function
     Public Function WriteLocation(ByRef Loc As String, ByRef Value As String) As String
         ' Procedure to write a value to a certain location in memory
@@ -671,7 +671,7 @@ Public Class K4000
         ' will reset all calibration data
         Parameters_Restore_Calibration_Data = SendToKestrel("R&C")
     End Function
-    Private Sub Axaxio1_IOStatusEvent(ByVal sender As Object, ByVal e As AxIOLib._DIOEvents_IOStatusEventEvent) Handles Axio1.IOStatusEvent
+    Private Sub Axio1_IOStatusEvent(ByVal sender As Object, ByVal e As AxIOLib._DIOEvents_IOStatusEventEvent) Handles Axio1.IOStatusEvent
 
     End Sub
 

@@ -83,7 +83,6 @@ Public Class K4000
     Public Function SetDateTimeNOW() As String
         'Procedure to set the time and date on the Kestrel weather station
         'This method uses the current time and computer date
-        Dim strReturn As String
         Dim I As Object
         Dim Response As String
         Dim TimeAN As Date
@@ -97,9 +96,8 @@ Public Class K4000
             Response = SendToKestrel_OK("D" & NumSeconds((Today), (TimeOfDay)))
             If Strings.Right(Response, 2) = "ok" Then Exit For
         Next
-        strReturn = Response
         [Continue] = TmpContinue
-        SetDateTimeNOW = strReturn
+        SetDateTimeNOW = Response
     End Function
     Public Function GetDateTime(ByRef inDate As Date, ByRef inTime As Date) As String
         'Procedure to get the time and date from the Kestrel weather station
@@ -316,7 +314,6 @@ Public Class K4000
         On Error Resume Next
         Dim KPrompt As Object
         Dim Response As String
-        Dim err As Object
         Dim EndMarker As Object
         Dim ReturnCrLF As Object
         Dim strngCRLF As Object
@@ -333,7 +330,7 @@ Public Class K4000
         Strng = ConvertToBin(Strng)
         EndMarker = ConvertToBin("ok")
 
-        err = Axio1.WriteData(Strng, Len(Strng))
+        Axio1.WriteData(Strng, Len(Strng))
 
         Response = ConvertFromBin(ConvertFromBin(Axio1.ReadTil(EndMarker, Len(EndMarker), 1000, 5000)))
 
@@ -353,7 +350,6 @@ Public Class K4000
         On Error Resume Next
         Dim KPrompt As Object
         Dim Response As String
-        Dim err As Object
         Dim EndMarker As Object
         Dim ReturnCrLF As Object
         Dim strngCRLF As Object
@@ -369,7 +365,7 @@ Public Class K4000
         Strng = ConvertToBin(Strng)
         EndMarker = ConvertToBin("<13><10>> <13><10>> ")
 
-        err = Axio1.WriteData(Strng, Len(Strng))
+        Axio1.WriteData(Strng, Len(Strng))
 
         Response = Axio1.ReadTil(EndMarker, Len(EndMarker), 4000, 5000)
         Response = ConvertFromBin(Response)
@@ -391,7 +387,6 @@ Public Class K4000
         On Error Resume Next
         Dim KPrompt As Object
         Dim Response As String
-        Dim err As Object
         Dim EndMarker As Object
         Dim ReturnCrLF As Object
         Dim strngCRLF As Object
@@ -403,7 +398,7 @@ Public Class K4000
         Strng = ConvertToBin(Strng)
         EndMarker = ConvertToBin("<13><10>> <13><10>>")
 
-        err = Axio1.WriteData(Strng, Len(Strng))
+        Axio1.WriteData(Strng, Len(Strng))
 
         Response = Axio1.ReadTil(EndMarker, Len(EndMarker), 50000, 1500000)
         Response = ConvertFromBin(Response)

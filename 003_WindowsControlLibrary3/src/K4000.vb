@@ -85,8 +85,6 @@ Public Class K4000
         'This method uses the current time and computer date
         Dim I As Object
         Dim Response As String
-        Dim TimeAN As Date
-        Dim DateAN As Date
         TmpContinue = [Continue]
         [Continue] = False
         Axio1.SerialSetPortDefaults("COM" & C_Port & ":", "", -1)
@@ -159,8 +157,6 @@ Public Class K4000
         Dim aryData() As String
         Dim iRecordCount As Int16
         Dim I As Int16
-        Dim C As Int16
-        Dim intNumber As Integer
         Dim U As Short
 
         TmpContinue = [Continue]

@@ -88,11 +88,11 @@ Public Class SettingsAndEditTests
     ''' sighting and contact, in that order.
     ''' </summary>
     Private Shared ReadOnly Edits As Object()() = {
-        New Object() {GetType(Whale.Editt_Commentt), "TextBox5", "edited"},
-        New Object() {GetType(Whale.Editt_Effort), "TextBox5", "END EFFORT"},
-        New Object() {GetType(Whale.Editt_Environ), "TextBox16", "Rain"},
-        New Object() {GetType(Whale.Editt_Visuall), "ComboBox8", "Fin Whales"},
-        New Object() {GetType(Whale.Editt_Acousticss), "ComboBox1", "Whistle"}}
+        New Object() {GetType(Whale.Edit_Comment), "TextBox5", "edited"},
+        New Object() {GetType(Whale.Edit_Effort), "TextBox5", "END EFFORT"},
+        New Object() {GetType(Whale.Edit_Environ), "TextBox16", "Rain"},
+        New Object() {GetType(Whale.Edit_Visual), "ComboBox8", "Fin Whales"},
+        New Object() {GetType(Whale.Edit_Acoustics), "ComboBox1", "Whistle"}}
 
     ''' <summary>
     ''' Edits the seeded record of each kind through its grid's context menu Edit and the edit

@@ -137,8 +137,8 @@ Public Class View_Data
     Private Sub MenuItem9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem9.Click
         Dim CurrRow As Integer = DataGrid6.CurrentRowIndex
         Dim FIND_Data As DataDBB.Effort_Data
-        Dim EditE As Editt_Effort
-        EditE = New Editt_Effort
+        Dim EditE As Edit_Effort
+        EditE = New Edit_Effort
         ' A CurrentRowIndex below zero means no row is selected, so there is no record to look up.
         If CurrRow < 0 Then Exit Sub
         ' The effort record is looked up by date, time and message in columns 2 to 4. The delete
@@ -168,11 +168,11 @@ Public Class View_Data
 
     Private Sub MenuItem7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem7.Click
         Dim CurrRow As Integer
-        Dim EDITTER As Editt_Environ
+        Dim EDITTER As Edit_Environ
         Dim FIND_Data As DataDBB.Env_Data
         CurrRow = DataGrid4.CurrentRowIndex
         If CurrRow < 0 Then Exit Sub
-        EDITTER = New Editt_Environ
+        EDITTER = New Edit_Environ
         Dim ParaList() As String
         ParaList = SYSMOD.SysDB.Get_STRING_PARA(SysDBB.PARA_TYPE.ENVIRONMENTAL)
         FIND_Data = SYSMOD.DataDB.Get_Environmental(CDate(DataGrid4.Item(CurrRow, 2)), CDate(DataGrid4.Item(CurrRow, 3)), ParaList)
@@ -198,9 +198,9 @@ Public Class View_Data
     Private Sub MenuItem5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem5.Click
         Dim CurrRow As Integer = DataGrid3.CurrentRowIndex
         If CurrRow < 0 Then Exit Sub
-        Dim EDITTER As Editt_Commentt
+        Dim EDITTER As Edit_Comment
         Dim Find_One As DataDBB.Comment_Data
-        EDITTER = New Editt_Commentt
+        EDITTER = New Edit_Comment
         With Find_One
             ' Comments are keyed by text, date and time. The edit and delete must build the same
             ' key to reach the same record.
@@ -237,8 +237,8 @@ Public Class View_Data
     Private Sub MenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem3.Click
         Dim CurrRow As Integer = DataGrid2.CurrentRowIndex
         If CurrRow < 0 Then Exit Sub
-        Dim EDITTER As Editt_Visuall
-        EDITTER = New Editt_Visuall
+        Dim EDITTER As Edit_Visual
+        EDITTER = New Edit_Visual
         Dim FIND_Data As DataDBB.Visual_Dataa
         ' The visual grid lays out columns differently from the others: date and time are in 0 and
         ' 1, column 3 is passed as a string and column 2 as a single.
@@ -261,10 +261,10 @@ Public Class View_Data
     End Sub
 
     Private Sub MenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem1.Click
-        Dim EDITTER As Editt_Acousticss
+        Dim EDITTER As Edit_Acoustics
         Dim FIND_Data As DataDBB.ACOUST_PARAM
         Dim CurrRow As Integer
-        EDITTER = New Editt_Acousticss
+        EDITTER = New Edit_Acoustics
         CurrRow = DataGrid1.CurrentRowIndex
         If CurrRow < 0 Then Exit Sub
         ' Columns 5 and 4 are passed in that order. The delete in MenuItem2_Click must keep the

@@ -501,7 +501,7 @@ Partial Public Class WhaleTrack
 
     Private Sub MenuItem67_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem67.Click
         Dim tmpAcoust As DataDBB.ACOUST_PARAM
-        Dim EditAc As New Editt_Acousticss
+        Dim EditAc As New Edit_Acoustics
         Dim myrow As Integer
         myrow = Me.DataGrid6.CurrentRowIndex
         If myrow >= 0 Then

@@ -165,9 +165,9 @@ Partial Public Class WhaleTrack
     Private Sub Edit_Grid_Comment()
         Dim SelVal As Integer = DataGrid1.CurrentRowIndex
         Dim CD As DataDBB.Comment_Data
-        Dim Edit_CommentForm As Editt_Commentt
+        Dim Edit_CommentForm As Edit_Comment
         If SelVal < 0 Then Exit Sub
-        Edit_CommentForm = New Editt_Commentt
+        Edit_CommentForm = New Edit_Comment
         CD.Comment = DataGrid1.Item(SelVal, 4)
         CD.Local_Date = DataGrid1.Item(SelVal, 2)
         CD.Local_Time = DataGrid1.Item(SelVal, 3)

@@ -261,7 +261,7 @@ Partial Public Class WhaleTrack
     Private Sub Edit_Effort()
         Dim Index As Integer = DataGrid4.CurrentRowIndex
         Dim EffData As DataDBB.Effort_Data
-        Dim EEff As New Editt_Effort
+        Dim EEff As New Edit_Effort
 
         If Index >= 0 Then
             EffData.Local_Date = DataGrid4.Item(Index, 2)

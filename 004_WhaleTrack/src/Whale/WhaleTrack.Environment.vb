@@ -23,13 +23,13 @@ Partial Public Class WhaleTrack
     Private Sub Edit_Env_Grid()
         Dim intRow As Int32
         Dim tmpENV As Env_Data
-        Dim fEditt As Editt_Environ
+        Dim fEditt As Edit_Environ
         Dim strParas() As String
         intRow = DataGrid5.CurrentRowIndex
         ' A negative index means no row is selected, and nothing is done.
         If intRow < 0 Then
         Else
-            fEditt = New Editt_Environ
+            fEditt = New Edit_Environ
             strParas = SysDB.Get_STRING_PARA(PARA_TYPE.ENVIRONMENTAL)
             ' Columns 2 and 3 of the selected row must hold values CDate can parse, otherwise this
             ' throws. They key the lookup.

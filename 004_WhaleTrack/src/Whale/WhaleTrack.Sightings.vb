@@ -283,7 +283,7 @@ Partial Public Class WhaleTrack
         X = DataGrid3.CurrentRowIndex
 
         If X >= 0 Then
-            Dim Edit_Visuall As New Editt_Visuall()
+            Dim Edit_Visuall As New Edit_Visual()
             Dim Visual_Data_SINGLE As DataDBB.Visual_Dataa
             '**********************************************
             ' GET VISUAL INFO

@@ -5,7 +5,7 @@ Namespace Whale
 ''' Dialog that edits one comment. The caller fills it with Update_CommentData and shows it through
 ''' Set_ACTIVEWHALE or Set_ACTIVEMANAGE, which also chooses the window refreshed after saving.
 ''' </summary>
-Public Class Editt_Commentt
+Public Class Edit_Comment
     Inherits System.Windows.Forms.Form
 
 #Region "Variable Declaration"

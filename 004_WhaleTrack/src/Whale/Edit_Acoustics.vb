@@ -1,5 +1,5 @@
 Namespace Whale
-Public Class Editt_Acousticss
+Public Class Edit_Acoustics
     Private WT_II As WhaleTrack
     Private VDat As View_Data
     Private AForm As String

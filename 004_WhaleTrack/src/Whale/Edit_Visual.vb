@@ -1,7 +1,7 @@
 Option Explicit On 
 
 Namespace Whale
-Public Class Editt_Visuall
+Public Class Edit_Visual
     Inherits System.Windows.Forms.Form
     Dim OldData As DataDBB.Visual_Dataa
     Dim NewData As DataDBB.Visual_Dataa

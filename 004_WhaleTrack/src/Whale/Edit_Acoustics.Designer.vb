@@ -1,5 +1,5 @@
 Namespace Whale
-Partial Class Editt_Acousticss
+Partial Class Edit_Acoustics
     Inherits System.Windows.Forms.Form
 
 #Region " Windows Form Designer generated code "
@@ -91,7 +91,7 @@ Partial Class Editt_Acousticss
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
-        Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(Editt_Acousticss))
+        Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(Edit_Acoustics))
         Me.GroupBox6 = New System.Windows.Forms.GroupBox
         Me.TextBox13 = New System.Windows.Forms.TextBox
         Me.Label13 = New System.Windows.Forms.Label
@@ -791,7 +791,7 @@ Partial Class Editt_Acousticss
         Me.ComboBox1.Size = New System.Drawing.Size(101, 21)
         Me.ComboBox1.TabIndex = 100
         '
-        'Editt_Acousticss
+        'Edit_Acoustics
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
         Me.ClientSize = New System.Drawing.Size(503, 437)
@@ -802,7 +802,7 @@ Partial Class Editt_Acousticss
         Me.Controls.Add(Me.GroupBox15)
         Me.Controls.Add(Me.GroupBox6)
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
-        Me.Name = "Editt_Acousticss"
+        Me.Name = "Edit_Acoustics"
         Me.Text = "Edit Acoustics"
         Me.GroupBox6.ResumeLayout(False)
         Me.GroupBox15.ResumeLayout(False)

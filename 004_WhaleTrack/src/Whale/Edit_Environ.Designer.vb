@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 Namespace Whale
-Partial Class Editt_Environ
+Partial Class Edit_Environ
 #Region "Windows Form Designer generated code "
 	Public Sub New()
 		MyBase.New()
@@ -91,7 +91,7 @@ Partial Class Editt_Environ
 	'It can be modified using the Windows Form Designer.
 	'Do not modify it using the code editor.
 	<System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
-        Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(Editt_Environ))
+        Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(Edit_Environ))
         Me.GroupBox1 = New System.Windows.Forms.GroupBox
         Me.TextBox4 = New System.Windows.Forms.TextBox
         Me.TextBox3 = New System.Windows.Forms.TextBox
@@ -816,7 +816,7 @@ Partial Class Editt_Environ
         Me.Button1.TabIndex = 6
         Me.Button1.Text = "Edit"
         '
-        'Editt_Environ
+        'Edit_Environ
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
         Me.ClientSize = New System.Drawing.Size(570, 456)
@@ -827,7 +827,7 @@ Partial Class Editt_Environ
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.MaximizeBox = False
         Me.MinimizeBox = False
-        Me.Name = "Editt_Environ"
+        Me.Name = "Edit_Environ"
         Me.Text = "Edit Environmental Data"
         Me.GroupBox1.ResumeLayout(False)
         Me.GroupBox2.ResumeLayout(False)

@@ -6,7 +6,7 @@ Namespace Whale
 ''' through Set_ACTIVEWHALE or Set_ACTIVEMANAGE, which also chooses the window refreshed after
 ''' saving.
 ''' </summary>
-Public Class Editt_Effort
+Public Class Edit_Effort
     Inherits System.Windows.Forms.Form
 
 #Region "Variable Declaration"

@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 Namespace Whale
-Partial Class Editt_Effort
+Partial Class Edit_Comment
 #Region "Windows Form Designer generated code "
     Public Sub New()
         MyBase.New()
@@ -34,7 +34,7 @@ Partial Class Editt_Effort
     'It can be modified using the Windows Form Designer.
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
-        Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(Editt_Effort))
+        Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(Edit_Comment))
         Me.GroupBox1 = New System.Windows.Forms.GroupBox
         Me.TextBox4 = New System.Windows.Forms.TextBox
         Me.TextBox3 = New System.Windows.Forms.TextBox
@@ -133,32 +133,34 @@ Partial Class Editt_Effort
         Me.GroupBox2.Controls.Add(Me.TextBox5)
         Me.GroupBox2.Location = New System.Drawing.Point(0, 76)
         Me.GroupBox2.Name = "GroupBox2"
-        Me.GroupBox2.Size = New System.Drawing.Size(400, 48)
+        Me.GroupBox2.Size = New System.Drawing.Size(400, 96)
         Me.GroupBox2.TabIndex = 1
         Me.GroupBox2.TabStop = False
-        Me.GroupBox2.Text = "Effort Status"
+        Me.GroupBox2.Text = "Comment"
         '
         'TextBox5
         '
         Me.TextBox5.Location = New System.Drawing.Point(8, 18)
+        Me.TextBox5.Multiline = True
         Me.TextBox5.Name = "TextBox5"
-        Me.TextBox5.Size = New System.Drawing.Size(384, 20)
+        Me.TextBox5.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
+        Me.TextBox5.Size = New System.Drawing.Size(384, 70)
         Me.TextBox5.TabIndex = 0
         '
         'Button1
         '
         Me.Button1.Cursor = System.Windows.Forms.Cursors.Hand
         Me.Button1.FlatStyle = System.Windows.Forms.FlatStyle.Flat
-        Me.Button1.Location = New System.Drawing.Point(0, 128)
+        Me.Button1.Location = New System.Drawing.Point(0, 176)
         Me.Button1.Name = "Button1"
         Me.Button1.Size = New System.Drawing.Size(400, 32)
         Me.Button1.TabIndex = 2
         Me.Button1.Text = "Edit"
         '
-        'Editt_Effort
+        'Edit_Comment
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
-        Me.ClientSize = New System.Drawing.Size(400, 161)
+        Me.ClientSize = New System.Drawing.Size(400, 209)
         Me.Controls.Add(Me.Button1)
         Me.Controls.Add(Me.GroupBox2)
         Me.Controls.Add(Me.GroupBox1)
@@ -166,8 +168,8 @@ Partial Class Editt_Effort
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.MaximizeBox = False
         Me.MinimizeBox = False
-        Me.Name = "Editt_Effort"
-        Me.Text = "Edit Effort Data"
+        Me.Name = "Edit_Comment"
+        Me.Text = "Edit Comment"
         Me.GroupBox1.ResumeLayout(False)
         Me.GroupBox2.ResumeLayout(False)
         Me.ResumeLayout(False)

@@ -7,7 +7,7 @@ Namespace Whale
 ''' through Set_ACTIVEWHALE or Set_ACTIVEMANAGE, which also chooses the window refreshed after
 ''' saving.
 ''' </summary>
-Public Class Editt_Environ
+Public Class Edit_Environ
     Inherits System.Windows.Forms.Form
 
 #Region "Variable Declaration"

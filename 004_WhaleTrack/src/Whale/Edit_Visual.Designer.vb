@@ -1,6 +1,6 @@
 Namespace Whale
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class Editt_Visuall
+Partial Class Edit_Visual
     Inherits System.Windows.Forms.Form
 
     Public Sub New()
@@ -24,7 +24,7 @@ Partial Class Editt_Visuall
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
-        Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(Editt_Visuall))
+        Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(Edit_Visual))
         Me.GroupBox1 = New System.Windows.Forms.GroupBox
         Me.TextBox4 = New System.Windows.Forms.TextBox
         Me.TextBox3 = New System.Windows.Forms.TextBox
@@ -632,7 +632,7 @@ Partial Class Editt_Visuall
         Me.Button1.TabIndex = 90
         Me.Button1.Text = "Edit"
         '
-        'Editt_Visuall
+        'Edit_Visual
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
         Me.ClientSize = New System.Drawing.Size(544, 334)
@@ -644,7 +644,7 @@ Partial Class Editt_Visuall
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.MaximizeBox = False
         Me.MinimizeBox = False
-        Me.Name = "Editt_Visuall"
+        Me.Name = "Edit_Visual"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "Edit Visual Data"
         Me.GroupBox1.ResumeLayout(False)

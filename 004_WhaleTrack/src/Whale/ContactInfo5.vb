@@ -18,7 +18,7 @@ Public Class ContactInfo5
     Dim TmpNewAcoust As DataDBB.ACOUST_PARAM
     Dim OldAcos As DataDBB.ACOUST_PARAM
     Dim DidC As Boolean = False
-    Dim WTII As WhaleTrack
+    Dim MainWindow As WhaleTrack
 
     ''' <summary>
     ''' Fills the form from one acoustic record; formOne is the main window whose grid is refreshed
@@ -28,7 +28,7 @@ Public Class ContactInfo5
         ByVal inAcousticData As DataDBB.ACOUST_PARAM, _
          ByVal formOne As WhaleTrack)
         ' Set Form One
-        WTII = formOne
+        MainWindow = formOne
         ' Load all of the combo boxes
         SYSMOD.SysDB.ListCombo_PARAMETERS(SysDBB.PARA_TYPE.CONTACT_TYPE, ComboBox7)
         SYSMOD.SysDB.ListCombo_PARAMETERS(SysDBB.PARA_TYPE.CALL_TYPE, ComboBox1)
@@ -75,7 +75,7 @@ Public Class ContactInfo5
         If ComboBox7.Text <> "" Then
             TmpNewAcoust.ContactType = ComboBox7.Text
             SYSMOD.DataDB.Edit_Acoustics(OldAcos, TmpNewAcoust)
-            WTII.ChangeAHANDParam(TmpNewAcoust.ContactType, TmpNewAcoust.ContactID, OldAcos)
+            MainWindow.ChangeAHANDParam(TmpNewAcoust.ContactType, TmpNewAcoust.ContactID, OldAcos)
             ' Advance OldAcos so the next edit matches the row just saved.
             OldAcos = TmpNewAcoust
             DidC = True
@@ -85,7 +85,7 @@ Public Class ContactInfo5
     Private Sub ContactInfo5_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         If DidC Then
             ' Reload today's acoustics only when something was saved.
-            WTII.DataGrid6.DataSource = SYSMOD.DataDB.Acoustics_Table(False, CStr(Today), "", "").DefaultView
+            MainWindow.DataGrid6.DataSource = SYSMOD.DataDB.Acoustics_Table(False, CStr(Today), "", "").DefaultView
         End If
 
     End Sub
@@ -94,7 +94,7 @@ Public Class ContactInfo5
         If TextBox24.Text <> "" Then
             TmpNewAcoust.ContactID = TextBox24.Text
             SYSMOD.DataDB.Edit_Acoustics(OldAcos, TmpNewAcoust)
-            WTII.ChangeAHANDParam(TmpNewAcoust.ContactType, TmpNewAcoust.ContactID, OldAcos)
+            MainWindow.ChangeAHANDParam(TmpNewAcoust.ContactType, TmpNewAcoust.ContactID, OldAcos)
             OldAcos = TmpNewAcoust
             DidC = True
         End If
@@ -118,14 +118,14 @@ Public Class ContactInfo5
                 SYSMOD.DataDB.Edit_Acoustics(OldAcos, TmpNewAcoust)
                 ' Here ChangeAHANDParam gets OldAcos already carrying the new direction.
                 OldAcos.Bearing_Direction = "Both"
-                WTII.ChangeAHANDParam(TmpNewAcoust.ContactType, TmpNewAcoust.ContactID, OldAcos)
+                MainWindow.ChangeAHANDParam(TmpNewAcoust.ContactType, TmpNewAcoust.ContactID, OldAcos)
                 OldAcos = TmpNewAcoust
                 DidC = True
             Else
                 TmpNewAcoust.Bearing_Direction = "Starboard"
                 SYSMOD.DataDB.Edit_Acoustics(OldAcos, TmpNewAcoust)
                 OldAcos.Bearing_Direction = "Starboard"
-                WTII.ChangeAHANDParam(TmpNewAcoust.ContactType, TmpNewAcoust.ContactID, OldAcos)
+                MainWindow.ChangeAHANDParam(TmpNewAcoust.ContactType, TmpNewAcoust.ContactID, OldAcos)
                 OldAcos = TmpNewAcoust
                 DidC = True
             End If
@@ -134,7 +134,7 @@ Public Class ContactInfo5
                 TmpNewAcoust.Bearing_Direction = "Port"
                 SYSMOD.DataDB.Edit_Acoustics(OldAcos, TmpNewAcoust)
                 OldAcos.Bearing_Direction = "Port"
-                WTII.ChangeAHANDParam(TmpNewAcoust.ContactType, TmpNewAcoust.ContactID, OldAcos)
+                MainWindow.ChangeAHANDParam(TmpNewAcoust.ContactType, TmpNewAcoust.ContactID, OldAcos)
                 OldAcos = TmpNewAcoust
                 DidC = True
             End If

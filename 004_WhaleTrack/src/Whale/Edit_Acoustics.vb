@@ -1,6 +1,6 @@
 Namespace Whale
 Public Class Edit_Acoustics
-    Private WT_II As WhaleTrack
+    Private MainWindow As WhaleTrack
     Private VDat As View_Data
     Private AForm As String
     Private OldAData As DataDBB.ACOUST_PARAM
@@ -83,7 +83,7 @@ Public Class Edit_Acoustics
     ''' Remembers the WhaleTrack caller, whose DataGrid6 is reloaded after saving.
     ''' </summary>
     Public Sub Set_ACTIVEWHALE(ByVal formOne As WhaleTrack)
-        WT_II = formOne
+        MainWindow = formOne
         AForm = "WHALETRACK"
         Me.Show()
     End Sub
@@ -296,7 +296,7 @@ Public Class Edit_Acoustics
         Select Case AForm
             Case "WHALETRACK"
                 ' The acoustics table is reloaded with today's date, passed as text.
-                WT_II.DataGrid6.DataSource = SysMod.DataDB.Acoustics_Table(False, CStr(Today), "", "").DefaultView
+                MainWindow.DataGrid6.DataSource = SysMod.DataDB.Acoustics_Table(False, CStr(Today), "", "").DefaultView
             Case "VIEWDATA"
                 VDat.UpdateTables()
         End Select

@@ -10,7 +10,7 @@ Public Class Edit_Comment
 
 #Region "Variable Declaration"
     Private OldData As DataDBB.Comment_Data
-    Private WT_II As WhaleTrack
+    Private MainWindow As WhaleTrack
     Private VDat As View_Data
     Private AForm As String
 #End Region
@@ -30,7 +30,7 @@ Public Class Edit_Comment
 
 #Region "Function Declaration"
     Public Sub Set_ACTIVEWHALE(ByVal formOne As WhaleTrack)
-        WT_II = formOne
+        MainWindow = formOne
         AForm = "WHALETRACK"
         Me.Show()
     End Sub
@@ -57,7 +57,7 @@ Public Class Edit_Comment
         ' Update the appropriate view; the main window lists today's comments only.
         Select Case AForm
             Case "WHALETRACK"
-                WT_II.DataGrid1.DataSource = SYSMOD.DataDB.Comment_Table(Today).DefaultView
+                MainWindow.DataGrid1.DataSource = SYSMOD.DataDB.Comment_Table(Today).DefaultView
             Case "VIEWDATA"
                 VDat.UpdateTables()
         End Select

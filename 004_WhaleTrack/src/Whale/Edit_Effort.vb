@@ -11,7 +11,7 @@ Public Class Edit_Effort
 
 #Region "Variable Declaration"
     Private OldData As DataDBB.Effort_Data
-    Private WT_II As WhaleTrack
+    Private MainWindow As WhaleTrack
     Private VDat As View_Data
     Private AForm As String
 #End Region
@@ -31,7 +31,7 @@ Public Class Edit_Effort
 
 #Region "Function Declaration"
     Public Sub Set_ACTIVEWHALE(ByVal formOne As WhaleTrack)
-        WT_II = formOne
+        MainWindow = formOne
         AForm = "WHALETRACK"
         Me.Show()
     End Sub
@@ -58,7 +58,7 @@ Public Class Edit_Effort
         ' Update the appropriate view; the main window lists today's entries only.
         Select Case AForm
             Case "WHALETRACK"
-                WT_II.DataGrid4.DataSource = SYSMOD.DataDB.Effort_Table(Today).DefaultView
+                MainWindow.DataGrid4.DataSource = SYSMOD.DataDB.Effort_Table(Today).DefaultView
             Case "VIEWDATA"
                 VDat.UpdateTables()
         End Select

@@ -13,7 +13,7 @@ Public Class Edit_Environ
 #Region "Variable Declaration"
     Private OldData As DataDBB.Env_Data
     Private NewData As DataDBB.Env_Data
-    Private WT_II As WhaleTrack
+    Private MainWindow As WhaleTrack
     ''' <summary>
     ''' Slots 0 to 14 hold the fifteen user parameter label and box pairs, listed top to bottom.
     ''' </summary>
@@ -102,7 +102,7 @@ Public Class Edit_Environ
 
 #Region "Function Declaration"
     Public Sub Set_ACTIVEWHALE(ByVal formOne As WhaleTrack)
-        WT_II = formOne
+        MainWindow = formOne
         AForm = "WHALETRACK"
         Me.Show()
     End Sub
@@ -177,7 +177,7 @@ Public Class Edit_Environ
         ' Update the appropriate view
         Select Case AForm
             Case "WHALETRACK"
-                WT_II.UpdateENVGrid()
+                MainWindow.UpdateENVGrid()
             Case "VIEWDATA"
                 VDat.UpdateTables()
         End Select

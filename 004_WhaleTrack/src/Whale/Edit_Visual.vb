@@ -6,7 +6,7 @@ Public Class Edit_Visual
     Dim OldData As DataDBB.Visual_Dataa
     Dim NewData As DataDBB.Visual_Dataa
     Dim strText1, strText2, strText3, strRet, strBear, strSightID As String
-    Public WT_II As WhaleTrack
+    Public MainWindow As WhaleTrack
     Private VDat As View_Data
     Private VForm As String
 
@@ -127,7 +127,7 @@ Public Class Edit_Visual
         Select Case VForm
             Case "WHALETRACK"
                 ' The grid is reloaded with today's records only.
-                WT_II.DataGrid3.DataSource = SYSMOD.DataDB.Visual_DataTable(CStr(Today), "", "")
+                MainWindow.DataGrid3.DataSource = SYSMOD.DataDB.Visual_DataTable(CStr(Today), "", "")
             Case "VIEWDATA"
                 VDat.UpdateTables()
 
@@ -208,7 +208,7 @@ Public Class Edit_Visual
     Sub Set_ACTIVEWHALE(ByVal formOne As WhaleTrack)
 
 
-        WT_II = formOne
+        MainWindow = formOne
         VForm = "WHALETRACK"
         Me.Show()
 

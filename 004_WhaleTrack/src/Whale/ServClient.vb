@@ -18,7 +18,7 @@ Public Class ServClient
     Private MyIPName As String = System.Net.Dns.GetHostName
     Private MyIP As String = System.Net.Dns.Resolve(MyIPName).AddressList(0).ToString
     Private MyPort As String = SysDB.Get_PREFS_STRING(SysDBB.PREFS_TYPE_STRING.SERVER_PORT)
-    Private WT_II As WhaleTrack 'The WhaleTrack Class
+    Private MainWindow As WhaleTrack 'The WhaleTrack Class
     Private ServLsn As TcpListener 'The Server for the WhaleTrack program
     Private ServThd As Thread 'The Server Listening thread
     Private IshServLsn As TcpListener 'The Server for the WhaleTrack program
@@ -80,7 +80,7 @@ Public Class ServClient
         WTVersion = FileVersionInfo.GetVersionInfo(Reflection.Assembly.GetExecutingAssembly.Location).FileMajorPart + _
         FileVersionInfo.GetVersionInfo(Reflection.Assembly.GetExecutingAssembly.Location).FileMinorPart / 10
         ' Servs and IshIPs must be loaded before CheckTheServers and CheckIshmaelServers walk
-        ' them. WhaleTrackIPTable comes last and needs WT_II, which infoChecker sets before Show
+        ' them. WhaleTrackIPTable comes last and needs MainWindow, which infoChecker sets before Show
         ' raises Load.
         Start_Server(MyIP, MyPort)
         Load_ClientData()
@@ -448,16 +448,16 @@ skip:
             tRow.Item(11) = False
             tDataTable.Rows.Add(tRow)
         Next
-        WT_II.UpdateIPDatatable(tDataTable)
+        MainWindow.UpdateIPDatatable(tDataTable)
     End Sub
 
     Public Sub infoChecker(ByVal formOne As WhaleTrack)
-        WT_II = formOne
+        MainWindow = formOne
         ' Show raises Load, which starts the listener and the outgoing links. The window then
-        ' stays hidden. WT_II must be assigned before this call.
+        ' stays hidden. MainWindow must be assigned before this call.
         Me.Show()
         Me.Visible = False
-        WT_II.Focus()
+        MainWindow.Focus()
     End Sub
 
     Private Sub Start_Server(ByVal inIPAdd As String, ByVal inPort As String)
@@ -633,7 +633,7 @@ skip:
                     CheckTheServers() 'start server connections
                 Case "chat"
                     AddToLog(strlist(1) & "> " & strlist(2))
-                    WT_II.BeginInvoke(New Action(Of String, String)(AddressOf WT_II.AddToChat), strlist(1), strlist(2))
+                    MainWindow.BeginInvoke(New Action(Of String, String)(AddressOf MainWindow.AddToChat), strlist(1), strlist(2))
                 Case "disconnected"
                     Dim Hostport() As String = Split(strlist(1), " ")
                     outString = "disconnected"
@@ -1530,15 +1530,15 @@ skip:
 #End Region
 
     Private Sub Label1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label1.TextChanged
-        ' TextChanged also fires when InitializeComponent sets Label1.Text, before WT_II is set.
+        ' TextChanged also fires when InitializeComponent sets Label1.Text, before MainWindow is set.
         ' On Error Resume Next covers that call.
         On Error Resume Next
-        WT_II.UpdateServerStatus(Label1.Text)
+        MainWindow.UpdateServerStatus(Label1.Text)
     End Sub
 
     ''' <summary>
     ''' Runs on the UI thread every 500 ms. Socket threads only set the fields and flags, and each
-    ''' record is handed to WT_II here. Each slot holds one record, so a second record of the same
+    ''' record is handed to MainWindow here. Each slot holds one record, so a second record of the same
     ''' type arriving before the tick replaces the first.
     ''' </summary>
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
@@ -1547,42 +1547,42 @@ skip:
             DoTUpdate = False
         End If
         If AcousticUPdate Then
-            WT_II.Incoming_Acoustics(ACData)
+            MainWindow.Incoming_Acoustics(ACData)
             AddToLog("Acoustics Data Added!")
             AcousticUPdate = False
         End If
         If VisualUpdate Then
-            WT_II.Add_Incoming_VisualData(VDataa)
+            MainWindow.Add_Incoming_VisualData(VDataa)
             AddToLog("Visual Data Added!")
             VisualUpdate = False
         End If
         If EPosUpdate Then
-            WT_II.Incoming_ESTPOS(ESTTPos)
+            MainWindow.Incoming_ESTPOS(ESTTPos)
             AddToLog("Estimated Position Added!")
             EPosUpdate = False
         End If
         If CommentUpdate Then
-            WT_II.Incoming_Comments(CommentData)
+            MainWindow.Incoming_Comments(CommentData)
             AddToLog("Comment Data Added!")
             CommentUpdate = False
         End If
         If EffortUpdate Then
-            WT_II.Incoming_Effort(EffortData)
+            MainWindow.Incoming_Effort(EffortData)
             AddToLog("Effort Data Added!")
             EffortUpdate = False
         End If
         If ENVUpdate Then
-            WT_II.Incoming_ENVIORNMENTAL(ENVData)
+            MainWindow.Incoming_ENVIORNMENTAL(ENVData)
             AddToLog("Environmental Data Added!")
             ENVUpdate = False
         End If
         If GPSUpdate Then
-            WT_II.Incoming_GPS_Sentence(GPSString)
+            MainWindow.Incoming_GPS_Sentence(GPSString)
             AddToLog("GPS Data Added!")
             GPSUpdate = False
         End If
         If ISHUpdate Then
-            WT_II.Incoming_Ishmael_Acoustics(ISHData, NewBearr)
+            MainWindow.Incoming_Ishmael_Acoustics(ISHData, NewBearr)
             If NewBearr = False Then
                 AddToLog("Ishmael NewPosition Data Added!")
             Else

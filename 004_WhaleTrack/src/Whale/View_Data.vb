@@ -8,7 +8,7 @@ Public Class View_Data
     Private Comment_Table As DataTable
     Private Env_Table As DataTable
     Private ShipTab As DataTable
-    Private WTII As WhaleTrack
+    Private MainWindow As WhaleTrack
 
     Public Sub New()
         MyBase.New()
@@ -330,7 +330,7 @@ Public Class View_Data
 
 #End Region
     Overloads Sub Set_ACTIVEWHALE(ByVal formOne As WhaleTrack)
-        WTII = formOne
+        MainWindow = formOne
     End Sub
     Private Sub MenuItem11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem11.Click
         Dim CurrRow As Integer = DataGrid1.CurrentRowIndex
@@ -339,9 +339,9 @@ Public Class View_Data
         Dim Find_Acoustic As DataDBB.ACOUST_PARAM
         Find_Acoustic = SYSMOD.DataDB.Get_Acoustics(CDate(DataGrid1.Item(CurrRow, 2)), CDate(DataGrid1.Item(CurrRow, 3)), _
                                 CStr(DataGrid1.Item(CurrRow, 5)), CStr(DataGrid1.Item(CurrRow, 4)))
-        ' WTII is only assigned in Set_ACTIVEWHALE, so that must run before this menu item is
+        ' MainWindow is only assigned in Set_ACTIVEWHALE, so that must run before this menu item is
         ' used.
-        WTII.SClient.Send_Show_Loc_To_ISHMAEL(Find_Acoustic)
+        MainWindow.SClient.Send_Show_Loc_To_ISHMAEL(Find_Acoustic)
     End Sub
 End Class
 End Namespace

@@ -73,8 +73,8 @@ Public Class Edit_Acoustics
     ''' Remembers the View_Data caller for the refresh after saving, then shows this form without
     ''' blocking.
     ''' </summary>
-    Public Sub Set_ACTIVEMANAGE(ByVal formm As View_Data)
-        VDat = formm
+    Public Sub Set_ACTIVEMANAGE(ByVal formOne As View_Data)
+        VDat = formOne
         AForm = "VIEWDATA"
         Me.Show()
     End Sub
@@ -91,10 +91,10 @@ Public Class Edit_Acoustics
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim DistTocont As Single
         Dim BearToArray As Double
-        Dim ArrayLatt As Double
-        Dim ArrayLongg As Double
-        Dim ShipLatt As Double
-        Dim ShipLongg As Double
+        Dim ArrayLat As Double
+        Dim ArrayLong As Double
+        Dim ShipLat As Double
+        Dim ShipLong As Double
         Dim ShipBearing As Double
         Dim newAcoustic As DataDBB.ACOUST_PARAM
         ' error checking
@@ -128,7 +128,7 @@ Public Class Edit_Acoustics
             MsgBox("Array Latitude must be defined!")
             Exit Sub
         Else
-            ArrayLatt = CDbl(TextBox58.Text)
+            ArrayLat = CDbl(TextBox58.Text)
         End If
 
         '    Array Long
@@ -136,7 +136,7 @@ Public Class Edit_Acoustics
             MsgBox("Array Longitude must be defined!")
             Exit Sub
         Else
-            ArrayLongg = CDbl(TextBox59.Text)
+            ArrayLong = CDbl(TextBox59.Text)
         End If
 
         '   Array Bear
@@ -152,7 +152,7 @@ Public Class Edit_Acoustics
             MsgBox("Ship Latitude must be defined!")
             Exit Sub
         Else
-            ShipLatt = CDbl(TextBox6.Text)
+            ShipLat = CDbl(TextBox6.Text)
         End If
 
         '    Ship Long
@@ -160,7 +160,7 @@ Public Class Edit_Acoustics
             MsgBox("Ship Longitude must be defined!")
             Exit Sub
         Else
-            ShipLongg = CDbl(TextBox5.Text)
+            ShipLong = CDbl(TextBox5.Text)
         End If
 
         '   Ship Bear
@@ -197,7 +197,7 @@ Public Class Edit_Acoustics
         End If
         ' Both positions are projected from the array position, not the ship position, using the
         ' same distance.
-        outLoc = SysMod.Destination(ArrayLatt, ArrayLongg, newBear, DistTocont)
+        outLoc = SysMod.Destination(ArrayLat, ArrayLong, newBear, DistTocont)
         newAcoustic.ContactStarLat = outLoc.Latitude
         newAcoustic.ContactStarLong = outLoc.Longitude
 
@@ -206,7 +206,7 @@ Public Class Edit_Acoustics
         If newBear < 0 Then
             newBear = 360 + newBear
         End If
-        outLoc = SysMod.Destination(ArrayLatt, ArrayLongg, newBear, DistTocont)
+        outLoc = SysMod.Destination(ArrayLat, ArrayLong, newBear, DistTocont)
         newAcoustic.ContactPortLat = outLoc.Latitude
         newAcoustic.ContactPortLong = outLoc.Longitude
 
@@ -223,12 +223,12 @@ Public Class Edit_Acoustics
         newAcoustic.ContactBearing = CSng(TextBox62.Text)
         newAcoustic.ContactDistance = DistTocont
 
-        newAcoustic.ArrayLat = ArrayLatt
-        newAcoustic.ArrayLong = ArrayLongg
+        newAcoustic.ArrayLat = ArrayLat
+        newAcoustic.ArrayLong = ArrayLong
         newAcoustic.ArrayBearing = BearToArray
 
-        newAcoustic.ShipLat = ShipLatt
-        newAcoustic.ShipLong = ShipLongg
+        newAcoustic.ShipLat = ShipLat
+        newAcoustic.ShipLong = ShipLong
         newAcoustic.ShipBear = ShipBearing
 
         ' non critial information

@@ -48,10 +48,10 @@ Public Class ServClient
     ''' Set by each NewBearing or NewPosition. ISHData holds only the last of these until
     ''' Timer1_Tick hands it over.
     ''' </summary>
-    Private NewBearr As Boolean = True 'if False is NewPosition
+    Private NewBearing As Boolean = True 'if False is NewPosition
     Private ACData As DataDBB.ACOUST_PARAM
-    Private VDataa As DataDBB.Visual_Dataa
-    Private ESTTPos As DataDBB.EstPos
+    Private VData As DataDBB.Visual_Dataa
+    Private ESTPos As DataDBB.EstPos
     Private CommentData As DataDBB.Comment_Data
     Private EffortData As DataDBB.Effort_Data
     Private ENVData As DataDBB.Env_Data
@@ -668,7 +668,7 @@ skip:
                         tVisual.Bearing_Relative = CSng(strlist(23)) 'single
                         tVisual.Temperature = CSng(strlist(24)) 'single
                         tVisual.Pressure = CSng(strlist(25)) 'single
-                        VDataa = tVisual
+                        VData = tVisual
                         VisualUpdate = True
                     End If
                 Case "acoustics"
@@ -737,7 +737,7 @@ skip:
                         tEstPos.Ship_Speed = CDbl(strlist(10))
                         tEstPos.BearingTOShip = CDbl(strlist(11))
                         tEstPos.Ship_Distance = CDbl(strlist(12))
-                        ESTTPos = tEstPos
+                        ESTPos = tEstPos
                         EPosUpdate = True
                     End If
                 Case "comments"
@@ -1271,14 +1271,14 @@ skip:
     ''' </summary>
     Private Function ReadIshServers(ByVal inStr As String, ByVal inID As Integer) As String
         Dim strlist() As String = Split(inStr, Delim)
-        Dim ULImiti As Integer = UBound(strlist)
+        Dim ULimit As Integer = UBound(strlist)
         Dim outstr As String = ""
         Select Case LCase(strlist(0))
             Case "ishconnected"
                 AddToLog("Ishmael " & inID + 1 & " reporting connected!")
                 ' More than 2 means at least four fields. The version is read from index 2 only
                 ' when it is numeric.
-                If ULImiti > 2 Then
+                If ULimit > 2 Then
                     IshIPs(inID).Connected = True
                     If UBound(strlist) > 2 Then If IsNumeric(strlist(2)) Then IshIPs(inID).Ishmael_Version = CSng(strlist(2))
                     DoTUpdate = True
@@ -1298,11 +1298,11 @@ skip:
             Case "utcok"
                 IshIPs(inID).RequestedUTC = False
             Case "newbearing"
-                NewBearr = True
+                NewBearing = True
                 'Read Newbearing data
                 'Bearing, RecStart, RecEnd, LFreq, HFreq, Ambig
                 'Phonesnum, Recordfile, Phone dimensions, coordinates
-                If ULImiti > 14 Then
+                If ULimit > 14 Then
                     ' The date and time stamps come from this machine's clock at receipt, not from
                     ' the message.
                     ISHData.DateUTC = Date.UtcNow.Date 'date
@@ -1335,7 +1335,7 @@ skip:
                         If IsNumeric(strlist(9)) Then
                             ISHData.Phones_Dimensions = CInt(strlist(9))
                             'HYDROPHONE ARRAY COORDINATES
-                            CheckPhonesFit(ISHData.Phones_Number, ISHData.Phones_Dimensions, ULImiti - phonemi)
+                            CheckPhonesFit(ISHData.Phones_Number, ISHData.Phones_Dimensions, ULimit - phonemi)
                             ' The upper bound is Phones_Number - 1, so a count of 0 gives an empty
                             ' array and the loops below do nothing.
                             ReDim ISHData.Phones_XYZ(0 To ISHData.Phones_Number - 1, 0 To ISHData.Phones_Dimensions - 1)
@@ -1362,7 +1362,7 @@ skip:
                 ' dimensions, 2-3 X and Y, 4-5 record start and end, 6-7 frequencies, 8 file, 9
                 ' phone count, 10 dimensions, 11-12 coordinates, 13 quality, 14 speed of sound, 15
                 ' method, 16 tag, and 17 the empty field after the last ';'.
-                If ULImiti > 15 Then
+                If ULimit > 15 Then
                     ISHData.DateUTC = Date.UtcNow.Date 'date
                     ISHData.TimeUTC = Date.UtcNow.ToLongTimeString 'time
                     ISHData.DateNow = Date.Now.Date
@@ -1404,7 +1404,7 @@ skip:
                         If IsNumeric(strlist(pointMi)) Then
                             ISHData.Phones_Dimensions = CInt(strlist(pointMi))
                             'HYDROPHONE ARRAY COORDINATES
-                            CheckPhonesFit(ISHData.Phones_Number, ISHData.Phones_Dimensions, ULImiti - pointMi)
+                            CheckPhonesFit(ISHData.Phones_Number, ISHData.Phones_Dimensions, ULimit - pointMi)
                             ReDim ISHData.Phones_XYZ(0 To ISHData.Phones_Number - 1, 0 To ISHData.Phones_Dimensions - 1)
                             pointMi += 1
                             Dim pX As Integer
@@ -1424,7 +1424,7 @@ skip:
                     ISHData.Method_Bearing = strlist(pointMi)
                     pointMi += 1
                     ISHData.TagInfo = strlist(pointMi)
-                    NewBearr = False
+                    NewBearing = False
                     ISHUpdate = True
                 End If
         End Select
@@ -1552,12 +1552,12 @@ skip:
             AcousticUPdate = False
         End If
         If VisualUpdate Then
-            MainWindow.Add_Incoming_VisualData(VDataa)
+            MainWindow.Add_Incoming_VisualData(VData)
             AddToLog("Visual Data Added!")
             VisualUpdate = False
         End If
         If EPosUpdate Then
-            MainWindow.Incoming_ESTPOS(ESTTPos)
+            MainWindow.Incoming_ESTPOS(ESTPos)
             AddToLog("Estimated Position Added!")
             EPosUpdate = False
         End If
@@ -1582,8 +1582,8 @@ skip:
             GPSUpdate = False
         End If
         If ISHUpdate Then
-            MainWindow.Incoming_Ishmael_Acoustics(ISHData, NewBearr)
-            If NewBearr = False Then
+            MainWindow.Incoming_Ishmael_Acoustics(ISHData, NewBearing)
+            If NewBearing = False Then
                 AddToLog("Ishmael NewPosition Data Added!")
             Else
                 AddToLog("Ishmael NewBearing Data Added!")

@@ -36,7 +36,7 @@ Public Class ServClient
     Private dataHolder As New Hashtable
     Private ISHdataHolder As New Hashtable
     Private DoTUpdate As Boolean = False 'True if need to update datagrid
-    Private AcousticUPdate As Boolean = False
+    Private AcousticUpdate As Boolean = False
     Private VisualUpdate As Boolean = False
     Private EPosUpdate As Boolean = False
     Private CommentUpdate As Boolean = False
@@ -496,15 +496,15 @@ skip:
         Start_Server(MyIP, MyPort)
     End Sub
 
-    Private Sub UpdateServerStatus(ByVal inSTring As String)
+    Private Sub UpdateServerStatus(ByVal inString As String)
         ' The network threads call it too: as in AddToLog, the label is set on the window's thread.
         If Label1.InvokeRequired Then
             Try
-                Label1.BeginInvoke(New Action(Of String)(AddressOf UpdateServerStatus), inSTring)
+                Label1.BeginInvoke(New Action(Of String)(AddressOf UpdateServerStatus), inString)
             Catch ex As InvalidOperationException
             End Try
         Else
-            Label1.Text = "Server Status: " & inSTring
+            Label1.Text = "Server Status: " & inString
         End If
     End Sub
 
@@ -718,7 +718,7 @@ skip:
                         tAcoust.Phones_Number = CInt(strlist(40))
                         tAcoust.Phones_XYZ = Phones_To_Array(strlist(41), tAcoust)
                         ACData = tAcoust
-                        AcousticUPdate = True
+                        AcousticUpdate = True
                     End If
                 ' Field order matches Send_EstPos_To_Clients, ending with ship distance at index
                 ' 12.
@@ -1467,18 +1467,18 @@ skip:
         'LowFreq & Delim & HighFreq & Delim & _
         'RecordFile & Delim & PhoneNumber & Delim & 
         'PhoneDimensions & Delim &  PhonePOs values
-        Dim tPHonesXYZ As String
+        Dim tPhonesXYZ As String
         Dim t, tt As Integer
         ' Coordinates are flattened phone by phone, each followed by ';'. Example: two phones at
         ' (1,2) and (3,4) give "1;2;3;4;". Zero phones leave the string empty.
         For t = 0 To inAcost.Phones_Number - 1
             For tt = 0 To UBound(inAcost.Phones_XYZ, 2)
-                tPHonesXYZ &= inAcost.Phones_XYZ(t, tt) & Delim
+                tPhonesXYZ &= inAcost.Phones_XYZ(t, tt) & Delim
             Next
         Next
         Dim tStr As String = "ShowLoc" & Delim & inAcost.RecordStart & Delim & inAcost.RecordEnd & Delim & _
         inAcost.LowFreq & Delim & inAcost.HighFreq & Delim & inAcost.RecordFile & Delim & _
-        inAcost.Phones_Number & Delim & inAcost.Phones_Dimensions & Delim & tPHonesXYZ & EndStr
+        inAcost.Phones_Number & Delim & inAcost.Phones_Dimensions & Delim & tPhonesXYZ & EndStr
         Send_To_All_IshConnections(tStr)
     End Sub
 
@@ -1546,10 +1546,10 @@ skip:
             WhaleTrackIPTable()
             DoTUpdate = False
         End If
-        If AcousticUPdate Then
+        If AcousticUpdate Then
             MainWindow.Incoming_Acoustics(ACData)
             AddToLog("Acoustics Data Added!")
-            AcousticUPdate = False
+            AcousticUpdate = False
         End If
         If VisualUpdate Then
             MainWindow.Add_Incoming_VisualData(VData)

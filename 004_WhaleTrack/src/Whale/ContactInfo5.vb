@@ -37,8 +37,8 @@ Public Class ContactInfo5
         ' OldAcos holds the record as last written and is passed to Edit_Acoustics as the one to
         ' replace.
         OldAcos = inAcousticData
-        TextBox7.Text = CDate(inAcousticData.DateNow)
-        TextBox10.Text = CDate(inAcousticData.TimeNow)
+        TextBox7.Text = inAcousticData.DateNow
+        TextBox10.Text = inAcousticData.TimeNow
         ComboBox7.Text = inAcousticData.ContactType
         ComboBox1.Text = inAcousticData.CallType
         TextBox24.Text = inAcousticData.ContactID

@@ -261,11 +261,9 @@ Public Class Edit_Visual
     End Sub
 
     Private Sub ComboBox4_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox4.SelectedIndexChanged
-        Dim SData As Single
         ' Picking a visual aid replaces the typed conversion factor with the one stored for that
         ' aid.
-        SData = SYSMOD.SysDB.Get_SINGLE_PARA(SysDBB.PARA_TYPE.VISUAL_AID, Me.ComboBox4.Text)
-        Me.TextBox5.Text = SData
+        Me.TextBox5.Text = SYSMOD.SysDB.Get_SINGLE_PARA(SysDBB.PARA_TYPE.VISUAL_AID, Me.ComboBox4.Text)
     End Sub
 End Class
 End Namespace

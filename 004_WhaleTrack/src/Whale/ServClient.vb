@@ -144,8 +144,7 @@ Public Class ServClient
                             operbuf = buff(i)
                             Dim outString As String = ReadISHIncoming(operbuf, realId)
                             If outString <> "" Then
-                                Dim tstr As String = outString
-                                Select Case tstr
+                                Select Case outString
                                     ' This is the close marker from ReadISHIncoming and is not
                                     ' sent back.
                                     Case "wtdisconnect"
@@ -338,8 +337,7 @@ skip:
     End Sub
 
     Private Sub ServClient_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim tcr As String = vbCrLf
-        Dim tStr As String = "disconnected" & Delim & MyIP & ":" & MyPort & Delim & MyIPName & Delim & tcr 'idstr
+        Dim tStr As String = "disconnected" & Delim & MyIP & ":" & MyPort & Delim & MyIPName & Delim & vbCrLf 'idstr
         ' One Try covers every step, so the first exception skips all later ones. Disconnect
         ' messages go out before any socket is closed.
         Try 'Dispose of all viariables
@@ -380,8 +378,7 @@ skip:
     End Sub
 
     Public Sub SendClosing()
-        Dim tcr As String = vbCrLf
-        Dim tStr As String = "disconnected" & Delim & MyIP & ":" & MyPort & Delim & MyIPName & Delim & tcr 'idstr
+        Dim tStr As String = "disconnected" & Delim & MyIP & ":" & MyPort & Delim & MyIPName & Delim & vbCrLf 'idstr
         ' Each step runs even if an earlier one fails.
         On Error Resume Next
         ServThd.Abort()
@@ -546,7 +543,6 @@ skip:
                     Readed = tSocket.Receive(ibytes, ibytes.Length, SocketFlags.None)
                     If Readed > 0 Then
                         UpdateServerStatus("Reading Data")
-                        Dim tcr As String = vbCrLf
                         'Read in from TCP/IP
                         Dim operbuf As String = rest & System.Text.Encoding.ASCII.GetString(ibytes, 0, Readed)
                         ' Every sender ends a message with Delim and CRLF (a comment may hold a CRLF
@@ -557,8 +553,7 @@ skip:
                         For i As Integer = 0 To UBound(buff) - 1
                             Dim outString As String = ReadIncoming(buff(i) & Delim & EndStr, realId)
                             If outString <> "" Then
-                                Dim tstr As String = outString
-                                Select Case tstr
+                                Select Case outString
                                     ' "disconnected" is ReadIncoming's close marker and is not sent
                                     ' back.
                                     Case "disconnected"
@@ -947,18 +942,16 @@ skip:
     End Sub
 #Region "WhaleTrack Sending Commands To Clients"
     Public Function Send_Chat_To_Clients(ByVal inIPName As String, ByVal inChat As String)
-        Dim tcr As String = vbCrLf
-        '"chat" & Delim & "inIPName" & Delim & "inChat" deliM tcr
-        Dim tStr As String = "chat" & Delim & inIPName & Delim & inChat & Delim & tcr
+        '"chat" & Delim & "inIPName" & Delim & "inChat" deliM vbCrLf
+        Dim tStr As String = "chat" & Delim & inIPName & Delim & inChat & Delim & vbCrLf
         SendStringToAllClients(tStr, "CHAT")
         AddToLog(inIPName & "> " & inChat)
     End Function
 
     Public Function Send_Visual_To_Clients(ByVal inVisual As DataDBB.Visual_Dataa)
-        Dim tcr As String = vbCrLf
         '<type>,uDate,uTime,lDate, lTime, sightingID, Lat, Long, bearing, speed, status, name, loc, 
         'height, aid, CF, species, travel, 
-        'min, best, max, behavior, reticles, bearingR, Temp, Pres, deliM tcr
+        'min, best, max, behavior, reticles, bearingR, Temp, Pres, deliM vbCrLf
         'Same order as in visualdb masks
         Dim tStr As String = "visual" & Delim & inVisual.UTCDate & Delim & inVisual.UTCTime & Delim & _
         inVisual.LocalDate & Delim & inVisual.LocalTime & Delim & inVisual.Sighting_ID & Delim & _
@@ -968,13 +961,12 @@ skip:
         inVisual.Conv_Factor & Delim & inVisual.Species & Delim & inVisual.Travel_Direction & Delim & _
         inVisual.GroupSizeMin & Delim & inVisual.GroupSizeBest & Delim & inVisual.GroupSizeMax & Delim & _
         inVisual.Behavior & Delim & inVisual.Reticles & Delim & inVisual.Bearing_Relative & Delim & _
-         inVisual.Temperature & Delim & inVisual.Pressure & Delim & tcr
+         inVisual.Temperature & Delim & inVisual.Pressure & Delim & vbCrLf
         SendStringToAllClients(tStr, "VISUAL")
         AddToLog("Sent Visual To clients!")
     End Function
 
     Public Function Send_Acoustics_To_Clients(ByVal inAcoustic As DataDBB.ACOUST_PARAM)
-        Dim tcr As String = vbCrLf
         ' Field order must match ReadIncoming's "acoustics" case, index by index.
         Dim tStr As String = "acoustics" & Delim & inAcoustic.DateUTC & Delim & inAcoustic.TimeUTC & Delim & _
         inAcoustic.DateNow & Delim & inAcoustic.TimeNow & Delim & inAcoustic.ContactType & Delim & inAcoustic.ContactID & Delim & _
@@ -988,41 +980,37 @@ skip:
         inAcoustic.TagInfo & Delim & inAcoustic.Ambiquity & Delim & inAcoustic.CallType & Delim & _
         inAcoustic.Color & Delim & inAcoustic.IshPosition_Dimensions & Delim & inAcoustic.IshPosX & Delim & _
         inAcoustic.IshPosY & Delim & inAcoustic.IshPosZ & Delim & inAcoustic.PTSize & Delim & inAcoustic.Track & Delim & _
-        inAcoustic.TrackPort & Delim & inAcoustic.Phones_Dimensions & Delim & inAcoustic.Phones_Number & Delim & Phones_To_String(inAcoustic) & Delim & tcr
+        inAcoustic.TrackPort & Delim & inAcoustic.Phones_Dimensions & Delim & inAcoustic.Phones_Number & Delim & Phones_To_String(inAcoustic) & Delim & vbCrLf
         SendStringToAllClients(tStr, "ACOUSTICS")
         AddToLog("Sent Acoustics To clients!")
     End Function
 
     Public Function Send_EstPos_To_Clients(ByVal inEstPos As DataDBB.EstPos)
-        Dim tcr As String = vbCrLf
         Dim tStr As String = "estpos" & Delim & inEstPos.UTCDate & Delim & inEstPos.UTCTime & Delim & _
             inEstPos.LocalDate & Delim & inEstPos.LocalTime & Delim & inEstPos.Latitude & Delim & _
             inEstPos.Longitude & Delim & inEstPos.Ship_Latitude & Delim & inEstPos.Ship_Longitude & Delim & _
             inEstPos.Ship_Heading & Delim & inEstPos.Ship_Speed & Delim & inEstPos.BearingTOShip & Delim & _
-            inEstPos.Ship_Distance & Delim & tcr
+            inEstPos.Ship_Distance & Delim & vbCrLf
         SendStringToAllClients(tStr, "ESTPOS")
         AddToLog("Sent Estimated Position To clients!")
     End Function
 
     Public Function Send_Comment_To_Clients(ByVal inComment As DataDBB.Comment_Data)
-        Dim tcr As String = vbCrLf
         ' Text after a ';' inside the comment is lost, since the receiver keeps only field 5.
         Dim tStr As String = "comments" & Delim & inComment.UTC_Date & Delim & inComment.UTC_Time & Delim & _
-            inComment.Local_Date & Delim & inComment.Local_Time & Delim & inComment.Comment & Delim & tcr
+            inComment.Local_Date & Delim & inComment.Local_Time & Delim & inComment.Comment & Delim & vbCrLf
         SendStringToAllClients(tStr, "COMMENTS")
         AddToLog("Sent Estimated Position To clients!")
     End Function
 
     Public Function Send_Effort_To_Clients(ByVal inEffort As DataDBB.Effort_Data)
-        Dim tcr As String = vbCrLf
         Dim tStr As String = "efforts" & Delim & inEffort.UTC_Date & Delim & inEffort.UTC_Time & Delim & _
-            inEffort.Local_Date & Delim & inEffort.Local_Time & Delim & inEffort.Effort_Msg & Delim & tcr
+            inEffort.Local_Date & Delim & inEffort.Local_Time & Delim & inEffort.Effort_Msg & Delim & vbCrLf
         SendStringToAllClients(tStr, "EFFORTS")
         AddToLog("Sent Effort To clients!")
     End Function
 
     Public Function Send_Environmental_To_Clients(ByVal inENV As DataDBB.Env_Data)
-        Dim tcr As String = vbCrLf
         Dim tStr As String = "env" & Delim & inENV.UTCDate & Delim & inENV.UTCTime & Delim & inENV.LocalDate & Delim & _
             inENV.LocalTime & Delim & inENV.Beaufort & Delim & inENV.Cloud_Cover & Delim & inENV.Glare & Delim & _
             inENV.Pressure & Delim & inENV.Sun_Horz_Angle & Delim & inENV.Sun_Vert_Angle & Delim & inENV.Swell_Direction & Delim & _
@@ -1033,15 +1021,14 @@ skip:
         For i As Integer = 0 To UBound(inENV.UserParam, 2)
             If inENV.UserParam(0, i) <> "" Then tStr = tStr & inENV.UserParam(0, i) & Delim & inENV.UserParam(1, i) & Delim
         Next
-        tStr += tcr
+        tStr += vbCrLf
         SendStringToAllClients(tStr, "ENV")
         AddToLog("Sent Environmental To clients!")
     End Function
 
     Public Function Send_GPSSTRING_To_Clients(ByVal inGPSString As String)
         '"gps" & Delim & Todays GPS Sentence (What You Just Wrote)
-        Dim tcr As String = vbCrLf
-        Dim tStr As String = "gps" & Delim & inGPSString & Delim & tcr
+        Dim tStr As String = "gps" & Delim & inGPSString & Delim & vbCrLf
         SendStringToAllClients(tStr, "GPS")
         AddToLog("Sent GPS String To clients!")
     End Function
@@ -1099,9 +1086,8 @@ skip:
     End Sub
 
     Public Sub Send_Disconnecting_To_Clients()
-        Dim tcr As String = vbCrLf
-        Dim tStr As String = "disconnected" & Delim & MyIP & ":" & MyPort & Delim & MyIPName & Delim & tcr 'idstr
-        '"disconnect" & Delim & "ip" & Delim & "port" & Delim & "host name" & Delim & deliM tcr
+        Dim tStr As String = "disconnected" & Delim & MyIP & ":" & MyPort & Delim & MyIPName & Delim & vbCrLf 'idstr
+        '"disconnect" & Delim & "ip" & Delim & "port" & Delim & "host name" & Delim & deliM vbCrLf
         AddToLog("Sending disconnecting to clients!")
         ' The "disconnect" type bypasses the per-type flags.
         SendStringToAllClients(tStr, "disconnect")
@@ -1135,12 +1121,11 @@ skip:
     End Function
 
     Public Function Try_Disconnect(ByVal inIP As String, ByVal inPort As String)
-        Dim tcr As String = vbCrLf
         For i As Integer = 0 To UBound(Servs)
             If Servs(i).IP = inIP And Servs(i).Port = inPort Then
                 If Servs(i).Connected Then
                     AddToLog("Trying to disconnect from address " & Servs(i).IP & ":" & Servs(i).Port)
-                    Dim tStr As String = "disconnected" & Delim & MyIP & ":" & MyPort & Delim & MyIPName & Delim & tcr 'idstr
+                    Dim tStr As String = "disconnected" & Delim & MyIP & ":" & MyPort & Delim & MyIPName & Delim & vbCrLf 'idstr
                     Dim tData() As Byte = System.Text.Encoding.Default.GetBytes(tStr.ToCharArray)
                     ' The peer is told before the socket closes. Here CloseServThread runs on the
                     ' caller's thread, so its Abort ends the entry's reader thread.
@@ -1497,7 +1482,6 @@ skip:
     End Sub
 
     Private Sub CloseIshIPThread(ByVal realId As Integer)
-        Dim tcr As String = vbCrLf
         Try
             IshIPs(realId).Connected = False
             DoTUpdate = True

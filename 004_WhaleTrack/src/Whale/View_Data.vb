@@ -18,7 +18,7 @@ Public Class View_Data
 #Region "Local Variables"
 
 #End Region
-#Region "Form Ethods"
+#Region "Form Methods"
 
     ''' <summary>
     ''' Empty strings ask for unfiltered date, type and ID lists. Only the acoustics grid is sized

@@ -18,7 +18,7 @@ Public Class ServClient
     Private MyIPName As String = System.Net.Dns.GetHostName
     Private MyIP As String = System.Net.Dns.Resolve(MyIPName).AddressList(0).ToString
     Private MyPort As String = SysDB.Get_PREFS_STRING(SysDBB.PREFS_TYPE_STRING.SERVER_PORT)
-    Private WT_II As WhaleTrack 'The WhaleTrack Class
+    Private MainWindow As WhaleTrack 'The WhaleTrack Class
     Private ServLsn As TcpListener 'The Server for the WhaleTrack program
     Private ServThd As Thread 'The Server Listening thread
     Private IshServLsn As TcpListener 'The Server for the WhaleTrack program
@@ -36,7 +36,7 @@ Public Class ServClient
     Private dataHolder As New Hashtable
     Private ISHdataHolder As New Hashtable
     Private DoTUpdate As Boolean = False 'True if need to update datagrid
-    Private AcousticUPdate As Boolean = False
+    Private AcousticUpdate As Boolean = False
     Private VisualUpdate As Boolean = False
     Private EPosUpdate As Boolean = False
     Private CommentUpdate As Boolean = False
@@ -48,10 +48,10 @@ Public Class ServClient
     ''' Set by each NewBearing or NewPosition. ISHData holds only the last of these until
     ''' Timer1_Tick hands it over.
     ''' </summary>
-    Private NewBearr As Boolean = True 'if False is NewPosition
+    Private NewBearing As Boolean = True 'if False is NewPosition
     Private ACData As DataDBB.ACOUST_PARAM
-    Private VDataa As DataDBB.Visual_Dataa
-    Private ESTTPos As DataDBB.EstPos
+    Private VData As DataDBB.Visual_Dataa
+    Private ESTPos As DataDBB.EstPos
     Private CommentData As DataDBB.Comment_Data
     Private EffortData As DataDBB.Effort_Data
     Private ENVData As DataDBB.Env_Data
@@ -80,7 +80,7 @@ Public Class ServClient
         WTVersion = FileVersionInfo.GetVersionInfo(Reflection.Assembly.GetExecutingAssembly.Location).FileMajorPart + _
         FileVersionInfo.GetVersionInfo(Reflection.Assembly.GetExecutingAssembly.Location).FileMinorPart / 10
         ' Servs and IshIPs must be loaded before CheckTheServers and CheckIshmaelServers walk
-        ' them. WhaleTrackIPTable comes last and needs WT_II, which infoChecker sets before Show
+        ' them. WhaleTrackIPTable comes last and needs MainWindow, which infoChecker sets before Show
         ' raises Load.
         Start_Server(MyIP, MyPort)
         Load_ClientData()
@@ -144,8 +144,7 @@ Public Class ServClient
                             operbuf = buff(i)
                             Dim outString As String = ReadISHIncoming(operbuf, realId)
                             If outString <> "" Then
-                                Dim tstr As String = outString
-                                Select Case tstr
+                                Select Case outString
                                     ' This is the close marker from ReadISHIncoming and is not
                                     ' sent back.
                                     Case "wtdisconnect"
@@ -338,8 +337,7 @@ skip:
     End Sub
 
     Private Sub ServClient_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim tcr As String = vbCrLf
-        Dim tStr As String = "disconnected" & Delim & MyIP & ":" & MyPort & Delim & MyIPName & Delim & tcr 'idstr
+        Dim tStr As String = "disconnected" & Delim & MyIP & ":" & MyPort & Delim & MyIPName & Delim & vbCrLf 'idstr
         ' One Try covers every step, so the first exception skips all later ones. Disconnect
         ' messages go out before any socket is closed.
         Try 'Dispose of all viariables
@@ -380,8 +378,7 @@ skip:
     End Sub
 
     Public Sub SendClosing()
-        Dim tcr As String = vbCrLf
-        Dim tStr As String = "disconnected" & Delim & MyIP & ":" & MyPort & Delim & MyIPName & Delim & tcr 'idstr
+        Dim tStr As String = "disconnected" & Delim & MyIP & ":" & MyPort & Delim & MyIPName & Delim & vbCrLf 'idstr
         ' Each step runs even if an earlier one fails.
         On Error Resume Next
         ServThd.Abort()
@@ -448,16 +445,16 @@ skip:
             tRow.Item(11) = False
             tDataTable.Rows.Add(tRow)
         Next
-        WT_II.UpdateIPDatatable(tDataTable)
+        MainWindow.UpdateIPDatatable(tDataTable)
     End Sub
 
     Public Sub infoChecker(ByVal formOne As WhaleTrack)
-        WT_II = formOne
+        MainWindow = formOne
         ' Show raises Load, which starts the listener and the outgoing links. The window then
-        ' stays hidden. WT_II must be assigned before this call.
+        ' stays hidden. MainWindow must be assigned before this call.
         Me.Show()
         Me.Visible = False
-        WT_II.Focus()
+        MainWindow.Focus()
     End Sub
 
     Private Sub Start_Server(ByVal inIPAdd As String, ByVal inPort As String)
@@ -496,15 +493,15 @@ skip:
         Start_Server(MyIP, MyPort)
     End Sub
 
-    Private Sub UpdateServerStatus(ByVal inSTring As String)
+    Private Sub UpdateServerStatus(ByVal inString As String)
         ' The network threads call it too: as in AddToLog, the label is set on the window's thread.
         If Label1.InvokeRequired Then
             Try
-                Label1.BeginInvoke(New Action(Of String)(AddressOf UpdateServerStatus), inSTring)
+                Label1.BeginInvoke(New Action(Of String)(AddressOf UpdateServerStatus), inString)
             Catch ex As InvalidOperationException
             End Try
         Else
-            Label1.Text = "Server Status: " & inSTring
+            Label1.Text = "Server Status: " & inString
         End If
     End Sub
 
@@ -546,7 +543,6 @@ skip:
                     Readed = tSocket.Receive(ibytes, ibytes.Length, SocketFlags.None)
                     If Readed > 0 Then
                         UpdateServerStatus("Reading Data")
-                        Dim tcr As String = vbCrLf
                         'Read in from TCP/IP
                         Dim operbuf As String = rest & System.Text.Encoding.ASCII.GetString(ibytes, 0, Readed)
                         ' Every sender ends a message with Delim and CRLF (a comment may hold a CRLF
@@ -557,8 +553,7 @@ skip:
                         For i As Integer = 0 To UBound(buff) - 1
                             Dim outString As String = ReadIncoming(buff(i) & Delim & EndStr, realId)
                             If outString <> "" Then
-                                Dim tstr As String = outString
-                                Select Case tstr
+                                Select Case outString
                                     ' "disconnected" is ReadIncoming's close marker and is not sent
                                     ' back.
                                     Case "disconnected"
@@ -633,7 +628,7 @@ skip:
                     CheckTheServers() 'start server connections
                 Case "chat"
                     AddToLog(strlist(1) & "> " & strlist(2))
-                    WT_II.BeginInvoke(New Action(Of String, String)(AddressOf WT_II.AddToChat), strlist(1), strlist(2))
+                    MainWindow.BeginInvoke(New Action(Of String, String)(AddressOf MainWindow.AddToChat), strlist(1), strlist(2))
                 Case "disconnected"
                     Dim Hostport() As String = Split(strlist(1), " ")
                     outString = "disconnected"
@@ -668,7 +663,7 @@ skip:
                         tVisual.Bearing_Relative = CSng(strlist(23)) 'single
                         tVisual.Temperature = CSng(strlist(24)) 'single
                         tVisual.Pressure = CSng(strlist(25)) 'single
-                        VDataa = tVisual
+                        VData = tVisual
                         VisualUpdate = True
                     End If
                 Case "acoustics"
@@ -718,7 +713,7 @@ skip:
                         tAcoust.Phones_Number = CInt(strlist(40))
                         tAcoust.Phones_XYZ = Phones_To_Array(strlist(41), tAcoust)
                         ACData = tAcoust
-                        AcousticUPdate = True
+                        AcousticUpdate = True
                     End If
                 ' Field order matches Send_EstPos_To_Clients, ending with ship distance at index
                 ' 12.
@@ -737,7 +732,7 @@ skip:
                         tEstPos.Ship_Speed = CDbl(strlist(10))
                         tEstPos.BearingTOShip = CDbl(strlist(11))
                         tEstPos.Ship_Distance = CDbl(strlist(12))
-                        ESTTPos = tEstPos
+                        ESTPos = tEstPos
                         EPosUpdate = True
                     End If
                 Case "comments"
@@ -947,18 +942,16 @@ skip:
     End Sub
 #Region "WhaleTrack Sending Commands To Clients"
     Public Function Send_Chat_To_Clients(ByVal inIPName As String, ByVal inChat As String)
-        Dim tcr As String = vbCrLf
-        '"chat" & Delim & "inIPName" & Delim & "inChat" deliM tcr
-        Dim tStr As String = "chat" & Delim & inIPName & Delim & inChat & Delim & tcr
+        '"chat" & Delim & "inIPName" & Delim & "inChat" deliM vbCrLf
+        Dim tStr As String = "chat" & Delim & inIPName & Delim & inChat & Delim & vbCrLf
         SendStringToAllClients(tStr, "CHAT")
         AddToLog(inIPName & "> " & inChat)
     End Function
 
     Public Function Send_Visual_To_Clients(ByVal inVisual As DataDBB.Visual_Dataa)
-        Dim tcr As String = vbCrLf
         '<type>,uDate,uTime,lDate, lTime, sightingID, Lat, Long, bearing, speed, status, name, loc, 
         'height, aid, CF, species, travel, 
-        'min, best, max, behavior, reticles, bearingR, Temp, Pres, deliM tcr
+        'min, best, max, behavior, reticles, bearingR, Temp, Pres, deliM vbCrLf
         'Same order as in visualdb masks
         Dim tStr As String = "visual" & Delim & inVisual.UTCDate & Delim & inVisual.UTCTime & Delim & _
         inVisual.LocalDate & Delim & inVisual.LocalTime & Delim & inVisual.Sighting_ID & Delim & _
@@ -968,13 +961,12 @@ skip:
         inVisual.Conv_Factor & Delim & inVisual.Species & Delim & inVisual.Travel_Direction & Delim & _
         inVisual.GroupSizeMin & Delim & inVisual.GroupSizeBest & Delim & inVisual.GroupSizeMax & Delim & _
         inVisual.Behavior & Delim & inVisual.Reticles & Delim & inVisual.Bearing_Relative & Delim & _
-         inVisual.Temperature & Delim & inVisual.Pressure & Delim & tcr
+         inVisual.Temperature & Delim & inVisual.Pressure & Delim & vbCrLf
         SendStringToAllClients(tStr, "VISUAL")
         AddToLog("Sent Visual To clients!")
     End Function
 
     Public Function Send_Acoustics_To_Clients(ByVal inAcoustic As DataDBB.ACOUST_PARAM)
-        Dim tcr As String = vbCrLf
         ' Field order must match ReadIncoming's "acoustics" case, index by index.
         Dim tStr As String = "acoustics" & Delim & inAcoustic.DateUTC & Delim & inAcoustic.TimeUTC & Delim & _
         inAcoustic.DateNow & Delim & inAcoustic.TimeNow & Delim & inAcoustic.ContactType & Delim & inAcoustic.ContactID & Delim & _
@@ -988,41 +980,37 @@ skip:
         inAcoustic.TagInfo & Delim & inAcoustic.Ambiquity & Delim & inAcoustic.CallType & Delim & _
         inAcoustic.Color & Delim & inAcoustic.IshPosition_Dimensions & Delim & inAcoustic.IshPosX & Delim & _
         inAcoustic.IshPosY & Delim & inAcoustic.IshPosZ & Delim & inAcoustic.PTSize & Delim & inAcoustic.Track & Delim & _
-        inAcoustic.TrackPort & Delim & inAcoustic.Phones_Dimensions & Delim & inAcoustic.Phones_Number & Delim & Phones_To_String(inAcoustic) & Delim & tcr
+        inAcoustic.TrackPort & Delim & inAcoustic.Phones_Dimensions & Delim & inAcoustic.Phones_Number & Delim & Phones_To_String(inAcoustic) & Delim & vbCrLf
         SendStringToAllClients(tStr, "ACOUSTICS")
         AddToLog("Sent Acoustics To clients!")
     End Function
 
     Public Function Send_EstPos_To_Clients(ByVal inEstPos As DataDBB.EstPos)
-        Dim tcr As String = vbCrLf
         Dim tStr As String = "estpos" & Delim & inEstPos.UTCDate & Delim & inEstPos.UTCTime & Delim & _
             inEstPos.LocalDate & Delim & inEstPos.LocalTime & Delim & inEstPos.Latitude & Delim & _
             inEstPos.Longitude & Delim & inEstPos.Ship_Latitude & Delim & inEstPos.Ship_Longitude & Delim & _
             inEstPos.Ship_Heading & Delim & inEstPos.Ship_Speed & Delim & inEstPos.BearingTOShip & Delim & _
-            inEstPos.Ship_Distance & Delim & tcr
+            inEstPos.Ship_Distance & Delim & vbCrLf
         SendStringToAllClients(tStr, "ESTPOS")
         AddToLog("Sent Estimated Position To clients!")
     End Function
 
     Public Function Send_Comment_To_Clients(ByVal inComment As DataDBB.Comment_Data)
-        Dim tcr As String = vbCrLf
         ' Text after a ';' inside the comment is lost, since the receiver keeps only field 5.
         Dim tStr As String = "comments" & Delim & inComment.UTC_Date & Delim & inComment.UTC_Time & Delim & _
-            inComment.Local_Date & Delim & inComment.Local_Time & Delim & inComment.Comment & Delim & tcr
+            inComment.Local_Date & Delim & inComment.Local_Time & Delim & inComment.Comment & Delim & vbCrLf
         SendStringToAllClients(tStr, "COMMENTS")
         AddToLog("Sent Estimated Position To clients!")
     End Function
 
     Public Function Send_Effort_To_Clients(ByVal inEffort As DataDBB.Effort_Data)
-        Dim tcr As String = vbCrLf
         Dim tStr As String = "efforts" & Delim & inEffort.UTC_Date & Delim & inEffort.UTC_Time & Delim & _
-            inEffort.Local_Date & Delim & inEffort.Local_Time & Delim & inEffort.Effort_Msg & Delim & tcr
+            inEffort.Local_Date & Delim & inEffort.Local_Time & Delim & inEffort.Effort_Msg & Delim & vbCrLf
         SendStringToAllClients(tStr, "EFFORTS")
         AddToLog("Sent Effort To clients!")
     End Function
 
     Public Function Send_Environmental_To_Clients(ByVal inENV As DataDBB.Env_Data)
-        Dim tcr As String = vbCrLf
         Dim tStr As String = "env" & Delim & inENV.UTCDate & Delim & inENV.UTCTime & Delim & inENV.LocalDate & Delim & _
             inENV.LocalTime & Delim & inENV.Beaufort & Delim & inENV.Cloud_Cover & Delim & inENV.Glare & Delim & _
             inENV.Pressure & Delim & inENV.Sun_Horz_Angle & Delim & inENV.Sun_Vert_Angle & Delim & inENV.Swell_Direction & Delim & _
@@ -1033,15 +1021,14 @@ skip:
         For i As Integer = 0 To UBound(inENV.UserParam, 2)
             If inENV.UserParam(0, i) <> "" Then tStr = tStr & inENV.UserParam(0, i) & Delim & inENV.UserParam(1, i) & Delim
         Next
-        tStr += tcr
+        tStr += vbCrLf
         SendStringToAllClients(tStr, "ENV")
         AddToLog("Sent Environmental To clients!")
     End Function
 
     Public Function Send_GPSSTRING_To_Clients(ByVal inGPSString As String)
         '"gps" & Delim & Todays GPS Sentence (What You Just Wrote)
-        Dim tcr As String = vbCrLf
-        Dim tStr As String = "gps" & Delim & inGPSString & Delim & tcr
+        Dim tStr As String = "gps" & Delim & inGPSString & Delim & vbCrLf
         SendStringToAllClients(tStr, "GPS")
         AddToLog("Sent GPS String To clients!")
     End Function
@@ -1099,9 +1086,8 @@ skip:
     End Sub
 
     Public Sub Send_Disconnecting_To_Clients()
-        Dim tcr As String = vbCrLf
-        Dim tStr As String = "disconnected" & Delim & MyIP & ":" & MyPort & Delim & MyIPName & Delim & tcr 'idstr
-        '"disconnect" & Delim & "ip" & Delim & "port" & Delim & "host name" & Delim & deliM tcr
+        Dim tStr As String = "disconnected" & Delim & MyIP & ":" & MyPort & Delim & MyIPName & Delim & vbCrLf 'idstr
+        '"disconnect" & Delim & "ip" & Delim & "port" & Delim & "host name" & Delim & deliM vbCrLf
         AddToLog("Sending disconnecting to clients!")
         ' The "disconnect" type bypasses the per-type flags.
         SendStringToAllClients(tStr, "disconnect")
@@ -1135,12 +1121,11 @@ skip:
     End Function
 
     Public Function Try_Disconnect(ByVal inIP As String, ByVal inPort As String)
-        Dim tcr As String = vbCrLf
         For i As Integer = 0 To UBound(Servs)
             If Servs(i).IP = inIP And Servs(i).Port = inPort Then
                 If Servs(i).Connected Then
                     AddToLog("Trying to disconnect from address " & Servs(i).IP & ":" & Servs(i).Port)
-                    Dim tStr As String = "disconnected" & Delim & MyIP & ":" & MyPort & Delim & MyIPName & Delim & tcr 'idstr
+                    Dim tStr As String = "disconnected" & Delim & MyIP & ":" & MyPort & Delim & MyIPName & Delim & vbCrLf 'idstr
                     Dim tData() As Byte = System.Text.Encoding.Default.GetBytes(tStr.ToCharArray)
                     ' The peer is told before the socket closes. Here CloseServThread runs on the
                     ' caller's thread, so its Abort ends the entry's reader thread.
@@ -1271,14 +1256,14 @@ skip:
     ''' </summary>
     Private Function ReadIshServers(ByVal inStr As String, ByVal inID As Integer) As String
         Dim strlist() As String = Split(inStr, Delim)
-        Dim ULImiti As Integer = UBound(strlist)
+        Dim ULimit As Integer = UBound(strlist)
         Dim outstr As String = ""
         Select Case LCase(strlist(0))
             Case "ishconnected"
                 AddToLog("Ishmael " & inID + 1 & " reporting connected!")
                 ' More than 2 means at least four fields. The version is read from index 2 only
                 ' when it is numeric.
-                If ULImiti > 2 Then
+                If ULimit > 2 Then
                     IshIPs(inID).Connected = True
                     If UBound(strlist) > 2 Then If IsNumeric(strlist(2)) Then IshIPs(inID).Ishmael_Version = CSng(strlist(2))
                     DoTUpdate = True
@@ -1298,11 +1283,11 @@ skip:
             Case "utcok"
                 IshIPs(inID).RequestedUTC = False
             Case "newbearing"
-                NewBearr = True
+                NewBearing = True
                 'Read Newbearing data
                 'Bearing, RecStart, RecEnd, LFreq, HFreq, Ambig
                 'Phonesnum, Recordfile, Phone dimensions, coordinates
-                If ULImiti > 14 Then
+                If ULimit > 14 Then
                     ' The date and time stamps come from this machine's clock at receipt, not from
                     ' the message.
                     ISHData.DateUTC = Date.UtcNow.Date 'date
@@ -1335,7 +1320,7 @@ skip:
                         If IsNumeric(strlist(9)) Then
                             ISHData.Phones_Dimensions = CInt(strlist(9))
                             'HYDROPHONE ARRAY COORDINATES
-                            CheckPhonesFit(ISHData.Phones_Number, ISHData.Phones_Dimensions, ULImiti - phonemi)
+                            CheckPhonesFit(ISHData.Phones_Number, ISHData.Phones_Dimensions, ULimit - phonemi)
                             ' The upper bound is Phones_Number - 1, so a count of 0 gives an empty
                             ' array and the loops below do nothing.
                             ReDim ISHData.Phones_XYZ(0 To ISHData.Phones_Number - 1, 0 To ISHData.Phones_Dimensions - 1)
@@ -1362,7 +1347,7 @@ skip:
                 ' dimensions, 2-3 X and Y, 4-5 record start and end, 6-7 frequencies, 8 file, 9
                 ' phone count, 10 dimensions, 11-12 coordinates, 13 quality, 14 speed of sound, 15
                 ' method, 16 tag, and 17 the empty field after the last ';'.
-                If ULImiti > 15 Then
+                If ULimit > 15 Then
                     ISHData.DateUTC = Date.UtcNow.Date 'date
                     ISHData.TimeUTC = Date.UtcNow.ToLongTimeString 'time
                     ISHData.DateNow = Date.Now.Date
@@ -1404,7 +1389,7 @@ skip:
                         If IsNumeric(strlist(pointMi)) Then
                             ISHData.Phones_Dimensions = CInt(strlist(pointMi))
                             'HYDROPHONE ARRAY COORDINATES
-                            CheckPhonesFit(ISHData.Phones_Number, ISHData.Phones_Dimensions, ULImiti - pointMi)
+                            CheckPhonesFit(ISHData.Phones_Number, ISHData.Phones_Dimensions, ULimit - pointMi)
                             ReDim ISHData.Phones_XYZ(0 To ISHData.Phones_Number - 1, 0 To ISHData.Phones_Dimensions - 1)
                             pointMi += 1
                             Dim pX As Integer
@@ -1424,7 +1409,7 @@ skip:
                     ISHData.Method_Bearing = strlist(pointMi)
                     pointMi += 1
                     ISHData.TagInfo = strlist(pointMi)
-                    NewBearr = False
+                    NewBearing = False
                     ISHUpdate = True
                 End If
         End Select
@@ -1467,18 +1452,18 @@ skip:
         'LowFreq & Delim & HighFreq & Delim & _
         'RecordFile & Delim & PhoneNumber & Delim & 
         'PhoneDimensions & Delim &  PhonePOs values
-        Dim tPHonesXYZ As String
+        Dim tPhonesXYZ As String
         Dim t, tt As Integer
         ' Coordinates are flattened phone by phone, each followed by ';'. Example: two phones at
         ' (1,2) and (3,4) give "1;2;3;4;". Zero phones leave the string empty.
         For t = 0 To inAcost.Phones_Number - 1
             For tt = 0 To UBound(inAcost.Phones_XYZ, 2)
-                tPHonesXYZ &= inAcost.Phones_XYZ(t, tt) & Delim
+                tPhonesXYZ &= inAcost.Phones_XYZ(t, tt) & Delim
             Next
         Next
         Dim tStr As String = "ShowLoc" & Delim & inAcost.RecordStart & Delim & inAcost.RecordEnd & Delim & _
         inAcost.LowFreq & Delim & inAcost.HighFreq & Delim & inAcost.RecordFile & Delim & _
-        inAcost.Phones_Number & Delim & inAcost.Phones_Dimensions & Delim & tPHonesXYZ & EndStr
+        inAcost.Phones_Number & Delim & inAcost.Phones_Dimensions & Delim & tPhonesXYZ & EndStr
         Send_To_All_IshConnections(tStr)
     End Sub
 
@@ -1497,7 +1482,6 @@ skip:
     End Sub
 
     Private Sub CloseIshIPThread(ByVal realId As Integer)
-        Dim tcr As String = vbCrLf
         Try
             IshIPs(realId).Connected = False
             DoTUpdate = True
@@ -1530,15 +1514,15 @@ skip:
 #End Region
 
     Private Sub Label1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label1.TextChanged
-        ' TextChanged also fires when InitializeComponent sets Label1.Text, before WT_II is set.
+        ' TextChanged also fires when InitializeComponent sets Label1.Text, before MainWindow is set.
         ' On Error Resume Next covers that call.
         On Error Resume Next
-        WT_II.UpdateServerStatus(Label1.Text)
+        MainWindow.UpdateServerStatus(Label1.Text)
     End Sub
 
     ''' <summary>
     ''' Runs on the UI thread every 500 ms. Socket threads only set the fields and flags, and each
-    ''' record is handed to WT_II here. Each slot holds one record, so a second record of the same
+    ''' record is handed to MainWindow here. Each slot holds one record, so a second record of the same
     ''' type arriving before the tick replaces the first.
     ''' </summary>
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
@@ -1546,44 +1530,44 @@ skip:
             WhaleTrackIPTable()
             DoTUpdate = False
         End If
-        If AcousticUPdate Then
-            WT_II.Incoming_Acoustics(ACData)
+        If AcousticUpdate Then
+            MainWindow.Incoming_Acoustics(ACData)
             AddToLog("Acoustics Data Added!")
-            AcousticUPdate = False
+            AcousticUpdate = False
         End If
         If VisualUpdate Then
-            WT_II.Add_Incoming_VisualData(VDataa)
+            MainWindow.Add_Incoming_VisualData(VData)
             AddToLog("Visual Data Added!")
             VisualUpdate = False
         End If
         If EPosUpdate Then
-            WT_II.Incoming_ESTPOS(ESTTPos)
+            MainWindow.Incoming_ESTPOS(ESTPos)
             AddToLog("Estimated Position Added!")
             EPosUpdate = False
         End If
         If CommentUpdate Then
-            WT_II.Incoming_Comments(CommentData)
+            MainWindow.Incoming_Comments(CommentData)
             AddToLog("Comment Data Added!")
             CommentUpdate = False
         End If
         If EffortUpdate Then
-            WT_II.Incoming_Effort(EffortData)
+            MainWindow.Incoming_Effort(EffortData)
             AddToLog("Effort Data Added!")
             EffortUpdate = False
         End If
         If ENVUpdate Then
-            WT_II.Incoming_ENVIORNMENTAL(ENVData)
+            MainWindow.Incoming_ENVIORNMENTAL(ENVData)
             AddToLog("Environmental Data Added!")
             ENVUpdate = False
         End If
         If GPSUpdate Then
-            WT_II.Incoming_GPS_Sentence(GPSString)
+            MainWindow.Incoming_GPS_Sentence(GPSString)
             AddToLog("GPS Data Added!")
             GPSUpdate = False
         End If
         If ISHUpdate Then
-            WT_II.Incoming_Ishmael_Acoustics(ISHData, NewBearr)
-            If NewBearr = False Then
+            MainWindow.Incoming_Ishmael_Acoustics(ISHData, NewBearing)
+            If NewBearing = False Then
                 AddToLog("Ishmael NewPosition Data Added!")
             Else
                 AddToLog("Ishmael NewBearing Data Added!")

@@ -5,12 +5,12 @@ Namespace Whale
 ''' Dialog that edits one comment. The caller fills it with Update_CommentData and shows it through
 ''' Set_ACTIVEWHALE or Set_ACTIVEMANAGE, which also chooses the window refreshed after saving.
 ''' </summary>
-Public Class Editt_Commentt
+Public Class Edit_Comment
     Inherits System.Windows.Forms.Form
 
 #Region "Variable Declaration"
     Private OldData As DataDBB.Comment_Data
-    Private WT_II As WhaleTrack
+    Private MainWindow As WhaleTrack
     Private VDat As View_Data
     Private AForm As String
 #End Region
@@ -30,7 +30,7 @@ Public Class Editt_Commentt
 
 #Region "Function Declaration"
     Public Sub Set_ACTIVEWHALE(ByVal formOne As WhaleTrack)
-        WT_II = formOne
+        MainWindow = formOne
         AForm = "WHALETRACK"
         Me.Show()
     End Sub
@@ -57,7 +57,7 @@ Public Class Editt_Commentt
         ' Update the appropriate view; the main window lists today's comments only.
         Select Case AForm
             Case "WHALETRACK"
-                WT_II.DataGrid1.DataSource = SYSMOD.DataDB.Comment_Table(Today).DefaultView
+                MainWindow.DataGrid1.DataSource = SYSMOD.DataDB.Comment_Table(Today).DefaultView
             Case "VIEWDATA"
                 VDat.UpdateTables()
         End Select

@@ -1,12 +1,12 @@
 Option Explicit On 
 
 Namespace Whale
-Public Class Editt_Visuall
+Public Class Edit_Visual
     Inherits System.Windows.Forms.Form
     Dim OldData As DataDBB.Visual_Dataa
     Dim NewData As DataDBB.Visual_Dataa
     Dim strText1, strText2, strText3, strRet, strBear, strSightID As String
-    Public WT_II As WhaleTrack
+    Public MainWindow As WhaleTrack
     Private VDat As View_Data
     Private VForm As String
 
@@ -127,7 +127,7 @@ Public Class Editt_Visuall
         Select Case VForm
             Case "WHALETRACK"
                 ' The grid is reloaded with today's records only.
-                WT_II.DataGrid3.DataSource = SYSMOD.DataDB.Visual_DataTable(CStr(Today), "", "")
+                MainWindow.DataGrid3.DataSource = SYSMOD.DataDB.Visual_DataTable(CStr(Today), "", "")
             Case "VIEWDATA"
                 VDat.UpdateTables()
 
@@ -208,7 +208,7 @@ Public Class Editt_Visuall
     Sub Set_ACTIVEWHALE(ByVal formOne As WhaleTrack)
 
 
-        WT_II = formOne
+        MainWindow = formOne
         VForm = "WHALETRACK"
         Me.Show()
 
@@ -261,11 +261,9 @@ Public Class Editt_Visuall
     End Sub
 
     Private Sub ComboBox4_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox4.SelectedIndexChanged
-        Dim SData As Single
         ' Picking a visual aid replaces the typed conversion factor with the one stored for that
         ' aid.
-        SData = SYSMOD.SysDB.Get_SINGLE_PARA(SysDBB.PARA_TYPE.VISUAL_AID, Me.ComboBox4.Text)
-        Me.TextBox5.Text = SData
+        Me.TextBox5.Text = SYSMOD.SysDB.Get_SINGLE_PARA(SysDBB.PARA_TYPE.VISUAL_AID, Me.ComboBox4.Text)
     End Sub
 End Class
 End Namespace

@@ -460,7 +460,7 @@ Partial Public Class WhaleTrack
         Me.ColorDialog1 = New System.Windows.Forms.ColorDialog
         Me.MenuItem64 = New System.Windows.Forms.MenuItem
         Me.Label89 = New System.Windows.Forms.Label
-        Me.ContactColorr = New System.Windows.Forms.ContextMenu
+        Me.ContactColor = New System.Windows.Forms.ContextMenu
         Me.MenuItem65 = New System.Windows.Forms.MenuItem
         Me.MenuItem63 = New System.Windows.Forms.MenuItem
         Dim ListViewItem1 As System.Windows.Forms.ListViewItem = New System.Windows.Forms.ListViewItem(New String() {"", "", "", ""}, -1)
@@ -693,9 +693,9 @@ Partial Public Class WhaleTrack
         Me.MenuItem70.Text = "Add to Contacts"
         Me.MenuItem113.Text = "Show Location"
         '
-        'ContactColorr
+        'ContactColor
         '
-        Me.ContactColorr.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem65, Me.MenuItem66})
+        Me.ContactColor.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem65, Me.MenuItem66})
         Me.MenuItem65.Text = "Change Color..."
         Me.MenuItem66.Text = "Remove"
         '
@@ -1350,7 +1350,7 @@ Partial Public Class WhaleTrack
         Me.ListView1.Location = New System.Drawing.Point(4, 353)
         Me.ListView1.Name = "ListView1"
         Me.ListView1.Size = New System.Drawing.Size(120, 170)
-        Me.ListView1.ContextMenu = Me.ContactColorr
+        Me.ListView1.ContextMenu = Me.ContactColor
         Me.ListView1.View = System.Windows.Forms.View.Details
         Me.ListView1.FullRowSelect = True
         Me.ListView1.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.ColumnHeader1, Me.ColumnHeader2})

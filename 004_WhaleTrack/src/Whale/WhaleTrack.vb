@@ -500,7 +500,7 @@ Partial Public Class WhaleTrack
     Friend WithEvents ColorDialog1 As System.Windows.Forms.ColorDialog
     Friend WithEvents MenuItem64 As System.Windows.Forms.MenuItem
     Friend WithEvents Label89 As System.Windows.Forms.Label
-    Friend WithEvents ContactColorr As System.Windows.Forms.ContextMenu
+    Friend WithEvents ContactColor As System.Windows.Forms.ContextMenu
     Friend WithEvents MenuItem65 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem63 As System.Windows.Forms.MenuItem
 

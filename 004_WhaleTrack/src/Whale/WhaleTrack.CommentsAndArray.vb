@@ -37,7 +37,7 @@ Partial Public Class WhaleTrack
                 End If
                 ' A coordinate of exactly 0 on either axis counts as no sighting.
                 If (LL.Latitude.DecimalDegrees <> 0) And (LL.Longitude.DecimalDegrees <> 0) Then
-                    Dim CurHead As Double
+                    Dim MagBrg As Double
 
                     MagVariation = MagVar(GpsReceiver.Position.Latitude.DecimalDegrees, GpsReceiver.Position.Longitude.DecimalDegrees, Today)
                     If CheckBox9.Checked = False Then
@@ -48,10 +48,10 @@ Partial Public Class WhaleTrack
                             Set_Thread_Text(Label66, "Bearing (True): " & Format(Brg, "000.0") & " °")
                             ' The sum is wrapped into 0–360: true 350 with variation 15 gives 365,
                             ' shown as 005.
-                            CurHead = Brg + MagVariation
-                            If CurHead < 0 Then CurHead = CurHead + 360
-                            If CurHead >= 360 Then CurHead = CurHead - 360
-                            Set_Thread_Text(Label67, "Bearing (Mag) : " & Format(CurHead, "000.0") & " °")
+                            MagBrg = Brg + MagVariation
+                            If MagBrg < 0 Then MagBrg = MagBrg + 360
+                            If MagBrg >= 360 Then MagBrg = MagBrg - 360
+                            Set_Thread_Text(Label67, "Bearing (Mag) : " & Format(MagBrg, "000.0") & " °")
 
                             Dim TimeSP As TimeSpan = GpsReceiver.Position.TimeTo(LL)
                             ' TimeSpan.Hours is only the hours component, 0 to 23, so whole days
@@ -70,10 +70,10 @@ Partial Public Class WhaleTrack
                         Set_Thread_Text(Label65, "Distance: " & Format((Position.DistanceTo(CurPosition, LL).ToKilometers).Value, "0.000") & " km")
                         Brg = Position.InitialBearingTo(CurPosition, LL).DecimalDegrees
                         Set_Thread_Text(Label66, "Bearing (True): " & Format(Brg, "000.0") & " °")
-                        CurHead = Brg + MagVariation
-                        If CurHead < 0 Then CurHead = CurHead + 360
-                        If CurHead >= 360 Then CurHead = CurHead - 360
-                        Set_Thread_Text(Label67, "Bearing (Mag) : " & Format(CurHead, "000.0") & " °")
+                        MagBrg = Brg + MagVariation
+                        If MagBrg < 0 Then MagBrg = MagBrg + 360
+                        If MagBrg >= 360 Then MagBrg = MagBrg - 360
+                        Set_Thread_Text(Label67, "Bearing (Mag) : " & Format(MagBrg, "000.0") & " °")
                         Set_Thread_Text(Label68, Nothing, False)
 
                     End If

@@ -25,7 +25,7 @@ Partial Public Class WhaleTrack
         MyDist = CSng(SysDB.Get_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.CONTACT_DISTANCE))
         Dim ShipLat As Double = Me.GpsReceiver.Position.Latitude.DecimalDegrees
         Dim ShipLong As Double = Me.GpsReceiver.Position.Longitude.DecimalDegrees
-        Dim ShipBear As Double = CurHeadd
+        Dim ShipBear As Double = CurHead
 
         'do check
         If ComboBox7.Text = "" Or ComboBox7.Text = Nothing Then
@@ -202,7 +202,7 @@ Partial Public Class WhaleTrack
         MyDist = CSng(SysDB.Get_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.CONTACT_DISTANCE))
         Dim ShipLat As Double = Me.GpsReceiver.Position.Latitude.DecimalDegrees
         Dim ShipLong As Double = Me.GpsReceiver.Position.Longitude.DecimalDegrees
-        Dim ShipBear As Double = CurHeadd
+        Dim ShipBear As Double = CurHead
 
         'do check
         If ComboBox7.Text = "" Or ComboBox7.Text = Nothing Then

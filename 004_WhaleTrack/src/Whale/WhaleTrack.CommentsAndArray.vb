@@ -290,7 +290,7 @@ Partial Public Class WhaleTrack
                     Visual_GEO_Obj.Longitude = GpsReceiver.Position.Longitude.DecimalDegrees
                     TextBox58.Text = Visual_GEO_Obj.Latitude
                     TextBox59.Text = Visual_GEO_Obj.Longitude
-                    Visual_GEO_Obj.Bearing = CurHeadd
+                    Visual_GEO_Obj.Bearing = CurHead
                     TextBox60.Text = Visual_GEO_Obj.Bearing
                     TextBox61.Text = ""
                 End If
@@ -389,7 +389,7 @@ Partial Public Class WhaleTrack
                     Visual_GEO_Obj.Longitude = GpsReceiver.Position.Longitude.DecimalDegrees
                     TextBox58.Text = Visual_GEO_Obj.Latitude
                     TextBox59.Text = Visual_GEO_Obj.Longitude
-                    Visual_GEO_Obj.Bearing = CurHeadd
+                    Visual_GEO_Obj.Bearing = CurHead
                     TextBox60.Text = Visual_GEO_Obj.Bearing
                     TextBox61.Text = ""
                 End If
@@ -437,7 +437,7 @@ Partial Public Class WhaleTrack
 
                     If GpsReceiver.IsFixObtained Then
                         AvgCurHead = True
-                        AvgCurHead2 = CurHeadd
+                        AvgCurHead2 = CurHead
                         HeadTime = Date.FromOADate(Now.ToOADate)
                         NumPoints = 0
                         CurHeadtot = 0
@@ -494,7 +494,7 @@ Partial Public Class WhaleTrack
 
                 If CheckBox12.Checked Then
                     If GpsReceiver.IsFixObtained Then
-                        Set_Array_Boxes(GpsReceiver.Position.Latitude.DecimalDegrees, GpsReceiver.Position.Longitude.DecimalDegrees, CurHeadd, "")
+                        Set_Array_Boxes(GpsReceiver.Position.Latitude.DecimalDegrees, GpsReceiver.Position.Longitude.DecimalDegrees, CurHead, "")
                     End If
                 End If
                 Threading.Thread.Sleep(Timedelay)

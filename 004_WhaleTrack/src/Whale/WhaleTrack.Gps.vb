@@ -24,9 +24,9 @@ Partial Public Class WhaleTrack
         CurLegId = DataDB.Current_Leg_ID(CurTimeDate, CurShipLogTime)
 
         ' The time goes in four forms: UTC date, UTC date-time, local date and local time of day.
-        ' Speed is always stored in km/h whatever the display units. Heading is CurHeadd, which is
-        ' the GPS bearing unless ISHEADD is set.
-        DataDB.Add_Ship_Point(CurLegId, CurTimeDate.ToUniversalTime().Date, CurTimeDate.ToUniversalTime(), CurTimeDate.Date, CDate(CurTimeDate.TimeOfDay.ToString), CurPt.y, CurPt.x, CSng(Receiver.CurrentSpeed.ToKilometersPerHour.Value), CSng(CurHeadd))
+        ' Speed is always stored in km/h whatever the display units. Heading is CurHead, which is
+        ' the GPS bearing unless ISHEAD is set.
+        DataDB.Add_Ship_Point(CurLegId, CurTimeDate.ToUniversalTime().Date, CurTimeDate.ToUniversalTime(), CurTimeDate.Date, CDate(CurTimeDate.TimeOfDay.ToString), CurPt.y, CurPt.x, CSng(Receiver.CurrentSpeed.ToKilometersPerHour.Value), CSng(CurHead))
     End Sub
 #Region "Timer Form Part For GPS"
 
@@ -205,24 +205,24 @@ Partial Public Class WhaleTrack
     End Sub
 
     ''' <summary>
-    ''' With ISHEADD set, CurHeadd comes from elsewhere, and both values are shown as
-    ''' "bearing/heading". Without it, CurHeadd follows the GPS bearing and is what gets logged and
+    ''' With ISHEAD set, CurHead comes from elsewhere, and both values are shown as
+    ''' "bearing/heading". Without it, CurHead follows the GPS bearing and is what gets logged and
     ''' buffered.
     ''' </summary>
     Private Sub GpsReceiver_BearingChanged(ByVal sender As Object, ByVal e As AzimuthEventArgs) Handles GpsReceiver.BearingChanged
         Label25.Text = "Status: Bearing has changed."
-        If ISHEADD = True Then
-            Bearing.Text = GpsReceiver.Bearing.ToString & "/" & CurHeadd.ToString("000.00")
+        If ISHEAD = True Then
+            Bearing.Text = GpsReceiver.Bearing.ToString & "/" & CurHead.ToString("000.00")
         Else
             Bearing.Text = GpsReceiver.Bearing.ToString
-            CurHeadd = GpsReceiver.Bearing.DecimalDegrees
+            CurHead = GpsReceiver.Bearing.DecimalDegrees
         End If
         Direction.Text = GpsReceiver.Bearing.CardinalDirection.ToString
 
 
         SatelliteViewer.Bearing = GpsReceiver.Bearing.DecimalDegrees
 
-        If CheckBox7.Checked Then TextBox44.Text = CurHeadd
+        If CheckBox7.Checked Then TextBox44.Text = CurHead
         ' The display uses km/h in metric regions and knots elsewhere. The TextBox47 copy is
         ' always km/h.
         If RegionInfo.CurrentRegion.IsMetric Then
@@ -284,7 +284,7 @@ Partial Public Class WhaleTrack
             GPSBUFF.Items(GPSList).SubItems.Add("3")
             GPSBUFF.Items(GPSList).SubItems(3).Text = GpsReceiver.Speed.ToKilometersPerHour.Value
             GPSBUFF.Items(GPSList).SubItems.Add("4")
-            GPSBUFF.Items(GPSList).SubItems(4).Text = CurHeadd
+            GPSBUFF.Items(GPSList).SubItems(4).Text = CurHead
             ' GPSBUFF is a rolling list. Once an add takes it past 800 rows, the oldest row is
             ' dropped, so it never holds more than 800 after an update. Columns are UTC time of
             ' day, latitude, longitude, km/h and heading.
@@ -304,7 +304,7 @@ Partial Public Class WhaleTrack
         Dim DistanceScale As Double = SYSMOD.Geo_Dist_Between(NorthExtent, WestExtent, EastExtent, SouthExtent, "km")
 
         Label88.Text = "Latitude: " & GpsReceiver.Position.Latitude.DecimalDegrees.ToString("0.00000") & "    Longitude: " & GpsReceiver.Position.Longitude.DecimalDegrees.ToString("0.00000") & _
-                       "     Speed: " & GpsReceiver.Speed.ToKnots().ToString("0.0") & " kts      Bearing: " & CurHeadd.ToString("000.0") & "°     Scale: " & DistanceScale.ToString("0.0") & " km"
+                       "     Speed: " & GpsReceiver.Speed.ToKnots().ToString("0.0") & " kts      Bearing: " & CurHead.ToString("000.0") & "°     Scale: " & DistanceScale.ToString("0.0") & " km"
         If FirstGPSPt Then
             ' Builds the first chart window around the ship. The half-height is Areaa/2/60 degrees
             ' of latitude. The half-width is that times the map's own shape (width / height), so
@@ -364,7 +364,7 @@ Partial Public Class WhaleTrack
                 GPSBUFF.Items(GPSList).SubItems.Add("3")
                 GPSBUFF.Items(GPSList).SubItems(3).Text = GpsReceiver.Speed.ToKilometersPerHour.Value
                 GPSBUFF.Items(GPSList).SubItems.Add("4")
-                GPSBUFF.Items(GPSList).SubItems(4).Text = CurHeadd
+                GPSBUFF.Items(GPSList).SubItems(4).Text = CurHead
                 If GPSBUFF.Items.Count > 800 Then
                     GPSBUFF.Items.RemoveAt(0)
                 End If
@@ -380,7 +380,7 @@ Partial Public Class WhaleTrack
             Dim DistanceScale As Double = SYSMOD.Geo_Dist_Between(NorthExtent, WestExtent, EastExtent, SouthExtent, "km")
 
             Label88.Text = "Latitude: " & GpsReceiver.Position.Latitude.DecimalDegrees.ToString("0.00000") & "    Longitude: " & GpsReceiver.Position.Longitude.DecimalDegrees.ToString("0.00000") & _
-                           "     Speed: " & GpsReceiver.Speed.ToKnots().ToString("0.0") & " kts      Bearing: " & CurHeadd.ToString("000.0") & "°     Scale: " & DistanceScale.ToString("0.0") & " km"
+                           "     Speed: " & GpsReceiver.Speed.ToKnots().ToString("0.0") & " kts      Bearing: " & CurHead.ToString("000.0") & "°     Scale: " & DistanceScale.ToString("0.0") & " km"
             If FirstGPSPt Then
                 MidShipLong = GpsReceiver.Position.Longitude.DecimalDegrees + Areaa * (AxMap1.Width / AxMap1.Height) / 2 / 60
                 WestExtent = GpsReceiver.Position.Longitude.DecimalDegrees - Areaa * (AxMap1.Width / AxMap1.Height) / 2 / 60

@@ -90,7 +90,7 @@ Partial Public Class WhaleTrack
     ''' Only the time of day, 1 h 30 min, is set here, so any date part should not be relied on.
     ''' </summary>
     Dim AcoustLineTime As DateTime = CDate("01:30:00")
-    Dim ISHEADD As Boolean = False
+    Dim ISHEAD As Boolean = False
     Dim DepthOpen As Boolean = False
 
     Dim IDPoint As Boolean = False

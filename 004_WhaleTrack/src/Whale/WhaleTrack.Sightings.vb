@@ -95,7 +95,7 @@ Partial Public Class WhaleTrack
 
                     '-----------------------
                     ' CALCULATE DESTINATION - (USING 'BearTo' Calculated, above, from  'CurHead'
-                    BearTo = CurHeadd + CDbl(TextBox37.Text)
+                    BearTo = CurHead + CDbl(TextBox37.Text)
 
                     If BearTo >= 360.0# Then
                         BearTo = BearTo - 360.0#

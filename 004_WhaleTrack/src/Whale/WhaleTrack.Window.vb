@@ -486,7 +486,7 @@ ErrHandle:
                     newEstimatePos.BearingTOShip = Bearing
                     newEstimatePos.Ship_Distance = DistKM
                     If GpsReceiver.IsFixObtained Then
-                        newEstimatePos.Ship_Heading = CurHeadd
+                        newEstimatePos.Ship_Heading = CurHead
                         newEstimatePos.Ship_Latitude = GpsReceiver.Position.Latitude.DecimalDegrees
                         newEstimatePos.Ship_Longitude = GpsReceiver.Position.Longitude.DecimalDegrees
                         newEstimatePos.Ship_Speed = GpsReceiver.Speed.ToKilometersPerHour.Value

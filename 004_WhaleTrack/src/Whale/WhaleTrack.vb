@@ -564,8 +564,8 @@ Partial Public Class WhaleTrack
     ''' to a signed Integer can overflow when that bit is on.
     ''' </summary>
     Private MapBackColor As UInteger
-    Private CurHeadd As Double
-    Private TmpHEADD As Double
+    Private CurHead As Double
+    Private TmpHead As Double
     Private AcousticLines As Boolean
     Private PTSize As Integer
     Private CInf As ContactInfo5

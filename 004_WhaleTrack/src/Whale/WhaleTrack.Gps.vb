@@ -306,13 +306,13 @@ Partial Public Class WhaleTrack
         Label88.Text = "Latitude: " & GpsReceiver.Position.Latitude.DecimalDegrees.ToString("0.00000") & "    Longitude: " & GpsReceiver.Position.Longitude.DecimalDegrees.ToString("0.00000") & _
                        "     Speed: " & GpsReceiver.Speed.ToKnots().ToString("0.0") & " kts      Bearing: " & CurHead.ToString("000.0") & "°     Scale: " & DistanceScale.ToString("0.0") & " km"
         If FirstGPSPt Then
-            ' Builds the first chart window around the ship. The half-height is Areaa/2/60 degrees
+            ' Builds the first chart window around the ship. The half-height is Area/2/60 degrees
             ' of latitude. The half-width is that times the map's own shape (width / height), so
             ' the map shows the box as it is and keeps its height.
-            MidShipLong = GpsReceiver.Position.Longitude.DecimalDegrees + Areaa * (AxMap1.Width / AxMap1.Height) / 2 / 60
-            WestExtent = GpsReceiver.Position.Longitude.DecimalDegrees - Areaa * (AxMap1.Width / AxMap1.Height) / 2 / 60
-            NorthExtent = GpsReceiver.Position.Latitude.DecimalDegrees + Areaa / 2 / 60
-            SouthExtent = GpsReceiver.Position.Latitude.DecimalDegrees - Areaa / 2 / 60
+            MidShipLong = GpsReceiver.Position.Longitude.DecimalDegrees + Area * (AxMap1.Width / AxMap1.Height) / 2 / 60
+            WestExtent = GpsReceiver.Position.Longitude.DecimalDegrees - Area * (AxMap1.Width / AxMap1.Height) / 2 / 60
+            NorthExtent = GpsReceiver.Position.Latitude.DecimalDegrees + Area / 2 / 60
+            SouthExtent = GpsReceiver.Position.Latitude.DecimalDegrees - Area / 2 / 60
             ' A bound of exactly zero skips the recentre. FirstGPSPt is still cleared below, so
             ' the chart will not be recentred on a later fix.
             If WestExtent <> 0 And MidShipLong <> 0 Then
@@ -382,10 +382,10 @@ Partial Public Class WhaleTrack
             Label88.Text = "Latitude: " & GpsReceiver.Position.Latitude.DecimalDegrees.ToString("0.00000") & "    Longitude: " & GpsReceiver.Position.Longitude.DecimalDegrees.ToString("0.00000") & _
                            "     Speed: " & GpsReceiver.Speed.ToKnots().ToString("0.0") & " kts      Bearing: " & CurHead.ToString("000.0") & "°     Scale: " & DistanceScale.ToString("0.0") & " km"
             If FirstGPSPt Then
-                MidShipLong = GpsReceiver.Position.Longitude.DecimalDegrees + Areaa * (AxMap1.Width / AxMap1.Height) / 2 / 60
-                WestExtent = GpsReceiver.Position.Longitude.DecimalDegrees - Areaa * (AxMap1.Width / AxMap1.Height) / 2 / 60
-                NorthExtent = GpsReceiver.Position.Latitude.DecimalDegrees + Areaa / 2 / 60
-                SouthExtent = GpsReceiver.Position.Latitude.DecimalDegrees - Areaa / 2 / 60
+                MidShipLong = GpsReceiver.Position.Longitude.DecimalDegrees + Area * (AxMap1.Width / AxMap1.Height) / 2 / 60
+                WestExtent = GpsReceiver.Position.Longitude.DecimalDegrees - Area * (AxMap1.Width / AxMap1.Height) / 2 / 60
+                NorthExtent = GpsReceiver.Position.Latitude.DecimalDegrees + Area / 2 / 60
+                SouthExtent = GpsReceiver.Position.Latitude.DecimalDegrees - Area / 2 / 60
                 If WestExtent <> 0 And MidShipLong <> 0 Then
                     TmpExtents.SetBounds(WestExtent, SouthExtent, 0, MidShipLong, NorthExtent, 0)
                     AxMap1.Extents = TmpExtents

@@ -32,7 +32,7 @@ Partial Public Class WhaleTrack
                 ExtentX = Geo_Dist_Between(.xMax, .yMax, .xMax, .yMin, "nmi")
             End With
             SysDB.Edit_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.MAP_SCALE, ExtentX)
-            Areaa = ExtentX
+            Area = ExtentX
         End If
         If IDPoint = True Or PTSizeChange = True Or tpt = True Or CColor = True Or SymSel = True Then
             If IDPoint = True Then

@@ -278,14 +278,14 @@ Partial Public Class WhaleTrack
                     End If
                     AxMap1.DrawPoint(LongG, Latt, 5, ShipCL)
 
-                    ' Areaa is halved and divided by 60 to give a half-size in degrees. With Areaa
+                    ' Area is halved and divided by 60 to give a half-size in degrees. With Area
                     ' = 10 that is 0.0833. The half-width is that times the map's own shape
                     ' (width / height), so the map shows the box as it is and keeps its height.
                     If MovingShip Then
-                        NewLat = LongG + (Areaa * (AxMap1.Width / AxMap1.Height) / 2 / 60)
-                        MinLat = LongG - (Areaa * (AxMap1.Width / AxMap1.Height) / 2 / 60)
-                        NeWLong = Latt + (Areaa / 2 / 60)
-                        MinLong = Latt - (Areaa / 2 / 60)
+                        NewLat = LongG + (Area * (AxMap1.Width / AxMap1.Height) / 2 / 60)
+                        MinLat = LongG - (Area * (AxMap1.Width / AxMap1.Height) / 2 / 60)
+                        NeWLong = Latt + (Area / 2 / 60)
+                        MinLong = Latt - (Area / 2 / 60)
                         If MinLat <> 0 And NewLat <> 0 Then
                             ' SetBounds takes the x minimum, then y, then z, then the x, y and z
                             ' maximums. NewLat and MinLat fill the x slots, and NeWLong and

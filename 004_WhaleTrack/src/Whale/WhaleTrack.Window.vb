@@ -72,7 +72,7 @@ Partial Public Class WhaleTrack
         If Not System.IO.File.Exists(APPPATH & "\BIN\SHIP_FILE.shp") Then Call NEW_SHIP_FILE()
         LastShipPoint.x = 0
         LastShipPoint.y = 0
-        Areaa = SysDB.Get_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.MAP_SCALE)
+        Area = SysDB.Get_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.MAP_SCALE)
 
         Update_EnvParameters()
 
@@ -169,7 +169,7 @@ ErrHandle:
         Dim EnvIntervalString As String
 
         On Error GoTo ErrHandle
-        Areaa = SysDB.Get_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.MAP_SCALE)
+        Area = SysDB.Get_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.MAP_SCALE)
 
         Update_EnvParameters()
 
@@ -314,7 +314,7 @@ TheError:
                 ' to bottom. If the view spans 0.5° of latitude, that is about 30 nmi.
                 distKM = Geo_Dist_Between(CType(MapExtents.xMax, Double), CType(MapExtents.yMax, Double), CType(MapExtents.xMax, Double), CType(MapExtents.yMin, Double), "nmi")
                 SysDB.Edit_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.MAP_SCALE, CType(distKM, Single))
-                Areaa = CType(distKM, Single)
+                Area = CType(distKM, Single)
             End If
         End If
     End Sub
@@ -443,7 +443,7 @@ ErrHandle:
             MapExtents = AxMap1.Extents()
             distKM = Geo_Dist_Between(CType(MapExtents.xMax, Double), CType(MapExtents.yMax, Double), CType(MapExtents.xMax, Double), CType(MapExtents.yMin, Double), "nmi")
             SysDB.Edit_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.MAP_SCALE, CType(distKM, Single))
-            Areaa = CType(distKM, Single)
+            Area = CType(distKM, Single)
         End If
     End Sub
 

@@ -512,7 +512,7 @@ Partial Public Class WhaleTrack
     Private MapPoint As Thread
     Private DrawShip As Thread
     Private AvgHead As Thread
-    Private Areaa As Single
+    Private Area As Single
     Private strBeaufort As String
     Private strCC As String
     Private strGlare As String

@@ -295,7 +295,7 @@ TheError:
     End Sub
 
     Protected Overrides Sub OnMouseWheel(ByVal e As System.Windows.Forms.MouseEventArgs)
-        Dim distKM As Double
+        Dim distNM As Double
 
         If AxMap1.Focused Then
             ' A zero delta leaves the zoom unchanged.
@@ -312,9 +312,9 @@ TheError:
                 ' Scale is the north-south span of the visible extent in nautical miles (minutes
                 ' of latitude, as the moving map reads it), measured along the east edge from top
                 ' to bottom. If the view spans 0.5° of latitude, that is about 30 nmi.
-                distKM = Geo_Dist_Between(CType(MapExtents.xMax, Double), CType(MapExtents.yMax, Double), CType(MapExtents.xMax, Double), CType(MapExtents.yMin, Double), "nmi")
-                SysDB.Edit_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.MAP_SCALE, CType(distKM, Single))
-                Area = CType(distKM, Single)
+                distNM = Geo_Dist_Between(CType(MapExtents.xMax, Double), CType(MapExtents.yMax, Double), CType(MapExtents.xMax, Double), CType(MapExtents.yMin, Double), "nmi")
+                SysDB.Edit_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.MAP_SCALE, CType(distNM, Single))
+                Area = CType(distNM, Single)
             End If
         End If
     End Sub
@@ -437,13 +437,13 @@ ErrHandle:
         IDPoint = True
     End Sub
     Private Sub AxMap1_SelectBoxFinal(ByVal sender As Object, ByVal e As AxMapWinGIS._DMapEvents_SelectBoxFinalEvent) Handles AxMap1.SelectBoxFinal
-        Dim distKM As Double
+        Dim distNM As Double
         If AxMap1.CursorMode = MapWinGIS.tkCursorMode.cmZoomIn Or AxMap1.CursorMode = MapWinGIS.tkCursorMode.cmZoomOut Then
             Dim MapExtents As MapWinGIS.Extents
             MapExtents = AxMap1.Extents()
-            distKM = Geo_Dist_Between(CType(MapExtents.xMax, Double), CType(MapExtents.yMax, Double), CType(MapExtents.xMax, Double), CType(MapExtents.yMin, Double), "nmi")
-            SysDB.Edit_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.MAP_SCALE, CType(distKM, Single))
-            Area = CType(distKM, Single)
+            distNM = Geo_Dist_Between(CType(MapExtents.xMax, Double), CType(MapExtents.yMax, Double), CType(MapExtents.xMax, Double), CType(MapExtents.yMin, Double), "nmi")
+            SysDB.Edit_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.MAP_SCALE, CType(distNM, Single))
+            Area = CType(distNM, Single)
         End If
     End Sub
 

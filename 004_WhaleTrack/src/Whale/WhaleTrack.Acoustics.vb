@@ -360,10 +360,10 @@ Partial Public Class WhaleTrack
     ''' Records from elsewhere are stored and drawn as received, with no colour lookup and no resend
     ''' to clients.
     ''' </summary>
-    Public Sub Incoming_Acoustics(ByVal inAcoustt As DataDBB.ACOUST_PARAM)
+    Public Sub Incoming_Acoustics(ByVal inAcoust As DataDBB.ACOUST_PARAM)
         'add acoustics to DB
-        DataDB.ADD_ACOUSTICS(inAcoustt)
-        CheckNewUniID(inAcoustt.ContactType, inAcoustt.ContactID)
+        DataDB.ADD_ACOUSTICS(inAcoust)
+        CheckNewUniID(inAcoust.ContactType, inAcoust.ContactID)
         ' A failed grid refresh is logged to the list box so the contact line is still drawn.
         Try
             DataGrid6.DataSource = DataDB.Acoustics_Table(False, Today, "", "").DefaultView
@@ -371,7 +371,7 @@ Partial Public Class WhaleTrack
             ListBox2.Items.Add(ex.ToString)
         End Try
 
-        Add_AcousticLines(inAcoustt, False)
+        Add_AcousticLines(inAcoust, False)
     End Sub
 
     Private Sub CheckBox1_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox1.CheckedChanged

@@ -31,7 +31,7 @@ Partial Public Class WhaleTrack
         Dim PSB As String
         Dim AcoColor As Color
         Dim Lat1 As Double
-        Dim Longg1 As Double
+        Dim Long1 As Double
         Dim Lat2 As Double
         Dim Long2 As Double
         Dim AcoHand As Long

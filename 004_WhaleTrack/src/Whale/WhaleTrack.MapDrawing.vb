@@ -53,7 +53,7 @@ Partial Public Class WhaleTrack
                 If AHand(i).IsShown Then
                     Select Case AHand(i).PSB
                         Case "starboard"
-                            Z12 = (AHand(i).Longg1 - X1) ^ 2 + (AHand(i).Lat1 - Y1) ^ 2
+                            Z12 = (AHand(i).Long1 - X1) ^ 2 + (AHand(i).Lat1 - Y1) ^ 2
                             If Z12 < Z21 Then
                                 Z21 = Z12
                                 SpSelect = i
@@ -68,7 +68,7 @@ Partial Public Class WhaleTrack
                                 SpSelect = i
                             End If
                         Case Else
-                            Z12 = (AHand(i).Longg1 - X1) ^ 2 + (AHand(i).Lat1 - Y1) ^ 2
+                            Z12 = (AHand(i).Long1 - X1) ^ 2 + (AHand(i).Lat1 - Y1) ^ 2
                             If Z12 < Z21 Then
                                 Z21 = Z12
                                 SpSelect = i
@@ -241,7 +241,7 @@ Partial Public Class WhaleTrack
             .PSB = LCase(inAcousticInfo.Bearing_Direction)
             .Lat1 = inAcousticInfo.ContactStarLat
             .Lat2 = inAcousticInfo.ContactPortLat
-            .Longg1 = inAcousticInfo.ContactStarLong
+            .Long1 = inAcousticInfo.ContactStarLong
             .AcoColor = Color.FromArgb(inAcousticInfo.Color)
             .Long2 = inAcousticInfo.ContactPortLong
             .AcoHand = AcousticLinesLayerHandle
@@ -379,10 +379,10 @@ Partial Public Class WhaleTrack
                         ' each end.
                         If Track_SightingInfo(z12).TrackPort = True Then
                             TrackHand(z13).Hand(z14).Lat1 = Track_SightingInfo(z12).ContactPortLat
-                            TrackHand(z13).Hand(z14).Longg1 = Track_SightingInfo(z12).ContactPortLong
+                            TrackHand(z13).Hand(z14).Long1 = Track_SightingInfo(z12).ContactPortLong
                         Else
                             TrackHand(z13).Hand(z14).Lat1 = Track_SightingInfo(z12).ContactStarLat
-                            TrackHand(z13).Hand(z14).Longg1 = Track_SightingInfo(z12).ContactStarLong
+                            TrackHand(z13).Hand(z14).Long1 = Track_SightingInfo(z12).ContactStarLong
                         End If
                         If Track_SightingInfo(z12 + 1).TrackPort = True Then
                             TrackHand(z13).Hand(z14).Lat2 = Track_SightingInfo(z12 + 1).ContactPortLat
@@ -396,7 +396,7 @@ Partial Public Class WhaleTrack
                         ATypeCol = Convert.ToUInt32(ColorTranslator.ToWin32(TrackHand(z13).Hand(z14).AcoColor))
                         TrackHand(z13).Hand(z14).IsShown = True
                         AxMap1.set_ShapeLineStipple(TrackHand(z13).Hand(z14).AcoHand, 0, MapWinGIS.tkLineStipple.lsDotted)
-                        AxMap1.DrawLine(TrackHand(z13).Hand(z14).Longg1, TrackHand(z13).Hand(z14).Lat1, TrackHand(z13).Hand(z14).Long2, TrackHand(z13).Hand(z14).Lat2, 2, ATypeCol)
+                        AxMap1.DrawLine(TrackHand(z13).Hand(z14).Long1, TrackHand(z13).Hand(z14).Lat1, TrackHand(z13).Hand(z14).Long2, TrackHand(z13).Hand(z14).Lat2, 2, ATypeCol)
                     End With
                 Next
                 Exit For
@@ -476,7 +476,7 @@ TimeComparison:
                         ' Comparing a Double with Nothing compares with 0, so a segment with a
                         ' latitude of exactly 0 at either end is not drawn.
                         If Not (.Lat1 = Nothing) And Not (.Lat2 = Nothing) Then
-                            AxMap1.DrawLine(.Longg1, .Lat1, .Long2, .Lat2, 2, ATypeCol)
+                            AxMap1.DrawLine(.Long1, .Lat1, .Long2, .Lat2, 2, ATypeCol)
                         End If
                     End With 'track the last two handles so when a new handle is added then move them up and add new
                 Else
@@ -491,7 +491,7 @@ TimeComparison:
                         ' The new segment starts where the previous one ended, so the track stays
                         ' joined.
                         .Lat1 = TrackHand(NewHand).Hand(OldHand).Lat2
-                        .Longg1 = TrackHand(NewHand).Hand(OldHand).Long2
+                        .Long1 = TrackHand(NewHand).Hand(OldHand).Long2
                         If inAcos.TrackPort = True Then
                             .Lat2 = inAcos.ContactPortLat
                             .Long2 = inAcos.ContactPortLong
@@ -504,7 +504,7 @@ TimeComparison:
                         ATypeCol = Convert.ToUInt32(ColorTranslator.ToWin32(.AcoColor))
                         .IsShown = True
                         If Not (.Lat1 = Nothing) And Not (.Lat2 = Nothing) Then
-                            AxMap1.DrawLine(.Longg1, .Lat1, .Long2, .Lat2, 2, ATypeCol)
+                            AxMap1.DrawLine(.Long1, .Lat1, .Long2, .Lat2, 2, ATypeCol)
                         End If
                     End With
                 End If
@@ -531,10 +531,10 @@ TimeComparison:
                 .Lat2 = -999
                 If inAcos.TrackPort = True Then
                     .Lat1 = inAcos.ContactPortLat
-                    .Longg1 = inAcos.ContactPortLong
+                    .Long1 = inAcos.ContactPortLong
                 Else
                     .Lat1 = inAcos.ContactStarLat
-                    .Longg1 = inAcos.ContactStarLong
+                    .Long1 = inAcos.ContactStarLong
                 End If
                 .AcoColor = Color.FromArgb(inAcos.Color)
                 ATypeCol = Convert.ToUInt32(ColorTranslator.ToWin32(.AcoColor))

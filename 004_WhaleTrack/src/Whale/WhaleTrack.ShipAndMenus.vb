@@ -70,10 +70,10 @@ Partial Public Class WhaleTrack
                     ' TrackPort flag, so one track can switch sides between fixes.
                     If Acous(I).TrackPort = True Then
                         TrackHand(J).Hand(I).Lat1 = Acous(I).ContactPortLat
-                        TrackHand(J).Hand(I).Longg1 = Acous(I).ContactPortLong
+                        TrackHand(J).Hand(I).Long1 = Acous(I).ContactPortLong
                     Else
                         TrackHand(J).Hand(I).Lat1 = Acous(I).ContactStarLat
-                        TrackHand(J).Hand(I).Longg1 = Acous(I).ContactStarLong
+                        TrackHand(J).Hand(I).Long1 = Acous(I).ContactStarLong
                     End If
                     If Acous(I + 1).TrackPort Then
                         TrackHand(J).Hand(I).Lat2 = Acous(I + 1).ContactPortLat
@@ -89,7 +89,7 @@ Partial Public Class WhaleTrack
                     ' Each segment gets its own drawing so it can be cleared alone by its handle.
                     TrackHand(J).Hand(I).AcoHand = AxMap1.NewDrawing(MapWinGIS.tkDrawReferenceList.dlSpatiallyReferencedList)
                     TrackHand(J).Hand(I).IsShown = True
-                    AxMap1.DrawLine(TrackHand(J).Hand(I).Longg1, TrackHand(J).Hand(I).Lat1, TrackHand(J).Hand(I).Long2, TrackHand(J).Hand(I).Lat2, 2, Clr)
+                    AxMap1.DrawLine(TrackHand(J).Hand(I).Long1, TrackHand(J).Hand(I).Lat1, TrackHand(J).Hand(I).Long2, TrackHand(J).Hand(I).Lat2, 2, Clr)
 
                 Next I
             End If
@@ -174,7 +174,7 @@ Partial Public Class WhaleTrack
                 AHand(k).PSB = LCase(Aco(i).Bearing_Direction)
                 AHand(k).Lat1 = Aco(i).ContactStarLat
                 AHand(k).Lat2 = Aco(i).ContactPortLat
-                AHand(k).Longg1 = Aco(i).ContactStarLong
+                AHand(k).Long1 = Aco(i).ContactStarLong
                 AHand(k).Long2 = Aco(i).ContactPortLong
                 ' All lines for this fix go into this one drawing, so a single ClearDrawing
                 ' removes them together.

@@ -255,11 +255,11 @@ Partial Public Class WhaleTrack
     ''' map. The loop ends only through an exception.
     ''' </summary>
     Private Sub Draw_Current_Ship()
-        Dim Latt As Double
-        Dim LongG As Double
+        Dim Lat As Double
+        Dim Lon As Double
         Dim ShipCL As UInteger = Convert.ToUInt32(ColorTranslator.ToWin32(Color.Yellow))
         Dim LineCL As UInteger = Convert.ToUInt32(ColorTranslator.ToWin32(Color.Red))
-        Dim SLat, SLong, NewLat, NeWLong, MinLat, MinLong As Double
+        Dim SLat, SLong, MaxLon, MaxLat, MinLon, MinLat As Double
 
         ' -999 means there is no previous fix, so the first point is drawn without a joining line.
         SLat = -999
@@ -269,33 +269,33 @@ Partial Public Class WhaleTrack
             Do While 1 <> 0
                 If AddShipPoint = True Then
 
-                    Latt = GpsReceiver.Position.Latitude.DecimalDegrees()
-                    LongG = GpsReceiver.Position.Longitude.DecimalDegrees()
+                    Lat = GpsReceiver.Position.Latitude.DecimalDegrees()
+                    Lon = GpsReceiver.Position.Longitude.DecimalDegrees()
                     AxMap1.NewDrawing(MapWinGIS.tkDrawReferenceList.dlSpatiallyReferencedList)
 
                     If SLat <> -999 Then
-                        AxMap1.DrawLine(SLong, SLat, LongG, Latt, 3, LineCL)
+                        AxMap1.DrawLine(SLong, SLat, Lon, Lat, 3, LineCL)
                     End If
-                    AxMap1.DrawPoint(LongG, Latt, 5, ShipCL)
+                    AxMap1.DrawPoint(Lon, Lat, 5, ShipCL)
 
                     ' Area is halved and divided by 60 to give a half-size in degrees. With Area
                     ' = 10 that is 0.0833. The half-width is that times the map's own shape
                     ' (width / height), so the map shows the box as it is and keeps its height.
                     If MovingShip Then
-                        NewLat = LongG + (Area * (AxMap1.Width / AxMap1.Height) / 2 / 60)
-                        MinLat = LongG - (Area * (AxMap1.Width / AxMap1.Height) / 2 / 60)
-                        NeWLong = Latt + (Area / 2 / 60)
-                        MinLong = Latt - (Area / 2 / 60)
-                        If MinLat <> 0 And NewLat <> 0 Then
+                        MaxLon = Lon + (Area * (AxMap1.Width / AxMap1.Height) / 2 / 60)
+                        MinLon = Lon - (Area * (AxMap1.Width / AxMap1.Height) / 2 / 60)
+                        MaxLat = Lat + (Area / 2 / 60)
+                        MinLat = Lat - (Area / 2 / 60)
+                        If MinLon <> 0 And MaxLon <> 0 Then
                             ' SetBounds takes the x minimum, then y, then z, then the x, y and z
-                            ' maximums. NewLat and MinLat fill the x slots, and NeWLong and
-                            ' MinLong fill the y slots.
-                            TmpExtents.SetBounds(MinLat, MinLong, 0, NewLat, NeWLong, 0)
+                            ' maximums. MaxLon and MinLon fill the x slots, and MaxLat and
+                            ' MinLat fill the y slots.
+                            TmpExtents.SetBounds(MinLon, MinLat, 0, MaxLon, MaxLat, 0)
                             AxMap1.Extents = TmpExtents
                         End If
                     End If
-                    SLat = Latt
-                    SLong = LongG
+                    SLat = Lat
+                    SLong = Lon
 
                     ' Clearing the flag means one point per request. Requests made between two
                     ' polls merge into one point.

@@ -23,20 +23,20 @@ Partial Public Class WhaleTrack
     Private Sub Edit_Env_Grid()
         Dim intRow As Int32
         Dim tmpENV As Env_Data
-        Dim fEditt As Editt_Environ
+        Dim fEdit As Editt_Environ
         Dim strParas() As String
         intRow = DataGrid5.CurrentRowIndex
         ' A negative index means no row is selected, and nothing is done.
         If intRow < 0 Then
         Else
-            fEditt = New Editt_Environ
+            fEdit = New Editt_Environ
             strParas = SysDB.Get_STRING_PARA(PARA_TYPE.ENVIRONMENTAL)
             ' Columns 2 and 3 of the selected row must hold values CDate can parse, otherwise this
             ' throws. They key the lookup.
             tmpENV = DataDB.Get_Environmental(CDate(DataGrid5.Item(intRow, 2)), CDate(DataGrid5.Item(intRow, 3)), strParas)
             'Update Entered items
-            fEditt.Update_EnvData(tmpENV)
-            fEditt.Set_ACTIVEWHALE(Me)
+            fEdit.Update_EnvData(tmpENV)
+            fEdit.Set_ACTIVEWHALE(Me)
         End If
 
     End Sub

@@ -283,14 +283,14 @@ Partial Public Class WhaleTrack
         X = DataGrid3.CurrentRowIndex
 
         If X >= 0 Then
-            Dim Edit_Visuall As New Editt_Visuall()
+            Dim Edit_VisualForm As New Editt_Visuall()
             Dim Visual_Data_SINGLE As DataDBB.Visual_Dataa
             '**********************************************
             ' GET VISUAL INFO
             Visual_Data_SINGLE = DataDB.Get_VisualData(CDate(DataGrid3.Item(X, 0)), CDate(DataGrid3.Item(X, 1)), CStr(DataGrid3.Item(X, 3)), CSng(DataGrid3.Item(X, 2)))
 
-            Edit_Visuall.Update_VisualData(Visual_Data_SINGLE)
-            Edit_Visuall.Set_ACTIVEWHALE(Me)
+            Edit_VisualForm.Update_VisualData(Visual_Data_SINGLE)
+            Edit_VisualForm.Set_ACTIVEWHALE(Me)
 
         End If
     End Sub

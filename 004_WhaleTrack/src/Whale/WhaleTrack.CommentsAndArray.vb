@@ -196,7 +196,7 @@ Partial Public Class WhaleTrack
         Dim TimeToSubtract, BMin, BSecVal, Seconds As Double
         Dim EndPos, NumPoints As Integer
         Dim Timedelay As Integer = 1000
-        Dim headingav As Single
+        Dim ArrayDist As Single
         Dim CurTime As Date
         Dim AB() As AcousticHead
         Dim Comp As Double
@@ -208,7 +208,7 @@ Partial Public Class WhaleTrack
 
             If CheckBox11.Checked Then
 
-                headingav = SysDB.Get_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.ARRAY_DISTANCE)
+                ArrayDist = SysDB.Get_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.ARRAY_DISTANCE)
                 UsePosition = SysDB.Get_PREFS_BOOLEAN(SysDBB.PREFS_TYPE_BOOLEAN.SHOW_ARRAY)
                 ReDim Preserve AB(CInt(EndPos / (Timedelay / 1000.0)))
 
@@ -216,7 +216,7 @@ Partial Public Class WhaleTrack
 
                     If (GpsReceiver.Speed.ToMetersPerSecond.Value) <> 0 Then
                         ' Lag in seconds: ARRAY_DISTANCE 300 at 5 m/s gives 60.
-                        Comp = (headingav / (GpsReceiver.Speed.ToMetersPerSecond.Value))
+                        Comp = (ArrayDist / (GpsReceiver.Speed.ToMetersPerSecond.Value))
                     Else
                         ' At zero speed CInt(0.1) is 0, so the match is made against the current
                         ' time.
@@ -315,7 +315,7 @@ Partial Public Class WhaleTrack
         Dim Position As New Position
         Dim TimeToSubtract, BMin, Seconds As Double
         Dim EndPos As Integer
-        Dim headingav As Single
+        Dim ArrayDist As Single
         Dim CurTime As Date
         Dim AB() As AcousticHead
         Dim Comp As Double
@@ -331,7 +331,7 @@ Partial Public Class WhaleTrack
             Dim Timedelay As Integer = 1000
             If CheckBox11.Checked Then
 
-                headingav = SysDB.Get_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.ARRAY_DISTANCE)
+                ArrayDist = SysDB.Get_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.ARRAY_DISTANCE)
                 UsePosition = SysDB.Get_PREFS_BOOLEAN(SysDBB.PREFS_TYPE_BOOLEAN.SHOW_ARRAY)
                 ReDim Preserve AB(CInt(EndPos / (Timedelay / 1000.0)))
 
@@ -339,7 +339,7 @@ Partial Public Class WhaleTrack
 
                     ' At zero speed nothing is looked up, and the previous array position stays.
                     If (GpsReceiver.Speed.ToMetersPerSecond.Value) <> 0 Then
-                        Comp = (headingav / (GpsReceiver.Speed.ToMetersPerSecond.Value))
+                        Comp = (ArrayDist / (GpsReceiver.Speed.ToMetersPerSecond.Value))
 
                         EndPos = CInt(Comp)
                         Seconds = SecToHMS(EndPos).ToOADate

@@ -544,14 +544,14 @@ Partial Public Class WhaleTrack
         On Error GoTo CheckF
         ' An already open port is closed first so that reopening with a new port name works.
         If IshOPEN = True Then AxIO2.Close()
-        Dim SEnd As String = SysDB.Get_PREFS_STRING(SysDBB.PREFS_TYPE_STRING.ISHMAEL_PORT)
-        If SEnd <> Nothing And SEnd <> "" Then
+        Dim PortName As String = SysDB.Get_PREFS_STRING(SysDBB.PREFS_TYPE_STRING.ISHMAEL_PORT)
+        If PortName <> Nothing And PortName <> "" Then
             ' Only names starting with "com" in any case are opened. A name shorter than three
             ' characters raises an error, which the error handler reports.
-            If LCase(SEnd.Substring(0, 3)) = "com" Then
+            If LCase(PortName.Substring(0, 3)) = "com" Then
                 ' Open returns 0 on failure; the port runs at 9600 baud, 8 data bits, no parity, 1
                 ' stop bit.
-                Dim retrn As Integer = AxIO2.Open(SEnd, "baud=9600 parity=N data=8 stop=1")
+                Dim retrn As Integer = AxIO2.Open(PortName, "baud=9600 parity=N data=8 stop=1")
                 If retrn = 0 Then
                     Me.GroupBox14.Text = "Ishmael: " & "Failed to open port!"
                     IshOPEN = False
@@ -589,12 +589,12 @@ CheckF:
     Private Sub OpenDepth()
         On Error GoTo CheckF
         If DepthOpen Then AxIO3.Close()
-        Dim SEnd As String = TextBox65.Text
-        If SEnd <> Nothing And SEnd <> "" Then
+        Dim PortName As String = TextBox65.Text
+        If PortName <> Nothing And PortName <> "" Then
             ' The same "com" prefix rule as the Ishmael port applies, with failures shown in a
             ' message box.
-            If LCase(SEnd.Substring(0, 3)) = "com" Then
-                Dim retrn As Integer = AxIO3.Open(SEnd, "baud=9600 parity=N data=8 stop=1")
+            If LCase(PortName.Substring(0, 3)) = "com" Then
+                Dim retrn As Integer = AxIO3.Open(PortName, "baud=9600 parity=N data=8 stop=1")
                 If retrn = 0 Then
                     MsgBox("Failed to open port!")
                     DepthOpen = False

@@ -94,7 +94,7 @@ Partial Public Class WhaleTrack
     End Sub
 
     Private Sub MenuItem110_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem110.Click
-        tpt = True
+        ToggleTrack = True
     End Sub
 
     Private Sub MenuItem111_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem111.Click

@@ -85,7 +85,7 @@ Partial Public Class WhaleTrack
     Dim FirstGPSPt As Boolean = True
     Dim TmpExtents As New MapWinGIS.Extents
     Dim IncEstPts As Integer = 1
-    Dim tpt As Boolean = False
+    Dim ToggleTrack As Boolean = False
     ''' <summary>
     ''' Only the time of day, 1 h 30 min, is set here, so any date part should not be relied on.
     ''' </summary>

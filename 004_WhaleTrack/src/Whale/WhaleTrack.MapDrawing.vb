@@ -34,7 +34,7 @@ Partial Public Class WhaleTrack
             SysDB.Edit_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.MAP_SCALE, ExtentX)
             Area = ExtentX
         End If
-        If IDPoint = True Or PTSizeChange = True Or tpt = True Or CColor = True Or SymSel = True Then
+        If IDPoint = True Or PTSizeChange = True Or ToggleTrack = True Or CColor = True Or SymSel = True Then
             If IDPoint = True Then
                 CInf = New ContactInfo5
                 CInf.Show()
@@ -87,7 +87,7 @@ Partial Public Class WhaleTrack
                     CInf.Update_AcousticData(PP, Me)
                 End If
             End If
-            If tpt = True Then
+            If ToggleTrack = True Then
                 If Z21 <> 1000000 Then
                     NewAco = DataDB.Get_Acoustics(AHand(SpSelect).AcoDate, AHand(SpSelect).AcoTime, AHand(SpSelect).ContactID, AHand(SpSelect).ContactType)
                     OldAco = NewAco
@@ -97,7 +97,7 @@ Partial Public Class WhaleTrack
                     DataDB.Edit_Acoustics(OldAco, NewAco)
                     Update_Redraw_AcoustTrack(NewAco.ContactType, NewAco.ContactID)
                 End If
-                tpt = False
+                ToggleTrack = False
             End If
             If PTSizeChange = True Then
                 If Z21 <> 1000000 Then

@@ -22,7 +22,7 @@ Partial Public Class WhaleTrack
 
 
         Dim SaveAcousT As DataDBB.ACOUST_PARAM
-        MyDist = CSng(SysDB.Get_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.CONTACT_DISTANCE))
+        MyDist = SysDB.Get_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.CONTACT_DISTANCE)
         Dim ShipLat As Double = Me.GpsReceiver.Position.Latitude.DecimalDegrees
         Dim ShipLong As Double = Me.GpsReceiver.Position.Longitude.DecimalDegrees
         Dim ShipBear As Double = CurHead
@@ -199,7 +199,7 @@ Partial Public Class WhaleTrack
         Dim PortGeo As DataDBB.GeoRtn
 
 
-        MyDist = CSng(SysDB.Get_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.CONTACT_DISTANCE))
+        MyDist = SysDB.Get_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.CONTACT_DISTANCE)
         Dim ShipLat As Double = Me.GpsReceiver.Position.Latitude.DecimalDegrees
         Dim ShipLong As Double = Me.GpsReceiver.Position.Longitude.DecimalDegrees
         Dim ShipBear As Double = CurHead
@@ -252,7 +252,7 @@ Partial Public Class WhaleTrack
         TextBox53.Text = CStr(SaveAcousT.LowFreq)
         TextBox52.Text = CStr(SaveAcousT.HighFreq)
         TextBox55.Text = CStr(SaveAcousT.SpeedOfSound_MS)
-        TextBox56.Text = CStr(SaveAcousT.Method_Bearing)
+        TextBox56.Text = SaveAcousT.Method_Bearing
         TextBox57.Text = SaveAcousT.TagInfo
 
         'Bearing to Contact

@@ -129,7 +129,7 @@ Partial Public Class WhaleTrack
                 ' The UTC time goes through a long-time string and back. This keeps only the time
                 ' of day in whole seconds, which is the form the delete and edit lookups compare
                 ' against.
-                DataDB.ADD_Effort_Status(CDate(System.DateTime.UtcNow.Date), CDate(System.DateTime.UtcNow.ToLongTimeString), Today(), TimeOfDay(), Msg)
+                DataDB.ADD_Effort_Status(System.DateTime.UtcNow.Date, CDate(System.DateTime.UtcNow.ToLongTimeString), Today(), TimeOfDay(), Msg)
                 EffData.UTC_Date = System.DateTime.UtcNow.Date
                 EffData.UTC_Time = CDate(System.DateTime.UtcNow.ToLongTimeString)
                 EffData.Local_Date = Today()
@@ -158,7 +158,7 @@ Partial Public Class WhaleTrack
     Private Sub AddCurrentEffort(ByVal inEffortStatus As String)
         Dim Effort As DataDBB.Effort_Data
 
-        DataDB.ADD_Effort_Status(CDate(System.DateTime.UtcNow.Date), CDate(System.DateTime.UtcNow.ToLongTimeString), Today(), TimeOfDay(), inEffortStatus)
+        DataDB.ADD_Effort_Status(System.DateTime.UtcNow.Date, CDate(System.DateTime.UtcNow.ToLongTimeString), Today(), TimeOfDay(), inEffortStatus)
         Effort.UTC_Date = System.DateTime.UtcNow.Date
         Effort.UTC_Time = CDate(System.DateTime.UtcNow.ToLongTimeString)
         Effort.Local_Date = Today()

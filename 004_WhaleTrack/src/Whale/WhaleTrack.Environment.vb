@@ -243,7 +243,7 @@ Partial Public Class WhaleTrack
         With DataDB
             ' Each Now/UtcNow is a separate clock read. The ToLongTimeString round trip keeps
             ' whole seconds only, so fractions are dropped.
-            .Add_Environmental(CDate(Date.UtcNow.Date), CType(Date.UtcNow.ToLongTimeString, DateTime), CDate(Date.Now.Date), CType(Date.Now.ToLongTimeString, DateTime), CSng(strHSAngle), CSng(strVSAngle), strGlare, TextBox11.Text, TextBox9.Text, TextBox16.Text, CSng(strCC), CSng(strBeaufort), CSng(strWind), TextBox20.Text, CSng(strSwell), TextBox18.Text, CSng(strTemp), CSng(strPress), GetParmArray)
+            .Add_Environmental(Date.UtcNow.Date, CType(Date.UtcNow.ToLongTimeString, DateTime), Date.Now.Date, CType(Date.Now.ToLongTimeString, DateTime), CSng(strHSAngle), CSng(strVSAngle), strGlare, TextBox11.Text, TextBox9.Text, TextBox16.Text, CSng(strCC), CSng(strBeaufort), CSng(strWind), TextBox20.Text, CSng(strSwell), TextBox18.Text, CSng(strTemp), CSng(strPress), GetParmArray)
             tmpENV.UTCDate = Date.UtcNow.Date
             tmpENV.UTCTime = CType(Date.UtcNow.ToLongTimeString, DateTime)
             tmpENV.LocalDate = Date.Now.Date
@@ -384,10 +384,10 @@ Partial Public Class WhaleTrack
         If CheckBox5.Checked = True Then
             CheckBox5.Text = "ON"
             ' Every change of Checked logs a row, including changes made from code.
-            DataDB.ADD_Effort_Status(CDate(Date.UtcNow.Date), CType(Date.UtcNow.ToLongTimeString, DateTime), Today, TimeOfDay, "ON EFFORT")
+            DataDB.ADD_Effort_Status(Date.UtcNow.Date, CType(Date.UtcNow.ToLongTimeString, DateTime), Today, TimeOfDay, "ON EFFORT")
         Else
             CheckBox5.Text = "OFF"
-            DataDB.ADD_Effort_Status(CDate(Date.UtcNow.Date), CType(Date.UtcNow.ToLongTimeString, DateTime), Today, TimeOfDay, "OFF EFFORT")
+            DataDB.ADD_Effort_Status(Date.UtcNow.Date, CType(Date.UtcNow.ToLongTimeString, DateTime), Today, TimeOfDay, "OFF EFFORT")
         End If
         ' Refresh to today's effort rows so the new status appears at once.
         DataGrid4.DataSource = DataDB.Effort_Table(Today)
@@ -430,7 +430,7 @@ Partial Public Class WhaleTrack
             ' Runs only with a numeric sighting ID and a non-blank ComboBox8. It fills min, best
             ' and max group size from the last visual record of today.
             If IsNumeric(strSightID) And Not ComboBox8.Text = "" Then
-                VisualData = DataDB.Get_Visual_Last(Today.ToLongDateString, CStr(ComboBox8.Text), CSng(strSightID))
+                VisualData = DataDB.Get_Visual_Last(Today.ToLongDateString, ComboBox8.Text, CSng(strSightID))
 
                 TextBox41.Text = CStr(VisualData.GroupSizeMin)
                 TextBox40.Text = CStr(VisualData.GroupSizeBest)

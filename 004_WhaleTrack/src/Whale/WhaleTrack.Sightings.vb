@@ -511,9 +511,9 @@ Partial Public Class WhaleTrack
 
         V_Data.Species = ComboBox8.Text
 
-        V_Data.GroupSizeMin = CInt(GroupSize_Min)
-        V_Data.GroupSizeBest = CInt(GroupSize_Best)
-        V_Data.GroupSizeMax = CInt(GroupSize_Max)
+        V_Data.GroupSizeMin = GroupSize_Min
+        V_Data.GroupSizeBest = GroupSize_Best
+        V_Data.GroupSizeMax = GroupSize_Max
         V_Data.Behavior = ComboBox5.Text
         V_Data.Reticles = CSng(TextBox38.Text)
         V_Data.Bearing_Relative = CSng(TextBox37.Text)
@@ -600,7 +600,7 @@ Partial Public Class WhaleTrack
         Geo_Result = DataDB.Add_Sighting(inVData.Sighting_ID, inVData.UTCDate, inVData.UTCTime, inVData.LocalDate, inVData.LocalTime, inVData.Latitude_Vessel, inVData.Longitude_Vessel, inVData.Bearing_Vessel, _
                                                         inVData.Speed_Vessel, inVData.Status_Effort, inVData.ObserverName, inVData.ObserverLoc, inVData.EyeHeight, _
                                                         inVData.VisualAid, inVData.Conv_Factor, inVData.Species, inVData.Travel_Direction, inVData.GroupSizeMin, inVData.GroupSizeBest, _
-                                                        inVData.GroupSizeMax, inVData.Behavior, CSng(inVData.Reticles), CSng(inVData.Bearing_Relative), SysDB.Get_PREFS_BOOLEAN(SysDBB.PREFS_TYPE_BOOLEAN.REFRACTION), inVData.Temperature, inVData.Pressure)
+                                                        inVData.GroupSizeMax, inVData.Behavior, inVData.Reticles, inVData.Bearing_Relative, SysDB.Get_PREFS_BOOLEAN(SysDBB.PREFS_TYPE_BOOLEAN.REFRACTION), inVData.Temperature, inVData.Pressure)
 
         If IsNumeric(inVData.Travel_Direction) Then
             Cur_Bearing = inVData.Bearing_Vessel + CDbl(inVData.Travel_Direction)

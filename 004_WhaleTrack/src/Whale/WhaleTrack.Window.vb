@@ -312,7 +312,7 @@ TheError:
                 ' Scale is the north-south span of the visible extent in nautical miles (minutes
                 ' of latitude, as the moving map reads it), measured along the east edge from top
                 ' to bottom. If the view spans 0.5° of latitude, that is about 30 nmi.
-                distNM = Geo_Dist_Between(CType(MapExtents.xMax, Double), CType(MapExtents.yMax, Double), CType(MapExtents.xMax, Double), CType(MapExtents.yMin, Double), "nmi")
+                distNM = Geo_Dist_Between(MapExtents.xMax, MapExtents.yMax, MapExtents.xMax, MapExtents.yMin, "nmi")
                 SysDB.Edit_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.MAP_SCALE, CType(distNM, Single))
                 Area = CType(distNM, Single)
             End If
@@ -441,7 +441,7 @@ ErrHandle:
         If AxMap1.CursorMode = MapWinGIS.tkCursorMode.cmZoomIn Or AxMap1.CursorMode = MapWinGIS.tkCursorMode.cmZoomOut Then
             Dim MapExtents As MapWinGIS.Extents
             MapExtents = AxMap1.Extents()
-            distNM = Geo_Dist_Between(CType(MapExtents.xMax, Double), CType(MapExtents.yMax, Double), CType(MapExtents.xMax, Double), CType(MapExtents.yMin, Double), "nmi")
+            distNM = Geo_Dist_Between(MapExtents.xMax, MapExtents.yMax, MapExtents.xMax, MapExtents.yMin, "nmi")
             SysDB.Edit_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.MAP_SCALE, CType(distNM, Single))
             Area = CType(distNM, Single)
         End If
@@ -500,7 +500,7 @@ ErrHandle:
                     ' Saved to the database first, then drawn, then sent to the networked
                     ' stations, then the visual table is refreshed.
                     DataDB.ADD_ESTIMATED_POSITIONS(newEstimatePos)
-                    Add_Estimated_Point(CType(newEstimatePos.Latitude, Double), CType(newEstimatePos.Longitude, Double))
+                    Add_Estimated_Point(newEstimatePos.Latitude, newEstimatePos.Longitude)
                     'update
                     SClient.Send_EstPos_To_Clients(newEstimatePos)
                     UPDATE_VTABLE()

@@ -145,8 +145,7 @@ Partial Public Class WhaleTrack
         Else
             SaveAcousT.SpeedOfSound_MS = -999
         End If
-        Dim col As Color = Get_Contact_Color(SaveAcousT.ContactType, SaveAcousT.ContactID)
-        SaveAcousT.Color = col.ToArgb
+        SaveAcousT.Color = Get_Contact_Color(SaveAcousT.ContactType, SaveAcousT.ContactID).ToArgb
         SaveAcousT.Method_Bearing = TextBox56.Text
         SaveAcousT.TagInfo = TextBox57.Text
         ' The checks run in the order Starboard, Port, Both, and the last checked button wins. If
@@ -317,8 +316,7 @@ Partial Public Class WhaleTrack
         If TextBox15.Text <> "" And IsNumeric(TextBox15.Text) Then
             SaveAcousT.ArrayDepth = CDbl(TextBox15.Text)
         End If
-        Dim tmpBearDir As String = SaveAcousT.Bearing_Direction
-        Select Case tmpBearDir
+        Select Case SaveAcousT.Bearing_Direction
             Case "Starboard"
                 RadioButton1.Checked = True
             Case "Port"
@@ -327,8 +325,7 @@ Partial Public Class WhaleTrack
                 RadioButton2.Checked = True
         End Select
 
-        Dim col As Color = Get_Contact_Color(SaveAcousT.ContactType, SaveAcousT.ContactID)
-        SaveAcousT.Color = col.ToArgb
+        SaveAcousT.Color = Get_Contact_Color(SaveAcousT.ContactType, SaveAcousT.ContactID).ToArgb
         SaveAcousT.Track = SysDB.Get_PREFS_BOOLEAN(SysDBB.PREFS_TYPE_BOOLEAN.AUTOTRACK)
         If SaveAcousT.Bearing_Direction = "Port" Then
             SaveAcousT.TrackPort = True
@@ -551,8 +548,7 @@ Partial Public Class WhaleTrack
             If LCase(PortName.Substring(0, 3)) = "com" Then
                 ' Open returns 0 on failure; the port runs at 9600 baud, 8 data bits, no parity, 1
                 ' stop bit.
-                Dim retrn As Integer = AxIO2.Open(PortName, "baud=9600 parity=N data=8 stop=1")
-                If retrn = 0 Then
+                If AxIO2.Open(PortName, "baud=9600 parity=N data=8 stop=1") = 0 Then
                     Me.GroupBox14.Text = "Ishmael: " & "Failed to open port!"
                     IshOPEN = False
                     Exit Sub
@@ -594,8 +590,7 @@ CheckF:
             ' The same "com" prefix rule as the Ishmael port applies, with failures shown in a
             ' message box.
             If LCase(PortName.Substring(0, 3)) = "com" Then
-                Dim retrn As Integer = AxIO3.Open(PortName, "baud=9600 parity=N data=8 stop=1")
-                If retrn = 0 Then
+                If AxIO3.Open(PortName, "baud=9600 parity=N data=8 stop=1") = 0 Then
                     MsgBox("Failed to open port!")
                     DepthOpen = False
                     Exit Sub

@@ -477,10 +477,7 @@ Partial Public Class WhaleTrack
     End Sub
 
     Private Sub ComboBox4_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox4.SelectedIndexChanged
-        Dim SDist As Single
-        SDist = SysDB.Get_SINGLE_PARA(PARA_TYPE.VISUAL_AID, ComboBox4.Text)
-        '
-        Label63.Text = "Conv Factor: " & Format(SDist, "0.0000") & " °/ret."
+        Label63.Text = "Conv Factor: " & Format(SysDB.Get_SINGLE_PARA(PARA_TYPE.VISUAL_AID, ComboBox4.Text), "0.0000") & " °/ret."
         ' Recompute the entries that depend on the new conversion factor.
         TextBox38_TextChanged_1(sender, e)
     End Sub

@@ -23,7 +23,6 @@ Partial Public Class WhaleTrack
         Dim sAcoust As String
         Dim OldMaxArrayHandle As Integer
         Dim temp As MapWinGIS.Image
-        Dim TheColor As Color
         If AxMap1.CursorMode = MapWinGIS.tkCursorMode.cmZoomIn Or AxMap1.CursorMode = MapWinGIS.tkCursorMode.cmZoomOut Then
             CXt = AxMap1.Extents
             With CXt
@@ -126,8 +125,7 @@ Partial Public Class WhaleTrack
                 If Z21 <> 1000000 AndAlso ColorDialog1.ShowDialog() = DialogResult.OK Then
                     NewAco = DataDB.Get_Acoustics(AHand(SpSelect).AcoDate, AHand(SpSelect).AcoTime, AHand(SpSelect).ContactID, AHand(SpSelect).ContactType)
 
-                    TheColor = ColorDialog1.Color
-                    NewAco.Color = TheColor.ToArgb
+                    NewAco.Color = ColorDialog1.Color.ToArgb
                     DataDB.Change_Acoustics_Color_Single(NewAco.DateNow, NewAco.TimeNow, NewAco.ContactID, NewAco.ContactType, NewAco.Color)
 
                     ' The colour is saved first, then the old drawing is cleared and redrawn in
@@ -323,11 +321,9 @@ Partial Public Class WhaleTrack
     ''' </summary>
     Private Sub Clear_All_Tracks()
         Dim i, j As Integer
-        Dim NewHandle As Long
         For i = 0 To UBound(TrackHand)
             For j = 0 To UBound(TrackHand(i).Hand)
-                NewHandle = TrackHand(i).Hand(j).AcoHand
-                AxMap1.ClearDrawing(NewHandle)
+                AxMap1.ClearDrawing(TrackHand(i).Hand(j).AcoHand)
             Next
         Next
     End Sub

@@ -341,10 +341,8 @@ Partial Public Class WhaleTrack
     End Function
 
     Private Sub TextBox63_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox63.KeyDown
-        Dim keyvalue As Keys
-        keyvalue = e.KeyData
 
-        Select Case keyvalue
+        Select Case e.KeyData
             Case Keys.Enter
                 ListBox2.Items.Add(MyIPName & "> " & TextBox63.Text)
                 ListBox2.SelectedIndex = ListBox2.Items.Count - 1
@@ -481,14 +479,10 @@ Partial Public Class WhaleTrack
 
 
     Private Function StartKestrel() As Boolean
-        Dim Res As Boolean = False, Port As Integer
-
         ' The port number is read from saved preferences on every start.
-        Port = SysDB.Get_PREFS_INTEGER(SysDBB.PREFS_TYPE_INTEGER.KESTREL_PORT)
-        K40001.Com_Port = Port
-        Res = K40001.StartKPort
+        K40001.Com_Port = SysDB.Get_PREFS_INTEGER(SysDBB.PREFS_TYPE_INTEGER.KESTREL_PORT)
 
-        Return Res
+        Return K40001.StartKPort
     End Function
 #Region "Kestrel Form Events"
 

@@ -418,11 +418,9 @@ L1:
 
     Private Sub MenuItem106_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem106.Click
         Dim SnapPic As MapWinGIS.Image = New MapWinGIS.Image
-        Dim Ext As MapWinGIS.Extents
-        Ext = AxMap1.Extents
         ' The snapshot is taken before the dialog opens, so it holds the map as it was when the
         ' menu was clicked.
-        SnapPic = AxMap1.SnapShot(Ext)
+        SnapPic = AxMap1.SnapShot(AxMap1.Extents)
 
         SaveFileDialog1.Filter = "GIF (*.gif)|*.gif|Bitmap (*.bmp)|*.bmp"
         If SaveFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub

@@ -22,10 +22,10 @@ Partial Public Class WhaleTrack
 
 
         Dim SaveAcousT As DataDBB.ACOUST_PARAM
-        MyDist = CSng(SysDB.Get_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.CONTACT_DISTANCE))
+        MyDist = SysDB.Get_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.CONTACT_DISTANCE)
         Dim ShipLat As Double = Me.GpsReceiver.Position.Latitude.DecimalDegrees
         Dim ShipLong As Double = Me.GpsReceiver.Position.Longitude.DecimalDegrees
-        Dim ShipBear As Double = CurHeadd
+        Dim ShipBear As Double = CurHead
 
         'do check
         If ComboBox7.Text = "" Or ComboBox7.Text = Nothing Then
@@ -145,8 +145,7 @@ Partial Public Class WhaleTrack
         Else
             SaveAcousT.SpeedOfSound_MS = -999
         End If
-        Dim col As Color = Get_Contact_Color(SaveAcousT.ContactType, SaveAcousT.ContactID)
-        SaveAcousT.Color = col.ToArgb
+        SaveAcousT.Color = Get_Contact_Color(SaveAcousT.ContactType, SaveAcousT.ContactID).ToArgb
         SaveAcousT.Method_Bearing = TextBox56.Text
         SaveAcousT.TagInfo = TextBox57.Text
         ' The checks run in the order Starboard, Port, Both, and the last checked button wins. If
@@ -199,10 +198,10 @@ Partial Public Class WhaleTrack
         Dim PortGeo As DataDBB.GeoRtn
 
 
-        MyDist = CSng(SysDB.Get_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.CONTACT_DISTANCE))
+        MyDist = SysDB.Get_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.CONTACT_DISTANCE)
         Dim ShipLat As Double = Me.GpsReceiver.Position.Latitude.DecimalDegrees
         Dim ShipLong As Double = Me.GpsReceiver.Position.Longitude.DecimalDegrees
-        Dim ShipBear As Double = CurHeadd
+        Dim ShipBear As Double = CurHead
 
         'do check
         If ComboBox7.Text = "" Or ComboBox7.Text = Nothing Then
@@ -252,7 +251,7 @@ Partial Public Class WhaleTrack
         TextBox53.Text = CStr(SaveAcousT.LowFreq)
         TextBox52.Text = CStr(SaveAcousT.HighFreq)
         TextBox55.Text = CStr(SaveAcousT.SpeedOfSound_MS)
-        TextBox56.Text = CStr(SaveAcousT.Method_Bearing)
+        TextBox56.Text = SaveAcousT.Method_Bearing
         TextBox57.Text = SaveAcousT.TagInfo
 
         'Bearing to Contact
@@ -317,8 +316,7 @@ Partial Public Class WhaleTrack
         If TextBox15.Text <> "" And IsNumeric(TextBox15.Text) Then
             SaveAcousT.ArrayDepth = CDbl(TextBox15.Text)
         End If
-        Dim tmpBearDir As String = SaveAcousT.Bearing_Direction
-        Select Case tmpBearDir
+        Select Case SaveAcousT.Bearing_Direction
             Case "Starboard"
                 RadioButton1.Checked = True
             Case "Port"
@@ -327,8 +325,7 @@ Partial Public Class WhaleTrack
                 RadioButton2.Checked = True
         End Select
 
-        Dim col As Color = Get_Contact_Color(SaveAcousT.ContactType, SaveAcousT.ContactID)
-        SaveAcousT.Color = col.ToArgb
+        SaveAcousT.Color = Get_Contact_Color(SaveAcousT.ContactType, SaveAcousT.ContactID).ToArgb
         SaveAcousT.Track = SysDB.Get_PREFS_BOOLEAN(SysDBB.PREFS_TYPE_BOOLEAN.AUTOTRACK)
         If SaveAcousT.Bearing_Direction = "Port" Then
             SaveAcousT.TrackPort = True
@@ -360,10 +357,10 @@ Partial Public Class WhaleTrack
     ''' Records from elsewhere are stored and drawn as received, with no colour lookup and no resend
     ''' to clients.
     ''' </summary>
-    Public Sub Incoming_Acoustics(ByVal inAcoustt As DataDBB.ACOUST_PARAM)
+    Public Sub Incoming_Acoustics(ByVal inAcoust As DataDBB.ACOUST_PARAM)
         'add acoustics to DB
-        DataDB.ADD_ACOUSTICS(inAcoustt)
-        CheckNewUniID(inAcoustt.ContactType, inAcoustt.ContactID)
+        DataDB.ADD_ACOUSTICS(inAcoust)
+        CheckNewUniID(inAcoust.ContactType, inAcoust.ContactID)
         ' A failed grid refresh is logged to the list box so the contact line is still drawn.
         Try
             DataGrid6.DataSource = DataDB.Acoustics_Table(False, Today, "", "").DefaultView
@@ -371,7 +368,7 @@ Partial Public Class WhaleTrack
             ListBox2.Items.Add(ex.ToString)
         End Try
 
-        Add_AcousticLines(inAcoustt, False)
+        Add_AcousticLines(inAcoust, False)
     End Sub
 
     Private Sub CheckBox1_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox1.CheckedChanged
@@ -544,15 +541,14 @@ Partial Public Class WhaleTrack
         On Error GoTo CheckF
         ' An already open port is closed first so that reopening with a new port name works.
         If IshOPEN = True Then AxIO2.Close()
-        Dim SEnd As String = SysDB.Get_PREFS_STRING(SysDBB.PREFS_TYPE_STRING.ISHMAEL_PORT)
-        If SEnd <> Nothing And SEnd <> "" Then
+        Dim PortName As String = SysDB.Get_PREFS_STRING(SysDBB.PREFS_TYPE_STRING.ISHMAEL_PORT)
+        If PortName <> Nothing And PortName <> "" Then
             ' Only names starting with "com" in any case are opened. A name shorter than three
             ' characters raises an error, which the error handler reports.
-            If LCase(SEnd.Substring(0, 3)) = "com" Then
+            If LCase(PortName.Substring(0, 3)) = "com" Then
                 ' Open returns 0 on failure; the port runs at 9600 baud, 8 data bits, no parity, 1
                 ' stop bit.
-                Dim retrn As Integer = AxIO2.Open(SEnd, "baud=9600 parity=N data=8 stop=1")
-                If retrn = 0 Then
+                If AxIO2.Open(PortName, "baud=9600 parity=N data=8 stop=1") = 0 Then
                     Me.GroupBox14.Text = "Ishmael: " & "Failed to open port!"
                     IshOPEN = False
                     Exit Sub
@@ -589,13 +585,12 @@ CheckF:
     Private Sub OpenDepth()
         On Error GoTo CheckF
         If DepthOpen Then AxIO3.Close()
-        Dim SEnd As String = TextBox65.Text
-        If SEnd <> Nothing And SEnd <> "" Then
+        Dim PortName As String = TextBox65.Text
+        If PortName <> Nothing And PortName <> "" Then
             ' The same "com" prefix rule as the Ishmael port applies, with failures shown in a
             ' message box.
-            If LCase(SEnd.Substring(0, 3)) = "com" Then
-                Dim retrn As Integer = AxIO3.Open(SEnd, "baud=9600 parity=N data=8 stop=1")
-                If retrn = 0 Then
+            If LCase(PortName.Substring(0, 3)) = "com" Then
+                If AxIO3.Open(PortName, "baud=9600 parity=N data=8 stop=1") = 0 Then
                     MsgBox("Failed to open port!")
                     DepthOpen = False
                     Exit Sub

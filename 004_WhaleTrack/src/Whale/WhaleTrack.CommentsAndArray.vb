@@ -37,7 +37,7 @@ Partial Public Class WhaleTrack
                 End If
                 ' A coordinate of exactly 0 on either axis counts as no sighting.
                 If (LL.Latitude.DecimalDegrees <> 0) And (LL.Longitude.DecimalDegrees <> 0) Then
-                    Dim CurHead As Double
+                    Dim MagBrg As Double
 
                     MagVariation = MagVar(GpsReceiver.Position.Latitude.DecimalDegrees, GpsReceiver.Position.Longitude.DecimalDegrees, Today)
                     If CheckBox9.Checked = False Then
@@ -48,10 +48,10 @@ Partial Public Class WhaleTrack
                             Set_Thread_Text(Label66, "Bearing (True): " & Format(Brg, "000.0") & " °")
                             ' The sum is wrapped into 0–360: true 350 with variation 15 gives 365,
                             ' shown as 005.
-                            CurHead = Brg + MagVariation
-                            If CurHead < 0 Then CurHead = CurHead + 360
-                            If CurHead >= 360 Then CurHead = CurHead - 360
-                            Set_Thread_Text(Label67, "Bearing (Mag) : " & Format(CurHead, "000.0") & " °")
+                            MagBrg = Brg + MagVariation
+                            If MagBrg < 0 Then MagBrg = MagBrg + 360
+                            If MagBrg >= 360 Then MagBrg = MagBrg - 360
+                            Set_Thread_Text(Label67, "Bearing (Mag) : " & Format(MagBrg, "000.0") & " °")
 
                             Dim TimeSP As TimeSpan = GpsReceiver.Position.TimeTo(LL)
                             ' TimeSpan.Hours is only the hours component, 0 to 23, so whole days
@@ -70,10 +70,10 @@ Partial Public Class WhaleTrack
                         Set_Thread_Text(Label65, "Distance: " & Format((Position.DistanceTo(CurPosition, LL).ToKilometers).Value, "0.000") & " km")
                         Brg = Position.InitialBearingTo(CurPosition, LL).DecimalDegrees
                         Set_Thread_Text(Label66, "Bearing (True): " & Format(Brg, "000.0") & " °")
-                        CurHead = Brg + MagVariation
-                        If CurHead < 0 Then CurHead = CurHead + 360
-                        If CurHead >= 360 Then CurHead = CurHead - 360
-                        Set_Thread_Text(Label67, "Bearing (Mag) : " & Format(CurHead, "000.0") & " °")
+                        MagBrg = Brg + MagVariation
+                        If MagBrg < 0 Then MagBrg = MagBrg + 360
+                        If MagBrg >= 360 Then MagBrg = MagBrg - 360
+                        Set_Thread_Text(Label67, "Bearing (Mag) : " & Format(MagBrg, "000.0") & " °")
                         Set_Thread_Text(Label68, Nothing, False)
 
                     End If
@@ -196,7 +196,7 @@ Partial Public Class WhaleTrack
         Dim TimeToSubtract, BMin, BSecVal, Seconds As Double
         Dim EndPos, NumPoints As Integer
         Dim Timedelay As Integer = 1000
-        Dim headingav As Single
+        Dim ArrayDist As Single
         Dim CurTime As Date
         Dim AB() As AcousticHead
         Dim Comp As Double
@@ -208,7 +208,7 @@ Partial Public Class WhaleTrack
 
             If CheckBox11.Checked Then
 
-                headingav = SysDB.Get_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.ARRAY_DISTANCE)
+                ArrayDist = SysDB.Get_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.ARRAY_DISTANCE)
                 UsePosition = SysDB.Get_PREFS_BOOLEAN(SysDBB.PREFS_TYPE_BOOLEAN.SHOW_ARRAY)
                 ReDim Preserve AB(CInt(EndPos / (Timedelay / 1000.0)))
 
@@ -216,7 +216,7 @@ Partial Public Class WhaleTrack
 
                     If (GpsReceiver.Speed.ToMetersPerSecond.Value) <> 0 Then
                         ' Lag in seconds: ARRAY_DISTANCE 300 at 5 m/s gives 60.
-                        Comp = (headingav / (GpsReceiver.Speed.ToMetersPerSecond.Value))
+                        Comp = (ArrayDist / (GpsReceiver.Speed.ToMetersPerSecond.Value))
                     Else
                         ' At zero speed CInt(0.1) is 0, so the match is made against the current
                         ' time.
@@ -290,7 +290,7 @@ Partial Public Class WhaleTrack
                     Visual_GEO_Obj.Longitude = GpsReceiver.Position.Longitude.DecimalDegrees
                     TextBox58.Text = Visual_GEO_Obj.Latitude
                     TextBox59.Text = Visual_GEO_Obj.Longitude
-                    Visual_GEO_Obj.Bearing = CurHeadd
+                    Visual_GEO_Obj.Bearing = CurHead
                     TextBox60.Text = Visual_GEO_Obj.Bearing
                     TextBox61.Text = ""
                 End If
@@ -315,7 +315,7 @@ Partial Public Class WhaleTrack
         Dim Position As New Position
         Dim TimeToSubtract, BMin, Seconds As Double
         Dim EndPos As Integer
-        Dim headingav As Single
+        Dim ArrayDist As Single
         Dim CurTime As Date
         Dim AB() As AcousticHead
         Dim Comp As Double
@@ -331,7 +331,7 @@ Partial Public Class WhaleTrack
             Dim Timedelay As Integer = 1000
             If CheckBox11.Checked Then
 
-                headingav = SysDB.Get_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.ARRAY_DISTANCE)
+                ArrayDist = SysDB.Get_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.ARRAY_DISTANCE)
                 UsePosition = SysDB.Get_PREFS_BOOLEAN(SysDBB.PREFS_TYPE_BOOLEAN.SHOW_ARRAY)
                 ReDim Preserve AB(CInt(EndPos / (Timedelay / 1000.0)))
 
@@ -339,7 +339,7 @@ Partial Public Class WhaleTrack
 
                     ' At zero speed nothing is looked up, and the previous array position stays.
                     If (GpsReceiver.Speed.ToMetersPerSecond.Value) <> 0 Then
-                        Comp = (headingav / (GpsReceiver.Speed.ToMetersPerSecond.Value))
+                        Comp = (ArrayDist / (GpsReceiver.Speed.ToMetersPerSecond.Value))
 
                         EndPos = CInt(Comp)
                         Seconds = SecToHMS(EndPos).ToOADate
@@ -389,7 +389,7 @@ Partial Public Class WhaleTrack
                     Visual_GEO_Obj.Longitude = GpsReceiver.Position.Longitude.DecimalDegrees
                     TextBox58.Text = Visual_GEO_Obj.Latitude
                     TextBox59.Text = Visual_GEO_Obj.Longitude
-                    Visual_GEO_Obj.Bearing = CurHeadd
+                    Visual_GEO_Obj.Bearing = CurHead
                     TextBox60.Text = Visual_GEO_Obj.Bearing
                     TextBox61.Text = ""
                 End If
@@ -437,7 +437,7 @@ Partial Public Class WhaleTrack
 
                     If GpsReceiver.IsFixObtained Then
                         AvgCurHead = True
-                        AvgCurHead2 = CurHeadd
+                        AvgCurHead2 = CurHead
                         HeadTime = Date.FromOADate(Now.ToOADate)
                         NumPoints = 0
                         CurHeadtot = 0
@@ -494,7 +494,7 @@ Partial Public Class WhaleTrack
 
                 If CheckBox12.Checked Then
                     If GpsReceiver.IsFixObtained Then
-                        Set_Array_Boxes(GpsReceiver.Position.Latitude.DecimalDegrees, GpsReceiver.Position.Longitude.DecimalDegrees, CurHeadd, "")
+                        Set_Array_Boxes(GpsReceiver.Position.Latitude.DecimalDegrees, GpsReceiver.Position.Longitude.DecimalDegrees, CurHead, "")
                     End If
                 End If
                 Threading.Thread.Sleep(Timedelay)

@@ -23,20 +23,20 @@ Partial Public Class WhaleTrack
     Private Sub Edit_Env_Grid()
         Dim intRow As Int32
         Dim tmpENV As Env_Data
-        Dim fEditt As Edit_Environ
+        Dim fEdit As Edit_Environ
         Dim strParas() As String
         intRow = DataGrid5.CurrentRowIndex
         ' A negative index means no row is selected, and nothing is done.
         If intRow < 0 Then
         Else
-            fEditt = New Edit_Environ
+            fEdit = New Edit_Environ
             strParas = SysDB.Get_STRING_PARA(PARA_TYPE.ENVIRONMENTAL)
             ' Columns 2 and 3 of the selected row must hold values CDate can parse, otherwise this
             ' throws. They key the lookup.
             tmpENV = DataDB.Get_Environmental(CDate(DataGrid5.Item(intRow, 2)), CDate(DataGrid5.Item(intRow, 3)), strParas)
             'Update Entered items
-            fEditt.Update_EnvData(tmpENV)
-            fEditt.Set_ACTIVEWHALE(Me)
+            fEdit.Update_EnvData(tmpENV)
+            fEdit.Set_ACTIVEWHALE(Me)
         End If
 
     End Sub
@@ -243,7 +243,7 @@ Partial Public Class WhaleTrack
         With DataDB
             ' Each Now/UtcNow is a separate clock read. The ToLongTimeString round trip keeps
             ' whole seconds only, so fractions are dropped.
-            .Add_Environmental(CDate(Date.UtcNow.Date), CType(Date.UtcNow.ToLongTimeString, DateTime), CDate(Date.Now.Date), CType(Date.Now.ToLongTimeString, DateTime), CSng(strHSAngle), CSng(strVSAngle), strGlare, TextBox11.Text, TextBox9.Text, TextBox16.Text, CSng(strCC), CSng(strBeaufort), CSng(strWind), TextBox20.Text, CSng(strSwell), TextBox18.Text, CSng(strTemp), CSng(strPress), GetParmArray)
+            .Add_Environmental(Date.UtcNow.Date, CType(Date.UtcNow.ToLongTimeString, DateTime), Date.Now.Date, CType(Date.Now.ToLongTimeString, DateTime), CSng(strHSAngle), CSng(strVSAngle), strGlare, TextBox11.Text, TextBox9.Text, TextBox16.Text, CSng(strCC), CSng(strBeaufort), CSng(strWind), TextBox20.Text, CSng(strSwell), TextBox18.Text, CSng(strTemp), CSng(strPress), GetParmArray)
             tmpENV.UTCDate = Date.UtcNow.Date
             tmpENV.UTCTime = CType(Date.UtcNow.ToLongTimeString, DateTime)
             tmpENV.LocalDate = Date.Now.Date
@@ -384,10 +384,10 @@ Partial Public Class WhaleTrack
         If CheckBox5.Checked = True Then
             CheckBox5.Text = "ON"
             ' Every change of Checked logs a row, including changes made from code.
-            DataDB.ADD_Effort_Status(CDate(Date.UtcNow.Date), CType(Date.UtcNow.ToLongTimeString, DateTime), Today, TimeOfDay, "ON EFFORT")
+            DataDB.ADD_Effort_Status(Date.UtcNow.Date, CType(Date.UtcNow.ToLongTimeString, DateTime), Today, TimeOfDay, "ON EFFORT")
         Else
             CheckBox5.Text = "OFF"
-            DataDB.ADD_Effort_Status(CDate(Date.UtcNow.Date), CType(Date.UtcNow.ToLongTimeString, DateTime), Today, TimeOfDay, "OFF EFFORT")
+            DataDB.ADD_Effort_Status(Date.UtcNow.Date, CType(Date.UtcNow.ToLongTimeString, DateTime), Today, TimeOfDay, "OFF EFFORT")
         End If
         ' Refresh to today's effort rows so the new status appears at once.
         DataGrid4.DataSource = DataDB.Effort_Table(Today)
@@ -430,7 +430,7 @@ Partial Public Class WhaleTrack
             ' Runs only with a numeric sighting ID and a non-blank ComboBox8. It fills min, best
             ' and max group size from the last visual record of today.
             If IsNumeric(strSightID) And Not ComboBox8.Text = "" Then
-                VisualData = DataDB.Get_Visual_Last(Today.ToLongDateString, CStr(ComboBox8.Text), CSng(strSightID))
+                VisualData = DataDB.Get_Visual_Last(Today.ToLongDateString, ComboBox8.Text, CSng(strSightID))
 
                 TextBox41.Text = CStr(VisualData.GroupSizeMin)
                 TextBox40.Text = CStr(VisualData.GroupSizeBest)
@@ -477,10 +477,7 @@ Partial Public Class WhaleTrack
     End Sub
 
     Private Sub ComboBox4_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox4.SelectedIndexChanged
-        Dim SDist As Single
-        SDist = SysDB.Get_SINGLE_PARA(PARA_TYPE.VISUAL_AID, ComboBox4.Text)
-        '
-        Label63.Text = "Conv Factor: " & Format(SDist, "0.0000") & " °/ret."
+        Label63.Text = "Conv Factor: " & Format(SysDB.Get_SINGLE_PARA(PARA_TYPE.VISUAL_AID, ComboBox4.Text), "0.0000") & " °/ret."
         ' Recompute the entries that depend on the new conversion factor.
         TextBox38_TextChanged_1(sender, e)
     End Sub

@@ -31,7 +31,7 @@ Partial Public Class WhaleTrack
         Dim PSB As String
         Dim AcoColor As Color
         Dim Lat1 As Double
-        Dim Longg1 As Double
+        Dim Long1 As Double
         Dim Lat2 As Double
         Dim Long2 As Double
         Dim AcoHand As Long
@@ -94,7 +94,7 @@ Partial Public Class WhaleTrack
     End Sub
 
     Private Sub MenuItem110_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem110.Click
-        tpt = True
+        ToggleTrack = True
     End Sub
 
     Private Sub MenuItem111_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem111.Click

@@ -95,7 +95,7 @@ Partial Public Class WhaleTrack
 
                     '-----------------------
                     ' CALCULATE DESTINATION - (USING 'BearTo' Calculated, above, from  'CurHead'
-                    BearTo = CurHeadd + CDbl(TextBox37.Text)
+                    BearTo = CurHead + CDbl(TextBox37.Text)
 
                     If BearTo >= 360.0# Then
                         BearTo = BearTo - 360.0#
@@ -283,14 +283,14 @@ Partial Public Class WhaleTrack
         X = DataGrid3.CurrentRowIndex
 
         If X >= 0 Then
-            Dim Edit_Visuall As New Edit_Visual()
+            Dim Edit_VisualForm As New Edit_Visual()
             Dim Visual_Data_SINGLE As DataDBB.Visual_Dataa
             '**********************************************
             ' GET VISUAL INFO
             Visual_Data_SINGLE = DataDB.Get_VisualData(CDate(DataGrid3.Item(X, 0)), CDate(DataGrid3.Item(X, 1)), CStr(DataGrid3.Item(X, 3)), CSng(DataGrid3.Item(X, 2)))
 
-            Edit_Visuall.Update_VisualData(Visual_Data_SINGLE)
-            Edit_Visuall.Set_ACTIVEWHALE(Me)
+            Edit_VisualForm.Update_VisualData(Visual_Data_SINGLE)
+            Edit_VisualForm.Set_ACTIVEWHALE(Me)
 
         End If
     End Sub
@@ -511,9 +511,9 @@ Partial Public Class WhaleTrack
 
         V_Data.Species = ComboBox8.Text
 
-        V_Data.GroupSizeMin = CInt(GroupSize_Min)
-        V_Data.GroupSizeBest = CInt(GroupSize_Best)
-        V_Data.GroupSizeMax = CInt(GroupSize_Max)
+        V_Data.GroupSizeMin = GroupSize_Min
+        V_Data.GroupSizeBest = GroupSize_Best
+        V_Data.GroupSizeMax = GroupSize_Max
         V_Data.Behavior = ComboBox5.Text
         V_Data.Reticles = CSng(TextBox38.Text)
         V_Data.Bearing_Relative = CSng(TextBox37.Text)
@@ -600,7 +600,7 @@ Partial Public Class WhaleTrack
         Geo_Result = DataDB.Add_Sighting(inVData.Sighting_ID, inVData.UTCDate, inVData.UTCTime, inVData.LocalDate, inVData.LocalTime, inVData.Latitude_Vessel, inVData.Longitude_Vessel, inVData.Bearing_Vessel, _
                                                         inVData.Speed_Vessel, inVData.Status_Effort, inVData.ObserverName, inVData.ObserverLoc, inVData.EyeHeight, _
                                                         inVData.VisualAid, inVData.Conv_Factor, inVData.Species, inVData.Travel_Direction, inVData.GroupSizeMin, inVData.GroupSizeBest, _
-                                                        inVData.GroupSizeMax, inVData.Behavior, CSng(inVData.Reticles), CSng(inVData.Bearing_Relative), SysDB.Get_PREFS_BOOLEAN(SysDBB.PREFS_TYPE_BOOLEAN.REFRACTION), inVData.Temperature, inVData.Pressure)
+                                                        inVData.GroupSizeMax, inVData.Behavior, inVData.Reticles, inVData.Bearing_Relative, SysDB.Get_PREFS_BOOLEAN(SysDBB.PREFS_TYPE_BOOLEAN.REFRACTION), inVData.Temperature, inVData.Pressure)
 
         If IsNumeric(inVData.Travel_Direction) Then
             Cur_Bearing = inVData.Bearing_Vessel + CDbl(inVData.Travel_Direction)

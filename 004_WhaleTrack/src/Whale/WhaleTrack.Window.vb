@@ -72,7 +72,7 @@ Partial Public Class WhaleTrack
         If Not System.IO.File.Exists(APPPATH & "\BIN\SHIP_FILE.shp") Then Call NEW_SHIP_FILE()
         LastShipPoint.x = 0
         LastShipPoint.y = 0
-        Areaa = SysDB.Get_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.MAP_SCALE)
+        Area = SysDB.Get_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.MAP_SCALE)
 
         Update_EnvParameters()
 
@@ -169,7 +169,7 @@ ErrHandle:
         Dim EnvIntervalString As String
 
         On Error GoTo ErrHandle
-        Areaa = SysDB.Get_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.MAP_SCALE)
+        Area = SysDB.Get_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.MAP_SCALE)
 
         Update_EnvParameters()
 
@@ -295,7 +295,7 @@ TheError:
     End Sub
 
     Protected Overrides Sub OnMouseWheel(ByVal e As System.Windows.Forms.MouseEventArgs)
-        Dim distKM As Double
+        Dim distNM As Double
 
         If AxMap1.Focused Then
             ' A zero delta leaves the zoom unchanged.
@@ -312,9 +312,9 @@ TheError:
                 ' Scale is the north-south span of the visible extent in nautical miles (minutes
                 ' of latitude, as the moving map reads it), measured along the east edge from top
                 ' to bottom. If the view spans 0.5° of latitude, that is about 30 nmi.
-                distKM = Geo_Dist_Between(CType(MapExtents.xMax, Double), CType(MapExtents.yMax, Double), CType(MapExtents.xMax, Double), CType(MapExtents.yMin, Double), "nmi")
-                SysDB.Edit_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.MAP_SCALE, CType(distKM, Single))
-                Areaa = CType(distKM, Single)
+                distNM = Geo_Dist_Between(MapExtents.xMax, MapExtents.yMax, MapExtents.xMax, MapExtents.yMin, "nmi")
+                SysDB.Edit_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.MAP_SCALE, CType(distNM, Single))
+                Area = CType(distNM, Single)
             End If
         End If
     End Sub
@@ -437,13 +437,13 @@ ErrHandle:
         IDPoint = True
     End Sub
     Private Sub AxMap1_SelectBoxFinal(ByVal sender As Object, ByVal e As AxMapWinGIS._DMapEvents_SelectBoxFinalEvent) Handles AxMap1.SelectBoxFinal
-        Dim distKM As Double
+        Dim distNM As Double
         If AxMap1.CursorMode = MapWinGIS.tkCursorMode.cmZoomIn Or AxMap1.CursorMode = MapWinGIS.tkCursorMode.cmZoomOut Then
             Dim MapExtents As MapWinGIS.Extents
             MapExtents = AxMap1.Extents()
-            distKM = Geo_Dist_Between(CType(MapExtents.xMax, Double), CType(MapExtents.yMax, Double), CType(MapExtents.xMax, Double), CType(MapExtents.yMin, Double), "nmi")
-            SysDB.Edit_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.MAP_SCALE, CType(distKM, Single))
-            Areaa = CType(distKM, Single)
+            distNM = Geo_Dist_Between(MapExtents.xMax, MapExtents.yMax, MapExtents.xMax, MapExtents.yMin, "nmi")
+            SysDB.Edit_PREFS_SINGLE(SysDBB.PREFS_TYPE_SINGLE.MAP_SCALE, CType(distNM, Single))
+            Area = CType(distNM, Single)
         End If
     End Sub
 
@@ -486,7 +486,7 @@ ErrHandle:
                     newEstimatePos.BearingTOShip = Bearing
                     newEstimatePos.Ship_Distance = DistKM
                     If GpsReceiver.IsFixObtained Then
-                        newEstimatePos.Ship_Heading = CurHeadd
+                        newEstimatePos.Ship_Heading = CurHead
                         newEstimatePos.Ship_Latitude = GpsReceiver.Position.Latitude.DecimalDegrees
                         newEstimatePos.Ship_Longitude = GpsReceiver.Position.Longitude.DecimalDegrees
                         newEstimatePos.Ship_Speed = GpsReceiver.Speed.ToKilometersPerHour.Value
@@ -500,7 +500,7 @@ ErrHandle:
                     ' Saved to the database first, then drawn, then sent to the networked
                     ' stations, then the visual table is refreshed.
                     DataDB.ADD_ESTIMATED_POSITIONS(newEstimatePos)
-                    Add_Estimated_Point(CType(newEstimatePos.Latitude, Double), CType(newEstimatePos.Longitude, Double))
+                    Add_Estimated_Point(newEstimatePos.Latitude, newEstimatePos.Longitude)
                     'update
                     SClient.Send_EstPos_To_Clients(newEstimatePos)
                     UPDATE_VTABLE()

@@ -500,7 +500,7 @@ Partial Public Class WhaleTrack
     Friend WithEvents ColorDialog1 As System.Windows.Forms.ColorDialog
     Friend WithEvents MenuItem64 As System.Windows.Forms.MenuItem
     Friend WithEvents Label89 As System.Windows.Forms.Label
-    Friend WithEvents ContactColorr As System.Windows.Forms.ContextMenu
+    Friend WithEvents ContactColor As System.Windows.Forms.ContextMenu
     Friend WithEvents MenuItem65 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem63 As System.Windows.Forms.MenuItem
 
@@ -512,7 +512,7 @@ Partial Public Class WhaleTrack
     Private MapPoint As Thread
     Private DrawShip As Thread
     Private AvgHead As Thread
-    Private Areaa As Single
+    Private Area As Single
     Private strBeaufort As String
     Private strCC As String
     Private strGlare As String
@@ -564,8 +564,8 @@ Partial Public Class WhaleTrack
     ''' to a signed Integer can overflow when that bit is on.
     ''' </summary>
     Private MapBackColor As UInteger
-    Private CurHeadd As Double
-    Private TmpHEADD As Double
+    Private CurHead As Double
+    Private TmpHead As Double
     Private AcousticLines As Boolean
     Private PTSize As Integer
     Private CInf As ContactInfo5

@@ -178,7 +178,7 @@ Partial Public Class DataDBB
         Refract = SysDB.Get_PREFS_BOOLEAN(SysDBB.PREFS_TYPE_BOOLEAN.REFRACTION)
         ' This record is declared once, outside the loop. Every field is overwritten for each
         ' accepted row, so no value from an earlier row reaches Add_Sighting.
-        Dim visualRecord As Visual_Dataa = Nothing
+        Dim visualRecord As Visual_Data = Nothing
         If aRec.RecordCount <> 0 Then
             aRec.MoveFirst()
             While aRec.EOF = False

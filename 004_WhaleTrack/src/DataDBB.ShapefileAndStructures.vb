@@ -349,7 +349,7 @@ Partial Public Class DataDBB
     ''' <summary>
     ''' A visual sighting together with the vessel state recorded at that moment.
     ''' </summary>
-    Public Structure Visual_Dataa
+    Public Structure Visual_Data
         Dim UTCDate As Date
         Dim UTCTime As Date
         Dim LocalDate As Date

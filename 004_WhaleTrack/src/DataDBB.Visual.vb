@@ -8,7 +8,7 @@ Partial Public Class DataDBB
     ''' several rows match, it warns and reads the first. If none match, it warns and the returned
     ''' fields keep their default values.
     ''' </summary>
-    Public Function Get_VisualData(ByVal inLocalDate As Date, ByVal inLocalTime As Date, ByVal inSpecies As String, ByVal inSightingID As Single) As Visual_Dataa
+    Public Function Get_VisualData(ByVal inLocalDate As Date, ByVal inLocalTime As Date, ByVal inSpecies As String, ByVal inSightingID As Single) As Visual_Data
         Dim rs As New ADODB.Recordset
         Dim X As String
         ' The # delimiters mark a date literal in the query, which Jet reads month first, so the
@@ -65,7 +65,7 @@ Partial Public Class DataDBB
     ''' leaves that filter out. With no filters, the whole table comes back, ordered by date and
     ''' time.
     ''' </summary>
-    Public Function Get_VisualData_ALL(Optional ByVal inLocalDate As String = "", Optional ByVal inSpecies As String = "", Optional ByVal inSightingID As Single = -999) As Visual_Dataa()
+    Public Function Get_VisualData_ALL(Optional ByVal inLocalDate As String = "", Optional ByVal inSpecies As String = "", Optional ByVal inSightingID As Single = -999) As Visual_Data()
         Dim rs As New ADODB.Recordset
         Dim X As String
         Dim SQL, Q1, Q2 As String
@@ -112,7 +112,7 @@ Partial Public Class DataDBB
             ' The array is sized from RecordCount, which needs the static cursor opened above.
             ReDim Get_VisualData_ALL(rs.RecordCount - 1)
             ' Get_VisualData_ALL(n) would be a recursive call here; VisRows is the same array.
-            Dim VisRows As Visual_Dataa() = Get_VisualData_ALL
+            Dim VisRows As Visual_Data() = Get_VisualData_ALL
             rs.MoveFirst()
             Do While Not rs.EOF
                 VisRows(n).UTCDate = rs.Fields("UTC_DATE").Value
@@ -156,7 +156,7 @@ Partial Public Class DataDBB
     ''' sighting ID, at any time of day. With On Error Resume Next, a failing step is passed over
     ''' without raising. An unparsable date then leaves the result at its defaults.
     ''' </summary>
-    Public Function Get_Visual_Last(ByVal inLocalDate As String, ByVal inSpecies As String, ByVal inSightingID As Single) As Visual_Dataa
+    Public Function Get_Visual_Last(ByVal inLocalDate As String, ByVal inSpecies As String, ByVal inSightingID As Single) As Visual_Data
         Dim rs As New ADODB.Recordset
         On Error Resume Next
         rs.Open("SELECT ALL * FROM VISUAL WHERE LOCAL_DATE = #" & Format(CDate(inLocalDate), "MM\/dd\/yyyy") & "# And SPECIES = '" & Replace(inSpecies, "'", "''") & "' And SIGHTING_ID = " & inSightingID & " ORDER BY LOCAL_TIME", DATADB, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
@@ -201,7 +201,7 @@ Partial Public Class DataDBB
 	''' bearing and position are always recomputed here. The values of those fields in inNewData are
 	''' never stored.
 	''' </summary>
-	Public Sub Edit_Visual_Data(ByVal inOldData As Visual_Dataa, ByVal inNewData As Visual_Dataa, ByVal inRefraction As Boolean)
+	Public Sub Edit_Visual_Data(ByVal inOldData As Visual_Data, ByVal inNewData As Visual_Data, ByVal inRefraction As Boolean)
 		Dim rs As New ADODB.Recordset
 		Dim X As String
 		Dim Azimuth As Double

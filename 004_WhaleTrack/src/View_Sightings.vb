@@ -142,7 +142,7 @@ L0:
         Dim Histo, Line As Boolean
         Dim PlotColor As System.Drawing.Color
         Dim BGRCOLOR As UInt32
-        Dim TRDS() As DataDBB.Visual_Dataa
+        Dim TRDS() As DataDBB.Visual_Data
         Dim ACTVS() As DataDBB.ACOUST_PARAM
         Dim lat1, lat2, long1, long2 As Double
         Dim ACTVS2() As DataDBB.ACOUST_PARAM

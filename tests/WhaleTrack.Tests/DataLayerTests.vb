@@ -242,7 +242,7 @@ Public Class DataLayerTests
                    For i As Integer = 1 To 2
                        db.Add_Sighting(i, D, #8:03:00 AM#, D, DateAdd("n", i, #10:00:00 AM#), 10.0, -20.0, 30.0, 12.0, True, "Obs", "Bridge", 10.0F, "Binoculars", 0.1F, "Sperm Whales", "N", 1, 2, 3, "Travel", 1.0F, 60.0F, False, 20.0F, 1000.0F)
                    Next
-                   Dim all() As DataDBB.Visual_Dataa = db.Get_VisualData_ALL()
+                   Dim all() As DataDBB.Visual_Data = db.Get_VisualData_ALL()
                    Assert.Equal({1.0F, 2.0F}, all.Select(Function(v) v.Sighting_ID).ToArray())
                    Assert.True(all(1).Status_Effort)
                    Assert.Equal(#10:02:00 AM#.TimeOfDay, all(1).LocalTime.TimeOfDay)

@@ -267,7 +267,7 @@ Public Class NetworkTests
         Try
             Station(47030, Sub(f)
                                Using c As TcpClient = AcceptPeer(f, peer)
-                                   Dim v As DataDBB.Visual_Dataa
+                                   Dim v As DataDBB.Visual_Data
                                    v.Species = "Fin Whale"
                                    f.SClient.Send_Visual_To_Clients(v)
                                    ShowTab(f.Button1)
@@ -324,7 +324,7 @@ Public Class NetworkTests
                                                    Send(other, Receive(link))
                                                    Return UiHelper.WaitFor(arrived)
                                                End Function
-                                   Dim v As DataDBB.Visual_Dataa
+                                   Dim v As DataDBB.Visual_Data
                                    v.LocalDate = Today : v.LocalTime = at : v.Sighting_ID = 7 : v.Species = "Fin Whale"
                                    v.Latitude_Vessel = 47.5 : v.Longitude_Vessel = -52.7 : v.Bearing_Vessel = 90 : v.GroupSizeBest = 3
                                    f.SClient.Send_Visual_To_Clients(v)

@@ -3,8 +3,8 @@ Option Explicit On
 Namespace Whale
 Public Class Editt_Visuall
     Inherits System.Windows.Forms.Form
-    Dim OldData As DataDBB.Visual_Dataa
-    Dim NewData As DataDBB.Visual_Dataa
+    Dim OldData As DataDBB.Visual_Data
+    Dim NewData As DataDBB.Visual_Data
     Dim strText1, strText2, strText3, strRet, strBear, strSightID As String
     Public WT_II As WhaleTrack
     Private VDat As View_Data
@@ -140,7 +140,7 @@ Public Class Editt_Visuall
     ''' Fills the lists before the texts are set. Call this with the record to edit before the user
     ''' presses Edit.
     ''' </summary>
-    Sub Update_VisualData(ByVal inVisualData As DataDBB.Visual_Dataa)
+    Sub Update_VisualData(ByVal inVisualData As DataDBB.Visual_Data)
 
         SYSMOD.SysDB.ListCombo_PARAMETERS(SysDBB.PARA_TYPE.SPECIES, ComboBox8)
         SYSMOD.SysDB.ListCombo_PARAMETERS(SysDBB.PARA_TYPE.BEHAVIORS, ComboBox5)

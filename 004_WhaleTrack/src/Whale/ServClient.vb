@@ -50,7 +50,7 @@ Public Class ServClient
     ''' </summary>
     Private NewBearr As Boolean = True 'if False is NewPosition
     Private ACData As DataDBB.ACOUST_PARAM
-    Private VDataa As DataDBB.Visual_Dataa
+    Private VDataa As DataDBB.Visual_Data
     Private ESTTPos As DataDBB.EstPos
     Private CommentData As DataDBB.Comment_Data
     Private EffortData As DataDBB.Effort_Data
@@ -641,7 +641,7 @@ skip:
                     ' Field order matches Send_Visual_To_Clients: 1-4 dates and times, 5 sighting
                     ' id, through 25 pressure.
                     If UBound(strlist) >= 25 Then
-                        Dim tVisual As DataDBB.Visual_Dataa
+                        Dim tVisual As DataDBB.Visual_Data
                         ' A field that IsDate rejects leaves the default Date.
                         If IsDate(strlist(1)) Then tVisual.UTCDate = CDate(strlist(1))
                         If IsDate(strlist(2)) Then tVisual.UTCTime = CDate(strlist(2))
@@ -954,7 +954,7 @@ skip:
         AddToLog(inIPName & "> " & inChat)
     End Function
 
-    Public Function Send_Visual_To_Clients(ByVal inVisual As DataDBB.Visual_Dataa)
+    Public Function Send_Visual_To_Clients(ByVal inVisual As DataDBB.Visual_Data)
         Dim tcr As String = vbCrLf
         '<type>,uDate,uTime,lDate, lTime, sightingID, Lat, Long, bearing, speed, status, name, loc, 
         'height, aid, CF, species, travel, 

@@ -239,7 +239,7 @@ Public Class View_Data
         If CurrRow < 0 Then Exit Sub
         Dim EDITTER As Editt_Visuall
         EDITTER = New Editt_Visuall
-        Dim FIND_Data As DataDBB.Visual_Dataa
+        Dim FIND_Data As DataDBB.Visual_Data
         ' The visual grid lays out columns differently from the others: date and time are in 0 and
         ' 1, column 3 is passed as a string and column 2 as a single.
         FIND_Data = SYSMOD.DataDB.Get_VisualData(CDate(DataGrid2.Item(CurrRow, 0)), CDate(DataGrid2.Item(CurrRow, 1)), CStr(DataGrid2.Item(CurrRow, 3)), CSng(DataGrid2.Item(CurrRow, 2)))

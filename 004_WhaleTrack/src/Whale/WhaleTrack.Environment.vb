@@ -421,7 +421,7 @@ Partial Public Class WhaleTrack
     End Sub
 
     Private Sub TextBox36_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox36.TextChanged
-        Dim VisualData As Visual_Dataa
+        Dim VisualData As Visual_Data
         With sender
             If Not IsNumeric(.Text) And Not .Text = "" Then
                 .Text = strSightID
@@ -444,7 +444,7 @@ Partial Public Class WhaleTrack
     ''' twice. Each run overwrites the same three boxes.
     ''' </summary>
     Private Sub ComboBox8_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox8.TextChanged, ComboBox8.SelectedIndexChanged
-        Dim VisualData As Visual_Dataa
+        Dim VisualData As Visual_Data
         If IsNumeric(strSightID) And Not ComboBox8.Text = "" Then
             VisualData = DataDB.Get_Visual_Last(CStr(Today), ComboBox8.Text, CSng(strSightID))
 

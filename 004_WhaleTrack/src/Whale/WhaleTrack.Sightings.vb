@@ -284,7 +284,7 @@ Partial Public Class WhaleTrack
 
         If X >= 0 Then
             Dim Edit_Visuall As New Editt_Visuall()
-            Dim Visual_Data_SINGLE As DataDBB.Visual_Dataa
+            Dim Visual_Data_SINGLE As DataDBB.Visual_Data
             '**********************************************
             ' GET VISUAL INFO
             Visual_Data_SINGLE = DataDB.Get_VisualData(CDate(DataGrid3.Item(X, 0)), CDate(DataGrid3.Item(X, 1)), CStr(DataGrid3.Item(X, 3)), CSng(DataGrid3.Item(X, 2)))
@@ -309,7 +309,7 @@ Partial Public Class WhaleTrack
         Dim Cur_Bearing As Double = -999
         '*****************************************************
         ' Need to Get ALL DayCusps!
-        Dim V_Data() As DataDBB.Visual_Dataa = DataDB.Get_VisualData_ALL(Today, "", -999)
+        Dim V_Data() As DataDBB.Visual_Data = DataDB.Get_VisualData_ALL(Today, "", -999)
 
         Dim X As Integer
         For X = 0 To UBound(V_Data)
@@ -390,7 +390,7 @@ Partial Public Class WhaleTrack
         Dim GroupSize_Min As Integer
         Dim GroupSize_Best As Integer
         Dim GroupSize_Max As Integer
-        Dim V_Data As DataDBB.Visual_Dataa
+        Dim V_Data As DataDBB.Visual_Data
 
         Dim SightingTime As Date
         Dim LatVesselPos As Double
@@ -590,7 +590,7 @@ Partial Public Class WhaleTrack
 
 
     End Sub
-    Public Function Add_Incoming_VisualData(ByVal inVData As DataDBB.Visual_Dataa)
+    Public Function Add_Incoming_VisualData(ByVal inVData As DataDBB.Visual_Data)
 
         Dim Geo_Result As DataDBB.GeoRtn
 

@@ -4,7 +4,7 @@ Imports System.IO
 Imports WhaleTrack.DataDBB
 
 ''' <summary>
-''' Excel export (J53, DataDBB.Export_Data_Excel) and import (J52, XLS_TABLESS and the
+''' Excel export (J53, DataDBB.Export_Data_Excel) and import (J52, XLS_TABLES and the
 ''' DataDBB.Import_*_Excel routines), as the menus call them, on a settings file and a data file in
 ''' a temp folder opened as SYSMOD's SysDB and DataDB. Workbooks are read back through the Excel
 ''' driver connection the imports use.
@@ -58,7 +58,7 @@ Public Class ExcelTests
         End Try
     End Sub
 
-    ''' <summary>The sheets of a workbook as XLS_TABLESS lists them.</summary>
+    ''' <summary>The sheets of a workbook as XLS_TABLES lists them.</summary>
     Private Shared Function SheetNames(ByVal file As String) As List(Of String)
         Dim cn As New ADODB.Connection
         Dim names As New List(Of String)
@@ -95,11 +95,11 @@ Public Class ExcelTests
         Return lines
     End Function
 
-    ''' <summary>The import as the menu starts it (or the menu item given): XLS_TABLESS lists the sheets, and name is picked.</summary>
-    Private Shared Sub ImportSheet(ByVal file As String, ByVal kind As XLS_TABLESS.DType, ByVal name As String, Optional ByVal menu As MenuItem = Nothing)
+    ''' <summary>The import as the menu starts it (or the menu item given): XLS_TABLES lists the sheets, and name is picked.</summary>
+    Private Shared Sub ImportSheet(ByVal file As String, ByVal kind As XLS_TABLES.DType, ByVal name As String, Optional ByVal menu As MenuItem = Nothing)
         Dim t As New Timer With {.Interval = 50}
         AddHandler t.Tick, Sub()
-                               Dim f As XLS_TABLESS = Application.OpenForms.OfType(Of XLS_TABLESS)().FirstOrDefault()
+                               Dim f As XLS_TABLES = Application.OpenForms.OfType(Of XLS_TABLES)().FirstOrDefault()
                                If f Is Nothing OrElse Not f.Visible Then Return
                                t.Stop()
                                CType(f.Controls("ListBox1"), ListBox).SelectedItem = name
@@ -109,7 +109,7 @@ Public Class ExcelTests
         If menu IsNot Nothing Then
             menu.PerformClick()
         Else
-            Dim XLS As New XLS_TABLESS
+            Dim XLS As New XLS_TABLES
             XLS.Set_ExcelFile(file, kind)
         End If
         t.Dispose()
@@ -177,11 +177,11 @@ Public Class ExcelTests
 
     ''' <summary>Kinds whose export columns are the import's columns.</summary>
     <Theory>
-    <InlineData(ExportType.Comments, XLS_TABLESS.DType.Comments, "COMMENTS")>
-    <InlineData(ExportType.Effort, XLS_TABLESS.DType.Effort, "EFFORT")>
-    <InlineData(ExportType.Environmental, XLS_TABLESS.DType.Environmental, "ENVIRONMENTAL")>
-    <InlineData(ExportType.Acoustics, XLS_TABLESS.DType.Acoustics, "ACOUSTIC")>
-    Public Sub ExportThenImport_GivesTheSameRows(ByVal kind As ExportType, ByVal type As XLS_TABLESS.DType, ByVal name As String)
+    <InlineData(ExportType.Comments, XLS_TABLES.DType.Comments, "COMMENTS")>
+    <InlineData(ExportType.Effort, XLS_TABLES.DType.Effort, "EFFORT")>
+    <InlineData(ExportType.Environmental, XLS_TABLES.DType.Environmental, "ENVIRONMENTAL")>
+    <InlineData(ExportType.Acoustics, XLS_TABLES.DType.Acoustics, "ACOUSTIC")>
+    Public Sub ExportThenImport_GivesTheSameRows(ByVal kind As ExportType, ByVal type As XLS_TABLES.DType, ByVal name As String)
         InTemp(Sub(dir)
                    Seed()
                    Dim a As String = Path.Combine(dir, "a.xls"), b As String = Path.Combine(dir, "b.xls")
@@ -199,27 +199,27 @@ Public Class ExcelTests
     ''' date (ship log rows start with the leg ID, so their dates start at column 2).
     ''' </summary>
     <Theory>
-    <InlineData(XLS_TABLESS.DType.Comments, "COMMENTS")>
-    <InlineData(XLS_TABLESS.DType.Effort, "EFFORT")>
-    <InlineData(XLS_TABLESS.DType.Ship_Log, "SHIP_LOG")>
-    <InlineData(XLS_TABLESS.DType.Environmental, "ENVIRONMENTAL")>
-    <InlineData(XLS_TABLESS.DType.Visual, "VISUAL")>
-    <InlineData(XLS_TABLESS.DType.Acoustics, "ACOUSTICS")>
-    Public Sub ImportSheet_AddsGoodRows_AndCountsFailedOnes(ByVal type As XLS_TABLESS.DType, ByVal table As String)
+    <InlineData(XLS_TABLES.DType.Comments, "COMMENTS")>
+    <InlineData(XLS_TABLES.DType.Effort, "EFFORT")>
+    <InlineData(XLS_TABLES.DType.Ship_Log, "SHIP_LOG")>
+    <InlineData(XLS_TABLES.DType.Environmental, "ENVIRONMENTAL")>
+    <InlineData(XLS_TABLES.DType.Visual, "VISUAL")>
+    <InlineData(XLS_TABLES.DType.Acoustics, "ACOUSTICS")>
+    Public Sub ImportSheet_AddsGoodRows_AndCountsFailedOnes(ByVal type As XLS_TABLES.DType, ByVal table As String)
         Dim tail As Object()
         Select Case type
-            Case XLS_TABLESS.DType.Ship_Log
+            Case XLS_TABLES.DType.Ship_Log
                 tail = {10.5, -20.25, 12, 90}
-            Case XLS_TABLESS.DType.Environmental
+            Case XLS_TABLES.DType.Environmental
                 tail = {3, "Good", "Clear", "Blue", 50, "None", 10, 20, 15, "N", 1, "S", 15, 1010}
-            Case XLS_TABLESS.DType.Visual
+            Case XLS_TABLES.DType.Visual
                 tail = {"True", "Humpback", 4, "Feeding", 1, 2, 3, "N", "Obs", "Bridge", "Binoculars", 0.1, 10, 1, 60, 20, 1000, 10, -20, 12, 30}
-            Case XLS_TABLESS.DType.Acoustics
+            Case XLS_TABLES.DType.Acoustics
                 tail = {"Sperm", "7", 10.1, -20.1, 10.2, -20.2, 45, 2, 10, -20, 30, 10, -20, 30, "rec.wav", 1, 2, 3, 100, 2000, 1500, "Ishmael", "tag", "Both"}
             Case Else
                 tail = {"note"}
         End Select
-        Dim lead As Object() = If(type = XLS_TABLESS.DType.Ship_Log, {CObj(3)}, {})
+        Dim lead As Object() = If(type = XLS_TABLES.DType.Ship_Log, {CObj(3)}, {})
         Dim good As Object() = lead.Concat({D, #8:00:00 AM#, D, #10:00:00 AM#}).Concat(tail).ToArray()
         Dim bad As Object() = CType(good.Clone(), Object())
         bad(lead.Length) = "not a date"
@@ -241,7 +241,7 @@ Public Class ExcelTests
                                        SYSMOD.DataDB.Export_Data_Excel(file, ExportType.Comments)
                                        For Each answer As String In {file, Nothing}
                                            UiHelper.Answer(answer)
-                                           ImportSheet(file, XLS_TABLESS.DType.Comments, "COMMENTS", f.MenuItem77)
+                                           ImportSheet(file, XLS_TABLES.DType.Comments, "COMMENTS", f.MenuItem77)
                                        Next
                                        Assert.Equal(2, RowCount("COMMENTS"))
                                    End Sub)
@@ -257,7 +257,7 @@ Public Class ExcelTests
                    SYSMOD.DataDB.Export_Data_Excel(file, ExportType.Environmental)
                    Assert.EndsWith("|ATM_PRESSURE|SEA_STATE|", Sheet(file, "ENVIRONMENTAL")(0))
                    NewDataFile(Path.Combine(dir, "empty.mdb"))
-                   ImportSheet(file, XLS_TABLESS.DType.Environmental, "ENVIRONMENTAL")
+                   ImportSheet(file, XLS_TABLES.DType.Environmental, "ENVIRONMENTAL")
                    Dim rs As New ADODB.Recordset
                    rs.Open("SELECT * FROM ENVIRONMENTAL", SYSMOD.DataDB.DATADB, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
                    Assert.Equal("calm", rs.Fields("SEA_STATE").Value)

@@ -353,14 +353,14 @@ Partial Public Class WhaleTrack
     ''' table is filled, not the filter caption.
     ''' </summary>
     Private Sub MenuItem77_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem77.Click
-        Dim XLS As New XLS_TABLESS
+        Dim XLS As New XLS_TABLES
 
         OpenFileDialog1.Filter = "Comment Excel File (*.xls)|*.xls"
         If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         ' An import starts only for a name that exists on disk; otherwise a message is shown.
         If OpenFileDialog1.FileName <> Nothing Then
             If File.Exists(OpenFileDialog1.FileName) = True Then
-                XLS.Set_ExcelFile(OpenFileDialog1.FileName, XLS_TABLESS.DType.Comments)
+                XLS.Set_ExcelFile(OpenFileDialog1.FileName, XLS_TABLES.DType.Comments)
             Else
                 MsgBox("Unable to find file!")
             End If
@@ -368,13 +368,13 @@ Partial Public Class WhaleTrack
 
     End Sub
     Private Sub MenuItem86_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem86.Click
-        Dim XLS As New XLS_TABLESS
+        Dim XLS As New XLS_TABLES
 
         OpenFileDialog1.Filter = "Effort Excel File (*.xls)|*.xls"
         If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         If OpenFileDialog1.FileName <> Nothing Then
             If File.Exists(OpenFileDialog1.FileName) = True Then
-                XLS.Set_ExcelFile(OpenFileDialog1.FileName, XLS_TABLESS.DType.Effort)
+                XLS.Set_ExcelFile(OpenFileDialog1.FileName, XLS_TABLES.DType.Effort)
             Else
                 MsgBox("Unable to find file!")
             End If
@@ -382,13 +382,13 @@ Partial Public Class WhaleTrack
 
     End Sub
     Private Sub MenuItem87_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem87.Click
-        Dim XLS As New XLS_TABLESS
+        Dim XLS As New XLS_TABLES
 
         OpenFileDialog1.Filter = "Ship Log Excel File (*.xls)|*.xls"
         If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         If OpenFileDialog1.FileName <> Nothing Then
             If File.Exists(OpenFileDialog1.FileName) = True Then
-                XLS.Set_ExcelFile(OpenFileDialog1.FileName, XLS_TABLESS.DType.Ship_Log)
+                XLS.Set_ExcelFile(OpenFileDialog1.FileName, XLS_TABLES.DType.Ship_Log)
             Else
                 MsgBox("Unable to find file!")
             End If
@@ -396,13 +396,13 @@ Partial Public Class WhaleTrack
 
     End Sub
     Private Sub MenuItem88_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem88.Click
-        Dim XLS As New XLS_TABLESS
+        Dim XLS As New XLS_TABLES
 
         OpenFileDialog1.Filter = "Ship Log Excel File (*.xls)|*.xls"
         If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         If OpenFileDialog1.FileName <> Nothing Then
             If File.Exists(OpenFileDialog1.FileName) = True Then
-                XLS.Set_ExcelFile(OpenFileDialog1.FileName, XLS_TABLESS.DType.Environmental)
+                XLS.Set_ExcelFile(OpenFileDialog1.FileName, XLS_TABLES.DType.Environmental)
             Else
                 MsgBox("Unable to find file!")
             End If
@@ -410,13 +410,13 @@ Partial Public Class WhaleTrack
 
     End Sub
     Private Sub MenuItem89_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem89.Click
-        Dim XLS As New XLS_TABLESS
+        Dim XLS As New XLS_TABLES
 
         OpenFileDialog1.Filter = "Visual Excel File (*.xls)|*.xls"
         If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         If OpenFileDialog1.FileName <> Nothing Then
             If File.Exists(OpenFileDialog1.FileName) = True Then
-                XLS.Set_ExcelFile(OpenFileDialog1.FileName, XLS_TABLESS.DType.Visual)
+                XLS.Set_ExcelFile(OpenFileDialog1.FileName, XLS_TABLES.DType.Visual)
             Else
                 MsgBox("Unable to find file!")
             End If
@@ -424,13 +424,13 @@ Partial Public Class WhaleTrack
 
     End Sub
     Private Sub MenuItem90_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem90.Click
-        Dim XLS As New XLS_TABLESS
+        Dim XLS As New XLS_TABLES
 
         OpenFileDialog1.Filter = "Visual Excel File (*.xls)|*.xls"
         If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         If OpenFileDialog1.FileName <> Nothing Then
             If File.Exists(OpenFileDialog1.FileName) = True Then
-                XLS.Set_ExcelFile(OpenFileDialog1.FileName, XLS_TABLESS.DType.Acoustics)
+                XLS.Set_ExcelFile(OpenFileDialog1.FileName, XLS_TABLES.DType.Acoustics)
             Else
                 MsgBox("Unable to find file!")
             End If

@@ -1,4 +1,4 @@
-Partial Public Class XLS_TABLESS
+Partial Public Class XLS_TABLES
     Inherits System.Windows.Forms.Form
 
     'Form overrides dispose to clean up the component list.
@@ -60,7 +60,7 @@ Partial Public Class XLS_TABLESS
         Me.Button2.TabIndex = 3
         Me.Button2.Text = "Cancel"
         '
-        'XLS_TABLESS
+        'XLS_TABLES
         '
         Me.AcceptButton = Me.Button1
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
@@ -73,7 +73,7 @@ Partial Public Class XLS_TABLESS
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.MaximizeBox = False
         Me.MinimizeBox = False
-        Me.Name = "XLS_TABLESS"
+        Me.Name = "XLS_TABLES"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.Text = "Import Excel Sheet"
         Me.ResumeLayout(False)

@@ -2,7 +2,7 @@
 ''' Excel import window: lists the sheets of a workbook, and the sheet picked is imported by the
 ''' DataDBB.Import_*_Excel routine of the data type given.
 ''' </summary>
-Partial Public Class XLS_TABLESS
+Partial Public Class XLS_TABLES
     ''' <summary>The kind of rows the workbook holds; it chooses the import routine.</summary>
     Public Enum DType
         Comments

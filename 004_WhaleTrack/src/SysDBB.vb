@@ -225,9 +225,9 @@ Partial Public Class SysDBB
     Return Replace(inText, "'", "''")
   End Function
 
-  Private Function GET_PARA_NAME(ByVal PARAMM As PARA_TYPE) As String
+  Private Function GET_PARA_NAME(ByVal PARAM As PARA_TYPE) As String
     Dim GET_PARA_NAMEVal As String
-    Select Case PARAMM
+    Select Case PARAM
       Case PARA_TYPE.SPECIES
         GET_PARA_NAMEVal = "SPECIES"
       Case PARA_TYPE.DIRECTION

@@ -378,7 +378,7 @@ err_handler:
         Dim PreviousPositionDate As Date
         ' This starts as a 10-second grace period. For log intervals of 10 seconds or less it
         ' becomes half the interval. CInt rounds halves to even, so a 5-second interval gives 2.
-        Dim SixMinutesSeconds As Integer = 10
+        Dim WindowSeconds As Integer = 10
 
         ' Sorting by leg, then date, then time puts the newest point of the highest leg last,
         ' which MoveLast relies on.
@@ -387,8 +387,8 @@ err_handler:
             DBSHIPRecords.MoveLast()
             CurrentDate = InDate
 
-            If inLogTimeSeconds <= SixMinutesSeconds Then
-                SixMinutesSeconds = CInt(inLogTimeSeconds / 2)
+            If inLogTimeSeconds <= WindowSeconds Then
+                WindowSeconds = CInt(inLogTimeSeconds / 2)
             End If
 
             ' Date and time are stored in separate fields, so they are joined into one string to
@@ -399,8 +399,8 @@ err_handler:
             ' The window is the log interval plus the grace. A 30-second interval gives 40
             ' seconds, so with the last point at 12:00:00 any InDate after 12:00:40 starts a new
             ' leg.
-            SixMinutesSeconds = inLogTimeSeconds + SixMinutesSeconds
-            PreviousPositionDate = CDate(TempDate).AddSeconds(SixMinutesSeconds)
+            WindowSeconds = inLogTimeSeconds + WindowSeconds
+            PreviousPositionDate = CDate(TempDate).AddSeconds(WindowSeconds)
 
             If PreviousPositionDate >= CurrentDate Then
                 Current_Leg_ID = CInt(DBSHIPRecords.Fields("LEG_ID").Value)

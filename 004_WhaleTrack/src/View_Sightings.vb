@@ -83,11 +83,11 @@ Public Class View_Sightings
                     tempmax = shpA.CellValue(ColorScheme, 0)
                     tempmin = shpA.CellValue(ColorScheme, 0)
                     For p = 0 To shpA.NumShapes - 1
-                        If shpA.CellValue(ColorScheme, p) < tempmax Then
-                            tempmax = shpA.CellValue(ColorScheme, p)
-                        End If
-                        If shpA.CellValue(ColorScheme, p) > tempmin Then
+                        If shpA.CellValue(ColorScheme, p) < tempmin Then
                             tempmin = shpA.CellValue(ColorScheme, p)
+                        End If
+                        If shpA.CellValue(ColorScheme, p) > tempmax Then
+                            tempmax = shpA.CellValue(ColorScheme, p)
                         End If
                     Next
                     With CScheme
@@ -103,8 +103,8 @@ Public Class View_Sightings
                     CBreak.StartColor = Convert.ToUInt32(System.Drawing.ColorTranslator.ToWin32(TempColor))
                     TempColor = Color.FromArgb(SysDB.GET_MAP_END_COLOR(MapList(n)))
                     CBreak.EndColor = Convert.ToUInt32(System.Drawing.ColorTranslator.ToWin32(TempColor))
-                    CBreak.StartValue = tempmax
-                    CBreak.EndValue = tempmin
+                    CBreak.StartValue = tempmin
+                    CBreak.EndValue = tempmax
                     CScheme.Add(CBreak)
                     AxMap1.ApplyLegendColors(CScheme)
 

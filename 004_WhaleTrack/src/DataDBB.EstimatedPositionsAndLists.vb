@@ -322,15 +322,15 @@ DoesDataFieldExistErr:
         If inDate <> "" And IsDate(inDate) Then
             strExt = " WHERE LOCAL_DATE = #" & Format(CDate(inDate), "MM\/dd\/yyyy") & "#"
         End If
-        Dim strDate As String
+        Dim strSql As String
         If strExt <> "" Then
             ' With a date filter, LOCAL_DATE is selected alongside SPECIES. Every row then shares
             ' the one date, so DISTINCT still yields one row per species.
-            strDate = "SELECT DISTINCT LOCAL_DATE, SPECIES FROM VISUAL" & strExt
+            strSql = "SELECT DISTINCT LOCAL_DATE, SPECIES FROM VISUAL" & strExt
         Else
-            strDate = "SELECT DISTINCT SPECIES FROM VISUAL"
+            strSql = "SELECT DISTINCT SPECIES FROM VISUAL"
         End If
-        TypeRecord.Open(strDate, DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
+        TypeRecord.Open(strSql, DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
         If TypeRecord.RecordCount <> 0 Then
             TypeRecord.MoveFirst()
             While Not TypeRecord.EOF
@@ -341,11 +341,11 @@ DoesDataFieldExistErr:
         TypeRecord.Close()
 
         If strExt <> "" Then
-            strDate = "SELECT DISTINCT LOCAL_DATE, CONTACT_TYPE FROM ACOUSTICS" & strExt
+            strSql = "SELECT DISTINCT LOCAL_DATE, CONTACT_TYPE FROM ACOUSTICS" & strExt
         Else
-            strDate = "SELECT DISTINCT CONTACT_TYPE FROM ACOUSTICS"
+            strSql = "SELECT DISTINCT CONTACT_TYPE FROM ACOUSTICS"
         End If
-        TypeRecord.Open(strDate, DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
+        TypeRecord.Open(strSql, DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
         If TypeRecord.RecordCount <> 0 Then
             TypeRecord.MoveFirst()
             While Not TypeRecord.EOF

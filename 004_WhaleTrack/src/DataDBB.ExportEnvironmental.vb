@@ -59,7 +59,7 @@ Partial Public Class DataDBB
             '----------------------------------------------------------------
             ' read data into the worksheet
             '-----------------------------------------------------------------
-            rs.Open("SELECT ALL * FROM ENVIRONMENTAL ORDER BY LOCAL_DATE, LOCAL_TIME", DATADB, 3, 3)
+            rs.Open("SELECT ALL * FROM ENVIRONMENTAL ORDER BY LOCAL_DATE, LOCAL_TIME", DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
             If rs.RecordCount Then
                 rs.MoveFirst()
                 ' Row 1 holds the header.

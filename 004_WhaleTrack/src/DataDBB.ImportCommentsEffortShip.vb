@@ -41,9 +41,8 @@ Partial Public Class DataDBB
       End If
     Else: sSQL = "SELECT DISTINCT SIGHTING_ID FROM VISUAL"
     End If
-    ' The static cursor (3) is what makes RecordCount a real count instead of -1. The lock type is
-    ' optimistic (3).
-    rs.Open(sSQL, DATADB, 3, 3)
+    ' The static cursor is what makes RecordCount a real count instead of -1.
+    rs.Open(sSQL, DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
       If rs.RecordCount <> 0 Then
         rs.MoveFirst()
         Do While rs.EOF = False
@@ -72,7 +71,7 @@ Partial Public Class DataDBB
       End If
       Else: sSQL = "SELECT DISTINCT CONTACT_ID FROM ACOUSTICS"
       End If
-      rs.Open(sSQL, DATADB, 3, 3)
+      rs.Open(sSQL, DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
       If rs.RecordCount <> 0 Then
         rs.MoveFirst()
         Do While rs.EOF = False

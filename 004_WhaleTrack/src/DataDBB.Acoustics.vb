@@ -135,32 +135,32 @@ ErrorHandler:
                 End If
 
                 .MoveFirst()
-                AcoustRecord.Fields("UTC_DATE").Value = CDate(inNewAcoustData.DateUTC)
+                AcoustRecord.Fields("UTC_DATE").Value = inNewAcoustData.DateUTC
                 ' Stored as "HH:mm:ss" text, so the date part and fractions of a second are
                 ' dropped. For example, 14:05:09.7 is stored as "14:05:09".
                 AcoustRecord.Fields("UTC_TIME").Value = Format(inNewAcoustData.TimeUTC, "HH:mm:ss")
-                AcoustRecord.Fields("LOCAL_DATE").Value = CDate(inNewAcoustData.DateNow)
+                AcoustRecord.Fields("LOCAL_DATE").Value = inNewAcoustData.DateNow
                 AcoustRecord.Fields("LOCAL_TIME").Value = Format(inNewAcoustData.TimeNow, "HH:mm:ss")
                 AcoustRecord.Fields("CONTACT_ID").Value = inNewAcoustData.ContactID
                 AcoustRecord.Fields("CONTACT_TYPE").Value = inNewAcoustData.ContactType
                 AcoustRecord.Fields("CALL_TYPE").Value = inNewAcoustData.CallType
-                AcoustRecord.Fields("CONTACT_PLATITUDE").Value = CDbl(inNewAcoustData.ContactPortLat)
-                AcoustRecord.Fields("CONTACT_PLONGITUDE").Value = CDbl(inNewAcoustData.ContactPortLong)
-                AcoustRecord.Fields("CONTACT_SLATITUDE").Value = CDbl(inNewAcoustData.ContactStarLat)
-                AcoustRecord.Fields("CONTACT_SLONGITUDE").Value = CDbl(inNewAcoustData.ContactStarLong)
-                AcoustRecord.Fields("CONTACT_BEARING").Value = CSng(inNewAcoustData.ContactBearing)
-                AcoustRecord.Fields("CONTACT_DISTANCE").Value = CSng(inNewAcoustData.ContactDistance)
-                AcoustRecord.Fields("ARRAY_LATITUDE").Value = CDbl(inNewAcoustData.ArrayLat)
-                AcoustRecord.Fields("ARRAY_LONGITUDE").Value = CDbl(inNewAcoustData.ArrayLong)
-                AcoustRecord.Fields("ARRAY_BEARING").Value = CDbl(inNewAcoustData.ArrayBearing)
-                AcoustRecord.Fields("SHIP_LATITUDE").Value = CDbl(inNewAcoustData.ShipLat)
-                AcoustRecord.Fields("SHIP_LONGITUDE").Value = CDbl(inNewAcoustData.ShipLong)
-                AcoustRecord.Fields("SHIP_BEARING").Value = CDbl(inNewAcoustData.ShipBear)
-                AcoustRecord.Fields("ARRAY_DEPTHM").Value = CDbl(inNewAcoustData.ArrayDepth)
-                AcoustRecord.Fields("PT_SIZE").Value = CInt(inNewAcoustData.PTSize)
-                AcoustRecord.Fields("TRACK").Value = CBool(inNewAcoustData.Track)
-                AcoustRecord.Fields("TRACK_PORT").Value = CBool(inNewAcoustData.TrackPort)
-                AcoustRecord.Fields("DRAW_COLOR").Value = CInt(inNewAcoustData.Color)
+                AcoustRecord.Fields("CONTACT_PLATITUDE").Value = inNewAcoustData.ContactPortLat
+                AcoustRecord.Fields("CONTACT_PLONGITUDE").Value = inNewAcoustData.ContactPortLong
+                AcoustRecord.Fields("CONTACT_SLATITUDE").Value = inNewAcoustData.ContactStarLat
+                AcoustRecord.Fields("CONTACT_SLONGITUDE").Value = inNewAcoustData.ContactStarLong
+                AcoustRecord.Fields("CONTACT_BEARING").Value = inNewAcoustData.ContactBearing
+                AcoustRecord.Fields("CONTACT_DISTANCE").Value = inNewAcoustData.ContactDistance
+                AcoustRecord.Fields("ARRAY_LATITUDE").Value = inNewAcoustData.ArrayLat
+                AcoustRecord.Fields("ARRAY_LONGITUDE").Value = inNewAcoustData.ArrayLong
+                AcoustRecord.Fields("ARRAY_BEARING").Value = inNewAcoustData.ArrayBearing
+                AcoustRecord.Fields("SHIP_LATITUDE").Value = inNewAcoustData.ShipLat
+                AcoustRecord.Fields("SHIP_LONGITUDE").Value = inNewAcoustData.ShipLong
+                AcoustRecord.Fields("SHIP_BEARING").Value = inNewAcoustData.ShipBear
+                AcoustRecord.Fields("ARRAY_DEPTHM").Value = inNewAcoustData.ArrayDepth
+                AcoustRecord.Fields("PT_SIZE").Value = inNewAcoustData.PTSize
+                AcoustRecord.Fields("TRACK").Value = inNewAcoustData.Track
+                AcoustRecord.Fields("TRACK_PORT").Value = inNewAcoustData.TrackPort
+                AcoustRecord.Fields("DRAW_COLOR").Value = inNewAcoustData.Color
                 ' VB compares a Nothing string as equal to "", so both tests are true for either.
                 ' An empty value skips the write and keeps the column's existing content rather
                 ' than clearing it.
@@ -168,22 +168,22 @@ ErrorHandler:
                 Else
                     AcoustRecord.Fields("RECORDING_FILE").Value = inNewAcoustData.RecordFile
                 End If
-                AcoustRecord.Fields("RECORDING_START").Value = CDbl(inNewAcoustData.RecordStart)
-                AcoustRecord.Fields("RECORDING_END").Value = CDbl(inNewAcoustData.RecordEnd)
+                AcoustRecord.Fields("RECORDING_START").Value = inNewAcoustData.RecordStart
+                AcoustRecord.Fields("RECORDING_END").Value = inNewAcoustData.RecordEnd
                 AcoustRecord.Fields("AMBIGUITY").Value = inNewAcoustData.Ambiquity
                 ' -999 skips the write, so the stored value is kept. The same rule holds for the
                 ' next three fields.
                 If inNewAcoustData.BearQuality <> -999 Then
-                    AcoustRecord.Fields("BEARING_QUALITY").Value = CSng(inNewAcoustData.BearQuality)
+                    AcoustRecord.Fields("BEARING_QUALITY").Value = inNewAcoustData.BearQuality
                 End If
                 If inNewAcoustData.LowFreq <> -999 Then
-                    AcoustRecord.Fields("LOW_FREQ").Value = CSng(inNewAcoustData.LowFreq)
+                    AcoustRecord.Fields("LOW_FREQ").Value = inNewAcoustData.LowFreq
                 End If
                 If inNewAcoustData.HighFreq <> -999 Then
-                    AcoustRecord.Fields("HIGH_FREQ").Value = CSng(inNewAcoustData.HighFreq)
+                    AcoustRecord.Fields("HIGH_FREQ").Value = inNewAcoustData.HighFreq
                 End If
                 If inNewAcoustData.SpeedOfSound_MS <> -999 Then
-                    AcoustRecord.Fields("SPDSOUNDMS").Value = CSng(inNewAcoustData.SpeedOfSound_MS)
+                    AcoustRecord.Fields("SPDSOUNDMS").Value = inNewAcoustData.SpeedOfSound_MS
                 End If
                 If inNewAcoustData.Method_Bearing = "" And inNewAcoustData.Method_Bearing = Nothing Then
                 Else
@@ -197,14 +197,14 @@ ErrorHandler:
                 Else
                     AcoustRecord.Fields("BEAR_DIR").Value = inNewAcoustData.Bearing_Direction
                 End If
-                AcoustRecord.Fields("NUM_PHONES").Value = CInt(inNewAcoustData.Phones_Number)
-                AcoustRecord.Fields("PHONE_2D3D").Value = CInt(inNewAcoustData.Phones_Dimensions)
+                AcoustRecord.Fields("NUM_PHONES").Value = inNewAcoustData.Phones_Number
+                AcoustRecord.Fields("PHONE_2D3D").Value = inNewAcoustData.Phones_Dimensions
                 AcoustRecord.Fields("PHONES_XYZ").Value = Phones_To_String(inNewAcoustData)
-                AcoustRecord.Fields("ISH_POS_2D3D").Value = CInt(inNewAcoustData.IshPosition_Dimensions)
-                AcoustRecord.Fields("ISH_POS_X").Value = CSng(inNewAcoustData.IshPosX)
-                AcoustRecord.Fields("ISH_POS_Y").Value = CSng(inNewAcoustData.IshPosY)
-                AcoustRecord.Fields("ISH_POS_Z").Value = CSng(inNewAcoustData.IshPosZ)
-                ' All fields are committed in this single Update; a failing conversion above
+                AcoustRecord.Fields("ISH_POS_2D3D").Value = inNewAcoustData.IshPosition_Dimensions
+                AcoustRecord.Fields("ISH_POS_X").Value = inNewAcoustData.IshPosX
+                AcoustRecord.Fields("ISH_POS_Y").Value = inNewAcoustData.IshPosY
+                AcoustRecord.Fields("ISH_POS_Z").Value = inNewAcoustData.IshPosZ
+                ' All fields are committed in this single Update; a failure above
                 ' leaves the row unchanged.
                 .Update()
             End If

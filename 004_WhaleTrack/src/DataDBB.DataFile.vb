@@ -7,13 +7,7 @@ Partial Public Class DataDBB
     End Sub
 
 	Public Function DoesDataFileExist(ByVal inLocation As String) As Boolean
-		Dim exist As Boolean
-
-		exist = False
-
-		exist = System.IO.File.Exists(inLocation)
-
-		Return exist
+		Return System.IO.File.Exists(inLocation)
 	End Function
     Public Function OpenDataDB(ByVal inLocation As String)
 		' The user and password are empty. The Jet 4.0 OLE DB provider is 32-bit only, so the

@@ -268,8 +268,7 @@ DoesDataFieldExistErr:
 
                 'add to table if it doese not exist
                 If Not FoundC Then
-                    Dim SQLString As String = "ALTER TABLE " & inTable & " ADD COLUMN " & inFieldNames(0, i) & " TEXT"
-                    DATADB.Execute(SQLString)
+                    DATADB.Execute("ALTER TABLE " & inTable & " ADD COLUMN " & inFieldNames(0, i) & " TEXT")
                 End If
 
             End If

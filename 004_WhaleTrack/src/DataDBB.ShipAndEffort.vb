@@ -78,7 +78,6 @@ Partial Public Class DataDBB
         Dim dRow As DataRow
         Dim ReturnDataTable As DataTable
         Dim sqlstring As String = ""
-        Dim datestring As String
 
         ReturnDataTable = New DataTable
         ReturnDataTable.Columns.Add(New DataColumn("Leg ID", GetType(Integer)))
@@ -92,8 +91,7 @@ Partial Public Class DataDBB
         ReturnDataTable.Columns.Add(New DataColumn("Bearing", GetType(Double)))
 
         If inLocalDate <> "" And IsDate(inLocalDate) Then
-            datestring = "LOCAL_DATE = #" & Format(CDate(inLocalDate), "MM\/dd\/yyyy") & "#"
-            sqlstring = datestring
+            sqlstring = "LOCAL_DATE = #" & Format(CDate(inLocalDate), "MM\/dd\/yyyy") & "#"
         End If
 
         If sqlstring <> "" Then
@@ -313,11 +311,9 @@ ERROR_HANDLER:
         Dim dRow As DataRow
         Dim ReturnDataTable As DataTable
         Dim sqlstring As String = ""
-        Dim datestring As String
 
         If inLocalDate <> "" And IsDate(inLocalDate) Then
-            datestring = "LOCAL_DATE = #" & Format(CDate(inLocalDate), "MM\/dd\/yyyy") & "#"
-            sqlstring = datestring
+            sqlstring = "LOCAL_DATE = #" & Format(CDate(inLocalDate), "MM\/dd\/yyyy") & "#"
         End If
 
         If sqlstring <> "" Then

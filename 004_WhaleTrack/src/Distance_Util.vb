@@ -29,8 +29,7 @@ Partial Public Class Distance_Util
         dt.Columns.Add(New DataColumn("Bearing", GetType(System.Double)))
         dt.Columns.Add(New DataColumn("Distance", GetType(System.Double)))
 
-        Dim dv As New Data.DataView(dt)
-        Return dv
+        Return New Data.DataView(dt)
 
     End Function
 

@@ -89,8 +89,6 @@ Partial Public Class SysDBB
   ''' </summary>
   Public SysDB As New ADODB.Connection
   Public Function DoesSysExist(ByVal inLocation As String) As Boolean
-    Dim DoesSysExistVal As Boolean
-    DoesSysExistVal = False
     DoesSysExist = System.IO.File.Exists(inLocation)
   End Function
 
@@ -458,8 +456,6 @@ Partial Public Class SysDBB
   Public Function SET_BOOLEAN_PARA(ByVal PARM As PARA_TYPE, ByVal inNAME As String, ByVal inBorTYPE As PARA_TYPE_BOOLEAN, ByVal VALUE As Boolean)
     Dim RST As New ADODB.Recordset
     Dim PARAM_NAME As String
-    Dim returnVal As Boolean
-    returnVal = False
     PARAM_NAME = GET_PARA_NAME(PARM)
     If PARAM_NAME <> "" Then
       RST.Open(("SELECT ALL * FROM PARAMETERSS WHERE CATEGORY = '" & PARAM_NAME & "' And NAME = '" & SQL_TEXT(inNAME) & "'"), SysDB, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)

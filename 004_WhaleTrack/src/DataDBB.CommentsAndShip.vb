@@ -420,7 +420,6 @@ err_handler:
         Dim RecordSet As ADODB.Recordset = New ADODB.RecordsetClass
         Dim ShipPositions() As Ship_Pos
         Dim CurrentRecord As Integer
-        Dim TheCurrentRecord As Integer
         Dim TheDate As Date
 
         ' ToOADate of 28 Dec 1899 is -2, because OLE Automation dates count days from 30 Dec 1899.
@@ -442,16 +441,15 @@ err_handler:
             CurrentRecord = 0
 
             Do Until RecordSet.EOF
-                TheCurrentRecord = CurrentRecord
-                ShipPositions(TheCurrentRecord).LEGID = RecordSet.Fields("LEG_ID").Value
-                ShipPositions(TheCurrentRecord).UTCDate = RecordSet.Fields("UTC_DATE").Value
-                ShipPositions(TheCurrentRecord).UTCTime = Format(RecordSet.Fields("UTC_TIME").Value, "HH:mm:ss")
-                ShipPositions(TheCurrentRecord).LocalDate = RecordSet.Fields("LOCAL_DATE").Value
-                ShipPositions(TheCurrentRecord).LocalTime = Format(RecordSet.Fields("LOCAL_TIME").Value, "HH:mm:ss")
-                ShipPositions(TheCurrentRecord).Latitude = RecordSet.Fields("LATITUDE").Value
-                ShipPositions(TheCurrentRecord).Longitude = RecordSet.Fields("LONGITUDE").Value
-                ShipPositions(TheCurrentRecord).Speed_KMPH = RecordSet.Fields("SPEED_KMPH").Value
-                ShipPositions(TheCurrentRecord).Bearing = RecordSet.Fields("BEARING").Value
+                ShipPositions(CurrentRecord).LEGID = RecordSet.Fields("LEG_ID").Value
+                ShipPositions(CurrentRecord).UTCDate = RecordSet.Fields("UTC_DATE").Value
+                ShipPositions(CurrentRecord).UTCTime = Format(RecordSet.Fields("UTC_TIME").Value, "HH:mm:ss")
+                ShipPositions(CurrentRecord).LocalDate = RecordSet.Fields("LOCAL_DATE").Value
+                ShipPositions(CurrentRecord).LocalTime = Format(RecordSet.Fields("LOCAL_TIME").Value, "HH:mm:ss")
+                ShipPositions(CurrentRecord).Latitude = RecordSet.Fields("LATITUDE").Value
+                ShipPositions(CurrentRecord).Longitude = RecordSet.Fields("LONGITUDE").Value
+                ShipPositions(CurrentRecord).Speed_KMPH = RecordSet.Fields("SPEED_KMPH").Value
+                ShipPositions(CurrentRecord).Bearing = RecordSet.Fields("BEARING").Value
                 CurrentRecord = CurrentRecord + 1
 
                 RecordSet.MoveNext()

@@ -13,7 +13,7 @@ Partial Public Class DataDBB
     ' ---------------------------------------------------------------
     Private Function Export_Acoustics_Excel(ByVal inWorkSheet As Excel.Worksheet)
 
-        Dim inCell As Excel.Range
+        Dim formatRange As Excel.Range
         Dim rowIndex As Integer
         Dim DBRecordset As New ADODB.Recordset
 
@@ -172,11 +172,11 @@ Partial Public Class DataDBB
 
             ' A1 to AB1 spans the 28 header columns. This runs after the data rows are written, so
             ' AutoFit sizes each whole column to its longest value, not just the header.
-            inCell = .Range("A1", "AB1")
-            inCell.AutoFormat(Excel.XlRangeAutoFormat.xlRangeAutoFormatClassic1)
-            inCell.EntireColumn.AutoFit()
+            formatRange = .Range("A1", "AB1")
+            formatRange.AutoFormat(Excel.XlRangeAutoFormat.xlRangeAutoFormatClassic1)
+            formatRange.EntireColumn.AutoFit()
             ' The colour is set after AutoFormat so the format does not replace it.
-            inCell.Interior.ColorIndex = 31
+            formatRange.Interior.ColorIndex = 31
 
         End With
 

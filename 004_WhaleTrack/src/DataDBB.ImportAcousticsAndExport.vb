@@ -8,13 +8,12 @@ Partial Public Class DataDBB
         Dim fs As ADODB.Field
         Dim fc As ADODB.Fields
         Dim f As String
-        Dim i As Integer, j As Integer
-        Dim k As Integer
+        Dim i As Integer, error_count As Integer
+        Dim success_count As Integer
         Dim tmpAco As ACOUST_PARAM
 
-        ' j counts rejected rows and k counts imported rows. Both are reported in the summary.
-        j = 0
-        k = 0
+        error_count = 0
+        success_count = 0
 
         'Open the excel file
         rs.CursorLocation = ADODB.CursorLocationEnum.adUseClient
@@ -167,9 +166,9 @@ Partial Public Class DataDBB
                         tmpAco.Bearing_Direction = rs.Fields(rs.Fields(27).Name).Value
                     End If
                     ADD_ACOUSTICS(tmpAco)
-                    k = k + 1
+                    success_count = success_count + 1
                 Else
-                    j = j + 1
+                    error_count = error_count + 1
                 End If
                 rs.MoveNext()
             End While
@@ -178,8 +177,8 @@ Partial Public Class DataDBB
         rs.Close()
 
         ' The summary reports counts only. It does not say which rows failed.
-        MsgBox("Imported Acoustic Summary: " & vbCrLf & "     # Imported: " & CStr(k) &
-                    " Contacts" & vbCrLf & "     # Failed: " & CStr(j) & " Contacts")
+        MsgBox("Imported Acoustic Summary: " & vbCrLf & "     # Imported: " & CStr(success_count) &
+                    " Contacts" & vbCrLf & "     # Failed: " & CStr(error_count) & " Contacts")
     End Function
 
     ''' <summary>

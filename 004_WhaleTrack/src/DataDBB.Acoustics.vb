@@ -48,7 +48,7 @@ Partial Public Class DataDBB
         End With
         Exit Sub
 ErrorHandler:
-        MsgBox("Unable to change acoustics color!" & Chr(13) & Chr(10) & Err.Description)
+        MsgBox("Unable to change acoustics color!" & vbCrLf & Err.Description)
     End Sub
 
     ''' <summary>
@@ -78,12 +78,12 @@ ErrorHandler:
                 ' With duplicates the prompt cannot say which row goes. With one match the prompt
                 ' lists the key values so the user can check them.
                 If .RecordCount > 1 Then
-                    If (MsgBox("There are multiple records with the same date, time, contact type and contact id!" & Chr(13) & Chr(10) & "Do you want to delete one of these records?", MsgBoxStyle.YesNo)) = MsgBoxResult.No Then
+                    If (MsgBox("There are multiple records with the same date, time, contact type and contact id!" & vbCrLf & "Do you want to delete one of these records?", MsgBoxStyle.YesNo)) = MsgBoxResult.No Then
                         .Close()
                         Exit Sub
                     End If
                 Else
-                    If (MsgBox("Are you sure you want to delete this record?" & Chr(13) & Chr(10) & "Date: " & inLocalDate & Chr(13) & Chr(10) & "Time: " & inLocalTime & Chr(13) & Chr(10) & "Contact Type: " & inContactType & Chr(13) & Chr(10) & "Contact ID: " & inContactID, MsgBoxStyle.YesNo)) = MsgBoxResult.No Then
+                    If (MsgBox("Are you sure you want to delete this record?" & vbCrLf & "Date: " & inLocalDate & vbCrLf & "Time: " & inLocalTime & vbCrLf & "Contact Type: " & inContactType & vbCrLf & "Contact ID: " & inContactID, MsgBoxStyle.YesNo)) = MsgBoxResult.No Then
                         .Close()
                         Exit Sub
                     End If
@@ -99,7 +99,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         ' As in the colour change, failures are reported with the provider's error text.
-        MsgBox("Unable to delete acoustics data!" & Chr(13) & Chr(10) & Err.Description)
+        MsgBox("Unable to delete acoustics data!" & vbCrLf & Err.Description)
     End Sub
 
     ''' <summary>
@@ -128,7 +128,7 @@ ErrorHandler:
             Else
                 If .RecordCount > 1 Then
                     ' Only the first duplicate is edited; the others keep their old values.
-                    If (MsgBox("There are multiple records with the same date, time, contact type, and contact id!" & Chr(13) & Chr(10) & "Do you want to edit the first entry?", MsgBoxStyle.YesNo)) = MsgBoxResult.No Then
+                    If (MsgBox("There are multiple records with the same date, time, contact type, and contact id!" & vbCrLf & "Do you want to edit the first entry?", MsgBoxStyle.YesNo)) = MsgBoxResult.No Then
                         .Close()
                         Exit Sub
                     End If

@@ -236,12 +236,12 @@ Partial Public Class DataDBB
         If Env.RecordCount <> 0 Then
             If Env.RecordCount > 1 Then
                 ' Only the first of the duplicates is deleted when the user answers Yes.
-                If MsgBox("There are multiple records with the same date and time!" & Chr(13) & Chr(10) & "Do you want to delete one of these records?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
+                If MsgBox("There are multiple records with the same date and time!" & vbCrLf & "Do you want to delete one of these records?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
                     Env.Close()
                     Exit Sub
                 End If
             Else
-                If MsgBox("Are you sure you want to delete this record?" & Chr(13) & Chr(10) & "Date: " & CStr(inLocalDate) & Chr(13) & Chr(10) & "Time: " & CStr(inLocalTime), MsgBoxStyle.YesNo) = MsgBoxResult.No Then
+                If MsgBox("Are you sure you want to delete this record?" & vbCrLf & "Date: " & CStr(inLocalDate) & vbCrLf & "Time: " & CStr(inLocalTime), MsgBoxStyle.YesNo) = MsgBoxResult.No Then
                     Env.Close()
                     Exit Sub
                 End If
@@ -256,7 +256,7 @@ Partial Public Class DataDBB
         Env.Close()
         Exit Sub
 ErrHand:
-        MsgBox("Unable to delete environmental!" & Chr(13) & Chr(10) & Err.Description)
+        MsgBox("Unable to delete environmental!" & vbCrLf & Err.Description)
     End Sub
 
     ''' <summary>
@@ -378,12 +378,12 @@ ErrHand:
         If Vis.RecordCount <> 0 Then
             If Vis.RecordCount > 1 Then
                 ' As with environmental records, only the first matching row is removed.
-                If MsgBox("There are multiple records with the same date, time, species and Sighting ID!" & Chr(13) & Chr(10) & "Do you want to delete one of these records?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
+                If MsgBox("There are multiple records with the same date, time, species and Sighting ID!" & vbCrLf & "Do you want to delete one of these records?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
                     Vis.Close()
                     Exit Sub
                 End If
             Else
-                If MsgBox("Are you sure you want to delete this record?" & Chr(13) & Chr(10) & "Date: " & CStr(inLocalDate) & Chr(13) & Chr(10) & "Time: " & CStr(inLocalTime) & Chr(13) & Chr(10) & "Species: " & inSpecies & Chr(13) & Chr(10) & "SightingID: " & CStr(inSightingID), MsgBoxStyle.YesNo) = MsgBoxResult.No Then
+                If MsgBox("Are you sure you want to delete this record?" & vbCrLf & "Date: " & CStr(inLocalDate) & vbCrLf & "Time: " & CStr(inLocalTime) & vbCrLf & "Species: " & inSpecies & vbCrLf & "SightingID: " & CStr(inSightingID), MsgBoxStyle.YesNo) = MsgBoxResult.No Then
                     Vis.Close()
                     Exit Sub
                 End If
@@ -398,6 +398,6 @@ ErrHand:
         Vis.Close()
         Exit Sub
 ErrHand:
-        MsgBox("Unable to delete Visual record!" & Chr(13) & Chr(10) & Err.Description)
+        MsgBox("Unable to delete Visual record!" & vbCrLf & Err.Description)
     End Sub
 End Class

@@ -82,7 +82,7 @@ Partial Public Class DataDBB
         Dim j As Integer = -1
         ' Slot k holds the field ordinal of standard field k. Each field adds exactly one column
         ' in field order, so that ordinal is also the DataTable column index.
-        Dim SQLType(17) As Integer
+        Dim DefaultIndex(17) As Integer
         Dim DefaultField(17) As String
         Dim IndexFields() As Integer
         Dim SQLField() As String
@@ -99,75 +99,75 @@ Partial Public Class DataDBB
             Select Case Env.Fields(i).Name
                 Case "UTC_DATE"
                     EnvTable.Columns.Add(New DataColumn("UTC Date", GetType(DateTime)))
-                    SQLType(0) = i
+                    DefaultIndex(0) = i
                     DefaultField(0) = Env.Fields(i).Name
                 Case "UTC_TIME"
                     EnvTable.Columns.Add(New DataColumn("UTC Time", GetType(String)))
-                    SQLType(1) = i
+                    DefaultIndex(1) = i
                     DefaultField(1) = Env.Fields(i).Name
                 Case "LOCAL_DATE"
                     EnvTable.Columns.Add(New DataColumn("Local Date", GetType(DateTime)))
-                    SQLType(2) = i
+                    DefaultIndex(2) = i
                     DefaultField(2) = Env.Fields(i).Name
                 Case "LOCAL_TIME"
                     EnvTable.Columns.Add(New DataColumn("Local Time", GetType(String)))
-                    SQLType(3) = i
+                    DefaultIndex(3) = i
                     DefaultField(3) = Env.Fields(i).Name
                 Case "H_SUN_ANGLE"
                     EnvTable.Columns.Add(New DataColumn("Horz Sun Angle", GetType(Single)))
-                    SQLType(4) = i
+                    DefaultIndex(4) = i
                     DefaultField(4) = Env.Fields(i).Name
                 Case "V_SUN_ANGLE"
                     EnvTable.Columns.Add(New DataColumn("Vert Sun Angle", GetType(Single)))
-                    SQLType(5) = i
+                    DefaultIndex(5) = i
                     DefaultField(5) = Env.Fields(i).Name
                 Case "GLARE"
                     EnvTable.Columns.Add(New DataColumn("Glare", GetType(String)))
-                    SQLType(6) = i
+                    DefaultIndex(6) = i
                     DefaultField(6) = Env.Fields(i).Name
                 Case "WATER_COLOR"
                     EnvTable.Columns.Add(New DataColumn("Water Color", GetType(String)))
-                    SQLType(7) = i
+                    DefaultIndex(7) = i
                     DefaultField(7) = Env.Fields(i).Name
                 Case "WEATHER"
                     EnvTable.Columns.Add(New DataColumn("Weather", GetType(String)))
-                    SQLType(8) = i
+                    DefaultIndex(8) = i
                     DefaultField(8) = Env.Fields(i).Name
                 Case "CLOUD_COVER"
                     EnvTable.Columns.Add(New DataColumn("Cloud Cover", GetType(Single)))
-                    SQLType(9) = i
+                    DefaultIndex(9) = i
                     DefaultField(9) = Env.Fields(i).Name
                 Case "BEAUFORT"
                     EnvTable.Columns.Add(New DataColumn("Beaufort", GetType(Single)))
-                    SQLType(10) = i
+                    DefaultIndex(10) = i
                     DefaultField(10) = Env.Fields(i).Name
                 Case "VISIBILITY"
                     EnvTable.Columns.Add(New DataColumn("Visibility", GetType(String)))
-                    SQLType(11) = i
+                    DefaultIndex(11) = i
                     DefaultField(11) = Env.Fields(i).Name
                 Case "WIND_SPD_KMPH"
                     EnvTable.Columns.Add(New DataColumn("Wind Spd", GetType(Single)))
-                    SQLType(12) = i
+                    DefaultIndex(12) = i
                     DefaultField(12) = Env.Fields(i).Name
                 Case "WIND_DIR"
                     EnvTable.Columns.Add(New DataColumn("Wind Dir", GetType(String)))
-                    SQLType(13) = i
+                    DefaultIndex(13) = i
                     DefaultField(13) = Env.Fields(i).Name
                 Case "SWELL_HGHT"
                     EnvTable.Columns.Add(New DataColumn("Swell Height", GetType(Single)))
-                    SQLType(14) = i
+                    DefaultIndex(14) = i
                     DefaultField(14) = Env.Fields(i).Name
                 Case "SWELL_DIR"
                     EnvTable.Columns.Add(New DataColumn("Swell Dir", GetType(String)))
-                    SQLType(15) = i
+                    DefaultIndex(15) = i
                     DefaultField(15) = Env.Fields(i).Name
                 Case "AIR_TEMP"
                     EnvTable.Columns.Add(New DataColumn("Temperature", GetType(Single)))
-                    SQLType(16) = i
+                    DefaultIndex(16) = i
                     DefaultField(16) = Env.Fields(i).Name
                 Case "ATM_PRESSURE"
                     EnvTable.Columns.Add(New DataColumn("Pressure", GetType(Single)))
-                    SQLType(17) = i
+                    DefaultIndex(17) = i
                     DefaultField(17) = Env.Fields(i).Name
                 ' Any other field becomes a String column. IndexFields and SQLField grow together,
                 ' and j starts at -1 so the first extra field lands at index 0.
@@ -191,9 +191,9 @@ Partial Public Class DataDBB
                         ' Slots 1 and 3 are UTC_TIME and LOCAL_TIME, whose columns are String, so
                         ' a time such as 14:05:09 is stored as the text "14:05:09".
                         Case 1, 3
-                            EnvRow.Item(SQLType(i)) = CDate(Env.Fields(DefaultField(i)).Value).ToString("HH:mm:ss")
+                            EnvRow.Item(DefaultIndex(i)) = CDate(Env.Fields(DefaultField(i)).Value).ToString("HH:mm:ss")
                         Case Else
-                            EnvRow.Item(SQLType(i)) = Env.Fields(DefaultField(i)).Value
+                            EnvRow.Item(DefaultIndex(i)) = Env.Fields(DefaultField(i)).Value
                     End Select
                 Next i
                 ' Guards UBound, because IndexFields is never allocated when every field is

@@ -156,7 +156,7 @@ Partial Public Class DataDBB
 
                         If ShapeType = ShpfileType.SHP_POLYLINE Then
                             ' The cursor has to go back to the first row for the start values
-                            ' after the loop has reached EOF. MoveLast at 161 then gives the end
+                            ' after the loop has reached EOF. MoveLast below then gives the end
                             ' values.
                             CursorRs.MoveFirst()
                             If EstPosShp.EditInsertShape(EstPosShape, ShapeRows) = False Then MsgBox(EstPosShp.ErrorMsg( _

@@ -230,12 +230,10 @@ ErrorHandler:
         Dim tmLocalTime As String
         tmLocalTime = Format(inLocalTime, "HH:mm:ss")
 
-        Dim sql As String
-        sql = "SELECT ALL * FROM ACOUSTICS WHERE LOCAL_DATE = #" & Format(CDate(tmLocalDate), "MM\/dd\/yyyy") & "# And LOCAL_TIME = #" & Format(CDate(tmLocalTime), "HH\:mm\:ss") & "# And CONTACT_ID = ? And CONTACT_TYPE = ?"
         Dim AcoustCommand As ADODB.Command
         AcoustCommand = New ADODB.Command
         AcoustCommand.ActiveConnection = DATADB
-        AcoustCommand.CommandText = sql
+        AcoustCommand.CommandText = "SELECT ALL * FROM ACOUSTICS WHERE LOCAL_DATE = #" & Format(CDate(tmLocalDate), "MM\/dd\/yyyy") & "# And LOCAL_TIME = #" & Format(CDate(tmLocalTime), "HH\:mm\:ss") & "# And CONTACT_ID = ? And CONTACT_TYPE = ?"
         AcoustCommand.Parameters.Append(AcoustCommand.CreateParameter("CONTACT_ID", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, Len(inContactID) + 1, inContactID & ""))
         AcoustCommand.Parameters.Append(AcoustCommand.CreateParameter("CONTACT_TYPE", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, Len(inContactType) + 1, inContactType & ""))
         With AcoustRecord

@@ -373,7 +373,6 @@ err_handler:
 
     Function Current_Leg_ID(ByVal InDate As Date, ByVal inLogTimeSeconds As Integer) As Integer
         Dim DBSHIPRecords As ADODB.Recordset = New ADODB.RecordsetClass
-        Dim CurrentDate As Date
         Dim TempDate As String
         Dim PreviousPositionDate As Date
         ' This starts as a 10-second grace period. For log intervals of 10 seconds or less it
@@ -385,7 +384,6 @@ err_handler:
         DBSHIPRecords.Open("SELECT ALL * FROM SHIP_LOG ORDER BY LEG_ID, LOCAL_DATE, LOCAL_TIME", DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
         If DBSHIPRecords.RecordCount <> Nothing Then
             DBSHIPRecords.MoveLast()
-            CurrentDate = InDate
 
             If inLogTimeSeconds <= WindowSeconds Then
                 WindowSeconds = CInt(inLogTimeSeconds / 2)
@@ -402,7 +400,7 @@ err_handler:
             WindowSeconds = inLogTimeSeconds + WindowSeconds
             PreviousPositionDate = CDate(TempDate).AddSeconds(WindowSeconds)
 
-            If PreviousPositionDate >= CurrentDate Then
+            If PreviousPositionDate >= InDate Then
                 Current_Leg_ID = CInt(DBSHIPRecords.Fields("LEG_ID").Value)
             Else
                 Current_Leg_ID = CInt(DBSHIPRecords.Fields("LEG_ID").Value + 1)

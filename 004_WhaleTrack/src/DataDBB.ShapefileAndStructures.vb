@@ -27,8 +27,8 @@ Partial Public Class DataDBB
 
         Dim CursorRs As New Recordset
         Dim LEGRS As New Recordset
-        Dim EstPosShp As Shapefile = New Shapefile
-        Dim EstPosShape As Shape = New Shape
+        Dim ShipShp As Shapefile = New Shapefile
+        Dim ShipShape As Shape = New Shape
         Dim TestPoint As Point = New Point
         Dim LEG As Integer
         Dim ShapeRows As Integer
@@ -46,30 +46,30 @@ Partial Public Class DataDBB
             ' joining that leg's positions in local date and time order.
             If AskType = MsgBoxResult.Yes Then ShapeType = ShpfileType.SHP_POINT Else ShapeType = ShpfileType.SHP_POLYLINE
 
-            EstPosShp.CreateNew(inFile, ShapeType)
-            EstPosShp.StartEditingShapes()
-            EstPosShp.StartEditingTable()
+            ShipShp.CreateNew(inFile, ShapeType)
+            ShipShp.StartEditingShapes()
+            ShipShp.StartEditingTable()
 
             Select Case ShapeType
                 Case ShpfileType.SHP_POINT
                     'Add the fields
-                    EstPosShp.EditInsertField(ADDMAPField("LEG_ID", FieldType.INTEGER_FIELD), 0)
-                    EstPosShp.EditInsertField(ADDMAPField("UTC_DATE", FieldType.STRING_FIELD), 1)
-                    EstPosShp.EditInsertField(ADDMAPField("UTC_TIME", FieldType.STRING_FIELD), 2)
-                    EstPosShp.EditInsertField(ADDMAPField("LOCAL_DATE", FieldType.STRING_FIELD), 3)
-                    EstPosShp.EditInsertField(ADDMAPField("LOCAL_TIME", FieldType.STRING_FIELD), 4)
-                    EstPosShp.EditInsertField(ADDMAPField("LATITUDE", FieldType.DOUBLE_FIELD), 5)
-                    EstPosShp.EditInsertField(ADDMAPField("LONGITUDE", FieldType.DOUBLE_FIELD), 6)
-                    EstPosShp.EditInsertField(ADDMAPField("SPEED", FieldType.DOUBLE_FIELD), 7)
-                    EstPosShp.EditInsertField(ADDMAPField("BEARING", FieldType.DOUBLE_FIELD), 8)
+                    ShipShp.EditInsertField(ADDMAPField("LEG_ID", FieldType.INTEGER_FIELD), 0)
+                    ShipShp.EditInsertField(ADDMAPField("UTC_DATE", FieldType.STRING_FIELD), 1)
+                    ShipShp.EditInsertField(ADDMAPField("UTC_TIME", FieldType.STRING_FIELD), 2)
+                    ShipShp.EditInsertField(ADDMAPField("LOCAL_DATE", FieldType.STRING_FIELD), 3)
+                    ShipShp.EditInsertField(ADDMAPField("LOCAL_TIME", FieldType.STRING_FIELD), 4)
+                    ShipShp.EditInsertField(ADDMAPField("LATITUDE", FieldType.DOUBLE_FIELD), 5)
+                    ShipShp.EditInsertField(ADDMAPField("LONGITUDE", FieldType.DOUBLE_FIELD), 6)
+                    ShipShp.EditInsertField(ADDMAPField("SPEED", FieldType.DOUBLE_FIELD), 7)
+                    ShipShp.EditInsertField(ADDMAPField("BEARING", FieldType.DOUBLE_FIELD), 8)
                 Case ShpfileType.SHP_POLYLINE
-                    EstPosShp.EditInsertField(ADDMAPField("LEG_ID", FieldType.INTEGER_FIELD), 0)
+                    ShipShp.EditInsertField(ADDMAPField("LEG_ID", FieldType.INTEGER_FIELD), 0)
                     ' The polyline columns are START_DATE 1, END_DATE 2, START_TIME 3 and END_TIME
                     ' 4. Start and end values come from local date and time, not UTC.
-                    EstPosShp.EditInsertField(ADDMAPField("START_DATE", FieldType.STRING_FIELD), 1)
-                    EstPosShp.EditInsertField(ADDMAPField("END_DATE", FieldType.STRING_FIELD), 2)
-                    EstPosShp.EditInsertField(ADDMAPField("START_TIME", FieldType.STRING_FIELD), 3)
-                    EstPosShp.EditInsertField(ADDMAPField("END_TIME", FieldType.STRING_FIELD), 4)
+                    ShipShp.EditInsertField(ADDMAPField("START_DATE", FieldType.STRING_FIELD), 1)
+                    ShipShp.EditInsertField(ADDMAPField("END_DATE", FieldType.STRING_FIELD), 2)
+                    ShipShp.EditInsertField(ADDMAPField("START_TIME", FieldType.STRING_FIELD), 3)
+                    ShipShp.EditInsertField(ADDMAPField("END_TIME", FieldType.STRING_FIELD), 4)
             End Select
 
             ' A static cursor is used so that RecordCount returns a real count; it is tested
@@ -87,9 +87,9 @@ Partial Public Class DataDBB
                         ' A polyline is started once per leg. j then counts that leg's vertices.
                         ' If the leg has no rows, the shape is never inserted and ShapeRows does
                         ' not advance.
-                        EstPosShape = New Shape
-                        EstPosShape.Create(ShapeType)
-                        EstPosShape.InsertPart(0, 0)
+                        ShipShape = New Shape
+                        ShipShape.Create(ShapeType)
+                        ShipShape.InsertPart(0, 0)
                         j = 0
                     End If
                     LEG = LEGRS.Fields("LEG_ID").Value
@@ -104,9 +104,9 @@ Partial Public Class DataDBB
                             If ShapeType = ShpfileType.SHP_POINT Then
                                 ' In point mode every position gets its own shape, so j is reset
                                 ' to 0 and each shape holds a single vertex.
-                                EstPosShape = New Shape
-                                EstPosShape.Create(ShapeType)
-                                EstPosShape.InsertPart(0, 0)
+                                ShipShape = New Shape
+                                ShipShape.Create(ShapeType)
+                                ShipShape.InsertPart(0, 0)
                                 j = 0
                             End If
                             TestPoint = New Point
@@ -115,37 +115,37 @@ Partial Public Class DataDBB
                             TestPoint.y = CursorRs.Fields("LATITUDE").Value
                             ' A failed MapWinGIS call only shows a message box. The export then
                             ' carries on with the next call or row.
-                            If EstPosShape.InsertPoint(TestPoint, j) = False Then MsgBox(EstPosShape.ErrorMsg( _
-                                      EstPosShape.LastErrorCode))
+                            If ShipShape.InsertPoint(TestPoint, j) = False Then MsgBox(ShipShape.ErrorMsg( _
+                                      ShipShape.LastErrorCode))
 
                             If ShapeType = ShpfileType.SHP_POINT Then
-                                If EstPosShp.EditInsertShape(EstPosShape, ShapeRows) = False Then MsgBox(EstPosShp.ErrorMsg( _
-                                    EstPosShp.LastErrorCode))
-                                If EstPosShp.EditCellValue(0, ShapeRows, CursorRs.Fields("LEG_ID").Value) = False Then _
-                                    MsgBox(EstPosShp.ErrorMsg(EstPosShp.LastErrorCode))
+                                If ShipShp.EditInsertShape(ShipShape, ShapeRows) = False Then MsgBox(ShipShp.ErrorMsg( _
+                                    ShipShp.LastErrorCode))
+                                If ShipShp.EditCellValue(0, ShapeRows, CursorRs.Fields("LEG_ID").Value) = False Then _
+                                    MsgBox(ShipShp.ErrorMsg(ShipShp.LastErrorCode))
                                 ' "dd-MMM-yyyy" takes its month abbreviation from the current
                                 ' culture. For example, "05-Mar-2014" is 11 characters, which fits
                                 ' the 12 character field width.
                                 ShapeDate = VB.Format(CursorRs.Fields("UTC_DATE").Value, "dd-MMM-yyyy")
-                                If EstPosShp.EditCellValue(1, ShapeRows, ShapeDate) = False Then _
-                                    MsgBox(EstPosShp.ErrorMsg(EstPosShp.LastErrorCode))
-                                If EstPosShp.EditCellValue(2, ShapeRows, _
+                                If ShipShp.EditCellValue(1, ShapeRows, ShapeDate) = False Then _
+                                    MsgBox(ShipShp.ErrorMsg(ShipShp.LastErrorCode))
+                                If ShipShp.EditCellValue(2, ShapeRows, _
                                                            VB.Format(CursorRs.Fields("UTC_TIME").Value, "HH:mm:ss").ToString) = False Then _
-                                    MsgBox(EstPosShp.ErrorMsg(EstPosShp.LastErrorCode))
-                                If EstPosShp.EditCellValue(3, ShapeRows, _
+                                    MsgBox(ShipShp.ErrorMsg(ShipShp.LastErrorCode))
+                                If ShipShp.EditCellValue(3, ShapeRows, _
                                                            VB.Format(CursorRs.Fields("LOCAL_DATE").Value, "dd-MMM-yyyy")) = False Then _
-                                    MsgBox(EstPosShp.ErrorMsg(EstPosShp.LastErrorCode))
-                                If EstPosShp.EditCellValue(4, ShapeRows, _
+                                    MsgBox(ShipShp.ErrorMsg(ShipShp.LastErrorCode))
+                                If ShipShp.EditCellValue(4, ShapeRows, _
                                                            VB.Format(CursorRs.Fields("LOCAL_TIME").Value, "HH:mm:ss")) = False Then _
-                                    MsgBox(EstPosShp.ErrorMsg(EstPosShp.LastErrorCode))
-                                If EstPosShp.EditCellValue(5, ShapeRows, CursorRs.Fields("LATITUDE").Value) = False Then _
-                                    MsgBox(EstPosShp.ErrorMsg(EstPosShp.LastErrorCode))
-                                If EstPosShp.EditCellValue(6, ShapeRows, CursorRs.Fields("LONGITUDE").Value) = False Then _
-                                    MsgBox(EstPosShp.ErrorMsg(EstPosShp.LastErrorCode))
-                                If EstPosShp.EditCellValue(7, ShapeRows, CursorRs.Fields("SPEED_KMPH").Value) = False Then _
-                                    MsgBox(EstPosShp.ErrorMsg(EstPosShp.LastErrorCode))
-                                If EstPosShp.EditCellValue(8, ShapeRows, CursorRs.Fields("BEARING").Value) = False Then _
-                                    MsgBox(EstPosShp.ErrorMsg(EstPosShp.LastErrorCode))
+                                    MsgBox(ShipShp.ErrorMsg(ShipShp.LastErrorCode))
+                                If ShipShp.EditCellValue(5, ShapeRows, CursorRs.Fields("LATITUDE").Value) = False Then _
+                                    MsgBox(ShipShp.ErrorMsg(ShipShp.LastErrorCode))
+                                If ShipShp.EditCellValue(6, ShapeRows, CursorRs.Fields("LONGITUDE").Value) = False Then _
+                                    MsgBox(ShipShp.ErrorMsg(ShipShp.LastErrorCode))
+                                If ShipShp.EditCellValue(7, ShapeRows, CursorRs.Fields("SPEED_KMPH").Value) = False Then _
+                                    MsgBox(ShipShp.ErrorMsg(ShipShp.LastErrorCode))
+                                If ShipShp.EditCellValue(8, ShapeRows, CursorRs.Fields("BEARING").Value) = False Then _
+                                    MsgBox(ShipShp.ErrorMsg(ShipShp.LastErrorCode))
                                 ' This runs only in point mode, after one shape and its row have
                                 ' been written.
                                 ShapeRows += 1
@@ -159,24 +159,24 @@ Partial Public Class DataDBB
                             ' after the loop has reached EOF. MoveLast below then gives the end
                             ' values.
                             CursorRs.MoveFirst()
-                            If EstPosShp.EditInsertShape(EstPosShape, ShapeRows) = False Then MsgBox(EstPosShp.ErrorMsg( _
-                                    EstPosShp.LastErrorCode))
+                            If ShipShp.EditInsertShape(ShipShape, ShapeRows) = False Then MsgBox(ShipShp.ErrorMsg( _
+                                    ShipShp.LastErrorCode))
 
-                            If EstPosShp.EditCellValue(0, ShapeRows, CursorRs.Fields("LEG_ID").Value) = False Then _
-                                MsgBox(EstPosShp.ErrorMsg(EstPosShp.LastErrorCode))
-                            If EstPosShp.EditCellValue(1, ShapeRows, _
+                            If ShipShp.EditCellValue(0, ShapeRows, CursorRs.Fields("LEG_ID").Value) = False Then _
+                                MsgBox(ShipShp.ErrorMsg(ShipShp.LastErrorCode))
+                            If ShipShp.EditCellValue(1, ShapeRows, _
                                                        VB.Format(CursorRs.Fields("LOCAL_DATE").Value, "dd-MMM-yyyy")) = False Then _
-                                MsgBox(EstPosShp.ErrorMsg(EstPosShp.LastErrorCode))
-                            If EstPosShp.EditCellValue(3, ShapeRows, _
+                                MsgBox(ShipShp.ErrorMsg(ShipShp.LastErrorCode))
+                            If ShipShp.EditCellValue(3, ShapeRows, _
                                                        VB.Format(CursorRs.Fields("LOCAL_TIME").Value, "HH:mm:ss")) = False Then _
-                                MsgBox(EstPosShp.ErrorMsg(EstPosShp.LastErrorCode))
+                                MsgBox(ShipShp.ErrorMsg(ShipShp.LastErrorCode))
                             CursorRs.MoveLast()
-                            If EstPosShp.EditCellValue(2, ShapeRows, _
+                            If ShipShp.EditCellValue(2, ShapeRows, _
                                                        VB.Format(CursorRs.Fields("LOCAL_DATE").Value, "dd-MMM-yyyy")) = False Then _
-                                MsgBox(EstPosShp.ErrorMsg(EstPosShp.LastErrorCode))
-                            If EstPosShp.EditCellValue(4, ShapeRows, _
+                                MsgBox(ShipShp.ErrorMsg(ShipShp.LastErrorCode))
+                            If ShipShp.EditCellValue(4, ShapeRows, _
                                                        VB.Format(CursorRs.Fields("LOCAL_TIME").Value, "HH:mm:ss")) = False Then _
-                                MsgBox(EstPosShp.ErrorMsg(EstPosShp.LastErrorCode))
+                                MsgBox(ShipShp.ErrorMsg(ShipShp.LastErrorCode))
                             ShapeRows += 1
                         End If
                     End If
@@ -191,8 +191,8 @@ Partial Public Class DataDBB
 
             ' Passing True, True applies the edits and also ends table editing, which saves the
             ' attribute rows along with the shapes.
-            If EstPosShp.StopEditingShapes(True, True) = False Then MsgBox(EstPosShp.ErrorMsg(EstPosShp.LastErrorCode()))
-            EstPosShp.Close()
+            If ShipShp.StopEditingShapes(True, True) = False Then MsgBox(ShipShp.ErrorMsg(ShipShp.LastErrorCode()))
+            ShipShp.Close()
 
 
         End If

@@ -415,7 +415,7 @@ Partial Public Class SysDBB
     End If
   End Function
 
-  Public Function GET_BOOLEAN_PARA(ByVal PARM As PARA_TYPE, ByVal inNAME As String, ByVal inBorTYPE As PARA_TYPE_BOOLEAN) As Boolean
+  Public Function GET_BOOLEAN_PARA(ByVal PARM As PARA_TYPE, ByVal inNAME As String, ByVal inBoolType As PARA_TYPE_BOOLEAN) As Boolean
     Dim RST As New ADODB.Recordset
     Dim PARAM_NAME As String
     Dim returnVal As Boolean
@@ -426,7 +426,7 @@ Partial Public Class SysDBB
       ' An unknown name returns False without a message.
       If RST.RecordCount Then
         RST.MoveFirst()
-        Select Case inBorTYPE
+        Select Case inBoolType
           Case PARA_TYPE_BOOLEAN.SEND_ACOUSTICS
             returnVal = RST.Fields("SEND_ACOUSTICS").Value
           Case PARA_TYPE_BOOLEAN.SEND_CHAT
@@ -453,7 +453,7 @@ Partial Public Class SysDBB
     End If
   End Function
 
-  Public Function SET_BOOLEAN_PARA(ByVal PARM As PARA_TYPE, ByVal inNAME As String, ByVal inBorTYPE As PARA_TYPE_BOOLEAN, ByVal VALUE As Boolean)
+  Public Function SET_BOOLEAN_PARA(ByVal PARM As PARA_TYPE, ByVal inNAME As String, ByVal inBoolType As PARA_TYPE_BOOLEAN, ByVal VALUE As Boolean)
     Dim RST As New ADODB.Recordset
     Dim PARAM_NAME As String
     PARAM_NAME = GET_PARA_NAME(PARM)
@@ -462,7 +462,7 @@ Partial Public Class SysDBB
       ' An unknown name writes nothing and shows no message.
       If RST.RecordCount Then
         RST.MoveFirst()
-        Select Case inBorTYPE
+        Select Case inBoolType
           Case PARA_TYPE_BOOLEAN.SEND_ACOUSTICS
             RST.Fields("SEND_ACOUSTICS").Value = VALUE
           Case PARA_TYPE_BOOLEAN.SEND_CHAT

@@ -48,7 +48,7 @@ Partial Public Class DataDBB
         End With
         Exit Sub
 ErrorHandler:
-        MsgBox("Unable to change acoustics color!" & Chr(13) & Chr(10) & Err.Description)
+        MsgBox("Unable to change acoustics color!" & vbCrLf & Err.Description)
     End Sub
 
     ''' <summary>
@@ -78,12 +78,12 @@ ErrorHandler:
                 ' With duplicates the prompt cannot say which row goes. With one match the prompt
                 ' lists the key values so the user can check them.
                 If .RecordCount > 1 Then
-                    If (MsgBox("There are multiple records with the same date, time, contact type and contact id!" & Chr(13) & Chr(10) & "Do you want to delete one of these records?", MsgBoxStyle.YesNo)) = MsgBoxResult.No Then
+                    If (MsgBox("There are multiple records with the same date, time, contact type and contact id!" & vbCrLf & "Do you want to delete one of these records?", MsgBoxStyle.YesNo)) = MsgBoxResult.No Then
                         .Close()
                         Exit Sub
                     End If
                 Else
-                    If (MsgBox("Are you sure you want to delete this record?" & Chr(13) & Chr(10) & "Date: " & inLocalDate & Chr(13) & Chr(10) & "Time: " & inLocalTime & Chr(13) & Chr(10) & "Contact Type: " & inContactType & Chr(13) & Chr(10) & "Contact ID: " & inContactID, MsgBoxStyle.YesNo)) = MsgBoxResult.No Then
+                    If (MsgBox("Are you sure you want to delete this record?" & vbCrLf & "Date: " & inLocalDate & vbCrLf & "Time: " & inLocalTime & vbCrLf & "Contact Type: " & inContactType & vbCrLf & "Contact ID: " & inContactID, MsgBoxStyle.YesNo)) = MsgBoxResult.No Then
                         .Close()
                         Exit Sub
                     End If
@@ -99,7 +99,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         ' As in the colour change, failures are reported with the provider's error text.
-        MsgBox("Unable to delete acoustics data!" & Chr(13) & Chr(10) & Err.Description)
+        MsgBox("Unable to delete acoustics data!" & vbCrLf & Err.Description)
     End Sub
 
     ''' <summary>
@@ -128,39 +128,39 @@ ErrorHandler:
             Else
                 If .RecordCount > 1 Then
                     ' Only the first duplicate is edited; the others keep their old values.
-                    If (MsgBox("There are multiple records with the same date, time, contact type, and contact id!" & Chr(13) & Chr(10) & "Do you want to edit the first entry?", MsgBoxStyle.YesNo)) = MsgBoxResult.No Then
+                    If (MsgBox("There are multiple records with the same date, time, contact type, and contact id!" & vbCrLf & "Do you want to edit the first entry?", MsgBoxStyle.YesNo)) = MsgBoxResult.No Then
                         .Close()
                         Exit Sub
                     End If
                 End If
 
                 .MoveFirst()
-                AcoustRecord.Fields("UTC_DATE").Value = CDate(inNewAcoustData.DateUTC)
+                AcoustRecord.Fields("UTC_DATE").Value = inNewAcoustData.DateUTC
                 ' Stored as "HH:mm:ss" text, so the date part and fractions of a second are
                 ' dropped. For example, 14:05:09.7 is stored as "14:05:09".
                 AcoustRecord.Fields("UTC_TIME").Value = Format(inNewAcoustData.TimeUTC, "HH:mm:ss")
-                AcoustRecord.Fields("LOCAL_DATE").Value = CDate(inNewAcoustData.DateNow)
+                AcoustRecord.Fields("LOCAL_DATE").Value = inNewAcoustData.DateNow
                 AcoustRecord.Fields("LOCAL_TIME").Value = Format(inNewAcoustData.TimeNow, "HH:mm:ss")
                 AcoustRecord.Fields("CONTACT_ID").Value = inNewAcoustData.ContactID
                 AcoustRecord.Fields("CONTACT_TYPE").Value = inNewAcoustData.ContactType
                 AcoustRecord.Fields("CALL_TYPE").Value = inNewAcoustData.CallType
-                AcoustRecord.Fields("CONTACT_PLATITUDE").Value = CDbl(inNewAcoustData.ContactPortLat)
-                AcoustRecord.Fields("CONTACT_PLONGITUDE").Value = CDbl(inNewAcoustData.ContactPortLong)
-                AcoustRecord.Fields("CONTACT_SLATITUDE").Value = CDbl(inNewAcoustData.ContactStarLat)
-                AcoustRecord.Fields("CONTACT_SLONGITUDE").Value = CDbl(inNewAcoustData.ContactStarLong)
-                AcoustRecord.Fields("CONTACT_BEARING").Value = CSng(inNewAcoustData.ContactBearing)
-                AcoustRecord.Fields("CONTACT_DISTANCE").Value = CSng(inNewAcoustData.ContactDistance)
-                AcoustRecord.Fields("ARRAY_LATITUDE").Value = CDbl(inNewAcoustData.ArrayLat)
-                AcoustRecord.Fields("ARRAY_LONGITUDE").Value = CDbl(inNewAcoustData.ArrayLong)
-                AcoustRecord.Fields("ARRAY_BEARING").Value = CDbl(inNewAcoustData.ArrayBearing)
-                AcoustRecord.Fields("SHIP_LATITUDE").Value = CDbl(inNewAcoustData.ShipLat)
-                AcoustRecord.Fields("SHIP_LONGITUDE").Value = CDbl(inNewAcoustData.ShipLong)
-                AcoustRecord.Fields("SHIP_BEARING").Value = CDbl(inNewAcoustData.ShipBear)
-                AcoustRecord.Fields("ARRAY_DEPTHM").Value = CDbl(inNewAcoustData.ArrayDepth)
-                AcoustRecord.Fields("PT_SIZE").Value = CInt(inNewAcoustData.PTSize)
-                AcoustRecord.Fields("TRACK").Value = CBool(inNewAcoustData.Track)
-                AcoustRecord.Fields("TRACK_PORT").Value = CBool(inNewAcoustData.TrackPort)
-                AcoustRecord.Fields("DRAW_COLOR").Value = CInt(inNewAcoustData.Color)
+                AcoustRecord.Fields("CONTACT_PLATITUDE").Value = inNewAcoustData.ContactPortLat
+                AcoustRecord.Fields("CONTACT_PLONGITUDE").Value = inNewAcoustData.ContactPortLong
+                AcoustRecord.Fields("CONTACT_SLATITUDE").Value = inNewAcoustData.ContactStarLat
+                AcoustRecord.Fields("CONTACT_SLONGITUDE").Value = inNewAcoustData.ContactStarLong
+                AcoustRecord.Fields("CONTACT_BEARING").Value = inNewAcoustData.ContactBearing
+                AcoustRecord.Fields("CONTACT_DISTANCE").Value = inNewAcoustData.ContactDistance
+                AcoustRecord.Fields("ARRAY_LATITUDE").Value = inNewAcoustData.ArrayLat
+                AcoustRecord.Fields("ARRAY_LONGITUDE").Value = inNewAcoustData.ArrayLong
+                AcoustRecord.Fields("ARRAY_BEARING").Value = inNewAcoustData.ArrayBearing
+                AcoustRecord.Fields("SHIP_LATITUDE").Value = inNewAcoustData.ShipLat
+                AcoustRecord.Fields("SHIP_LONGITUDE").Value = inNewAcoustData.ShipLong
+                AcoustRecord.Fields("SHIP_BEARING").Value = inNewAcoustData.ShipBear
+                AcoustRecord.Fields("ARRAY_DEPTHM").Value = inNewAcoustData.ArrayDepth
+                AcoustRecord.Fields("PT_SIZE").Value = inNewAcoustData.PTSize
+                AcoustRecord.Fields("TRACK").Value = inNewAcoustData.Track
+                AcoustRecord.Fields("TRACK_PORT").Value = inNewAcoustData.TrackPort
+                AcoustRecord.Fields("DRAW_COLOR").Value = inNewAcoustData.Color
                 ' VB compares a Nothing string as equal to "", so both tests are true for either.
                 ' An empty value skips the write and keeps the column's existing content rather
                 ' than clearing it.
@@ -168,22 +168,22 @@ ErrorHandler:
                 Else
                     AcoustRecord.Fields("RECORDING_FILE").Value = inNewAcoustData.RecordFile
                 End If
-                AcoustRecord.Fields("RECORDING_START").Value = CDbl(inNewAcoustData.RecordStart)
-                AcoustRecord.Fields("RECORDING_END").Value = CDbl(inNewAcoustData.RecordEnd)
+                AcoustRecord.Fields("RECORDING_START").Value = inNewAcoustData.RecordStart
+                AcoustRecord.Fields("RECORDING_END").Value = inNewAcoustData.RecordEnd
                 AcoustRecord.Fields("AMBIGUITY").Value = inNewAcoustData.Ambiquity
                 ' -999 skips the write, so the stored value is kept. The same rule holds for the
                 ' next three fields.
                 If inNewAcoustData.BearQuality <> -999 Then
-                    AcoustRecord.Fields("BEARING_QUALITY").Value = CSng(inNewAcoustData.BearQuality)
+                    AcoustRecord.Fields("BEARING_QUALITY").Value = inNewAcoustData.BearQuality
                 End If
                 If inNewAcoustData.LowFreq <> -999 Then
-                    AcoustRecord.Fields("LOW_FREQ").Value = CSng(inNewAcoustData.LowFreq)
+                    AcoustRecord.Fields("LOW_FREQ").Value = inNewAcoustData.LowFreq
                 End If
                 If inNewAcoustData.HighFreq <> -999 Then
-                    AcoustRecord.Fields("HIGH_FREQ").Value = CSng(inNewAcoustData.HighFreq)
+                    AcoustRecord.Fields("HIGH_FREQ").Value = inNewAcoustData.HighFreq
                 End If
                 If inNewAcoustData.SpeedOfSound_MS <> -999 Then
-                    AcoustRecord.Fields("SPDSOUNDMS").Value = CSng(inNewAcoustData.SpeedOfSound_MS)
+                    AcoustRecord.Fields("SPDSOUNDMS").Value = inNewAcoustData.SpeedOfSound_MS
                 End If
                 If inNewAcoustData.Method_Bearing = "" And inNewAcoustData.Method_Bearing = Nothing Then
                 Else
@@ -197,14 +197,14 @@ ErrorHandler:
                 Else
                     AcoustRecord.Fields("BEAR_DIR").Value = inNewAcoustData.Bearing_Direction
                 End If
-                AcoustRecord.Fields("NUM_PHONES").Value = CInt(inNewAcoustData.Phones_Number)
-                AcoustRecord.Fields("PHONE_2D3D").Value = CInt(inNewAcoustData.Phones_Dimensions)
+                AcoustRecord.Fields("NUM_PHONES").Value = inNewAcoustData.Phones_Number
+                AcoustRecord.Fields("PHONE_2D3D").Value = inNewAcoustData.Phones_Dimensions
                 AcoustRecord.Fields("PHONES_XYZ").Value = Phones_To_String(inNewAcoustData)
-                AcoustRecord.Fields("ISH_POS_2D3D").Value = CInt(inNewAcoustData.IshPosition_Dimensions)
-                AcoustRecord.Fields("ISH_POS_X").Value = CSng(inNewAcoustData.IshPosX)
-                AcoustRecord.Fields("ISH_POS_Y").Value = CSng(inNewAcoustData.IshPosY)
-                AcoustRecord.Fields("ISH_POS_Z").Value = CSng(inNewAcoustData.IshPosZ)
-                ' All fields are committed in this single Update; a failing conversion above
+                AcoustRecord.Fields("ISH_POS_2D3D").Value = inNewAcoustData.IshPosition_Dimensions
+                AcoustRecord.Fields("ISH_POS_X").Value = inNewAcoustData.IshPosX
+                AcoustRecord.Fields("ISH_POS_Y").Value = inNewAcoustData.IshPosY
+                AcoustRecord.Fields("ISH_POS_Z").Value = inNewAcoustData.IshPosZ
+                ' All fields are committed in this single Update; a failure above
                 ' leaves the row unchanged.
                 .Update()
             End If
@@ -230,12 +230,10 @@ ErrorHandler:
         Dim tmLocalTime As String
         tmLocalTime = Format(inLocalTime, "HH:mm:ss")
 
-        Dim sql As String
-        sql = "SELECT ALL * FROM ACOUSTICS WHERE LOCAL_DATE = #" & Format(CDate(tmLocalDate), "MM\/dd\/yyyy") & "# And LOCAL_TIME = #" & Format(CDate(tmLocalTime), "HH\:mm\:ss") & "# And CONTACT_ID = ? And CONTACT_TYPE = ?"
         Dim AcoustCommand As ADODB.Command
         AcoustCommand = New ADODB.Command
         AcoustCommand.ActiveConnection = DATADB
-        AcoustCommand.CommandText = sql
+        AcoustCommand.CommandText = "SELECT ALL * FROM ACOUSTICS WHERE LOCAL_DATE = #" & Format(CDate(tmLocalDate), "MM\/dd\/yyyy") & "# And LOCAL_TIME = #" & Format(CDate(tmLocalTime), "HH\:mm\:ss") & "# And CONTACT_ID = ? And CONTACT_TYPE = ?"
         AcoustCommand.Parameters.Append(AcoustCommand.CreateParameter("CONTACT_ID", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, Len(inContactID) + 1, inContactID & ""))
         AcoustCommand.Parameters.Append(AcoustCommand.CreateParameter("CONTACT_TYPE", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, Len(inContactType) + 1, inContactType & ""))
         With AcoustRecord

@@ -373,22 +373,20 @@ err_handler:
 
     Function Current_Leg_ID(ByVal InDate As Date, ByVal inLogTimeSeconds As Integer) As Integer
         Dim DBSHIPRecords As ADODB.Recordset = New ADODB.RecordsetClass
-        Dim CurrentDate As Date
         Dim TempDate As String
         Dim PreviousPositionDate As Date
         ' This starts as a 10-second grace period. For log intervals of 10 seconds or less it
         ' becomes half the interval. CInt rounds halves to even, so a 5-second interval gives 2.
-        Dim SixMinutesSeconds As Integer = 10
+        Dim WindowSeconds As Integer = 10
 
         ' Sorting by leg, then date, then time puts the newest point of the highest leg last,
         ' which MoveLast relies on.
         DBSHIPRecords.Open("SELECT ALL * FROM SHIP_LOG ORDER BY LEG_ID, LOCAL_DATE, LOCAL_TIME", DATADB, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
         If DBSHIPRecords.RecordCount <> Nothing Then
             DBSHIPRecords.MoveLast()
-            CurrentDate = InDate
 
-            If inLogTimeSeconds <= SixMinutesSeconds Then
-                SixMinutesSeconds = CInt(inLogTimeSeconds / 2)
+            If inLogTimeSeconds <= WindowSeconds Then
+                WindowSeconds = CInt(inLogTimeSeconds / 2)
             End If
 
             ' Date and time are stored in separate fields, so they are joined into one string to
@@ -399,10 +397,10 @@ err_handler:
             ' The window is the log interval plus the grace. A 30-second interval gives 40
             ' seconds, so with the last point at 12:00:00 any InDate after 12:00:40 starts a new
             ' leg.
-            SixMinutesSeconds = inLogTimeSeconds + SixMinutesSeconds
-            PreviousPositionDate = CDate(TempDate).AddSeconds(SixMinutesSeconds)
+            WindowSeconds = inLogTimeSeconds + WindowSeconds
+            PreviousPositionDate = CDate(TempDate).AddSeconds(WindowSeconds)
 
-            If PreviousPositionDate >= CurrentDate Then
+            If PreviousPositionDate >= InDate Then
                 Current_Leg_ID = CInt(DBSHIPRecords.Fields("LEG_ID").Value)
             Else
                 Current_Leg_ID = CInt(DBSHIPRecords.Fields("LEG_ID").Value + 1)
@@ -420,7 +418,6 @@ err_handler:
         Dim RecordSet As ADODB.Recordset = New ADODB.RecordsetClass
         Dim ShipPositions() As Ship_Pos
         Dim CurrentRecord As Integer
-        Dim TheCurrentRecord As Integer
         Dim TheDate As Date
 
         ' ToOADate of 28 Dec 1899 is -2, because OLE Automation dates count days from 30 Dec 1899.
@@ -442,16 +439,15 @@ err_handler:
             CurrentRecord = 0
 
             Do Until RecordSet.EOF
-                TheCurrentRecord = CurrentRecord
-                ShipPositions(TheCurrentRecord).LEGID = RecordSet.Fields("LEG_ID").Value
-                ShipPositions(TheCurrentRecord).UTCDate = RecordSet.Fields("UTC_DATE").Value
-                ShipPositions(TheCurrentRecord).UTCTime = Format(RecordSet.Fields("UTC_TIME").Value, "HH:mm:ss")
-                ShipPositions(TheCurrentRecord).LocalDate = RecordSet.Fields("LOCAL_DATE").Value
-                ShipPositions(TheCurrentRecord).LocalTime = Format(RecordSet.Fields("LOCAL_TIME").Value, "HH:mm:ss")
-                ShipPositions(TheCurrentRecord).Latitude = RecordSet.Fields("LATITUDE").Value
-                ShipPositions(TheCurrentRecord).Longitude = RecordSet.Fields("LONGITUDE").Value
-                ShipPositions(TheCurrentRecord).Speed_KMPH = RecordSet.Fields("SPEED_KMPH").Value
-                ShipPositions(TheCurrentRecord).Bearing = RecordSet.Fields("BEARING").Value
+                ShipPositions(CurrentRecord).LEGID = RecordSet.Fields("LEG_ID").Value
+                ShipPositions(CurrentRecord).UTCDate = RecordSet.Fields("UTC_DATE").Value
+                ShipPositions(CurrentRecord).UTCTime = Format(RecordSet.Fields("UTC_TIME").Value, "HH:mm:ss")
+                ShipPositions(CurrentRecord).LocalDate = RecordSet.Fields("LOCAL_DATE").Value
+                ShipPositions(CurrentRecord).LocalTime = Format(RecordSet.Fields("LOCAL_TIME").Value, "HH:mm:ss")
+                ShipPositions(CurrentRecord).Latitude = RecordSet.Fields("LATITUDE").Value
+                ShipPositions(CurrentRecord).Longitude = RecordSet.Fields("LONGITUDE").Value
+                ShipPositions(CurrentRecord).Speed_KMPH = RecordSet.Fields("SPEED_KMPH").Value
+                ShipPositions(CurrentRecord).Bearing = RecordSet.Fields("BEARING").Value
                 CurrentRecord = CurrentRecord + 1
 
                 RecordSet.MoveNext()

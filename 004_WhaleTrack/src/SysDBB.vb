@@ -89,8 +89,6 @@ Partial Public Class SysDBB
   ''' </summary>
   Public SysDB As New ADODB.Connection
   Public Function DoesSysExist(ByVal inLocation As String) As Boolean
-    Dim DoesSysExistVal As Boolean
-    DoesSysExistVal = False
     DoesSysExist = System.IO.File.Exists(inLocation)
   End Function
 
@@ -225,9 +223,9 @@ Partial Public Class SysDBB
     Return Replace(inText, "'", "''")
   End Function
 
-  Private Function GET_PARA_NAME(ByVal PARAMM As PARA_TYPE) As String
+  Private Function GET_PARA_NAME(ByVal PARAM As PARA_TYPE) As String
     Dim GET_PARA_NAMEVal As String
-    Select Case PARAMM
+    Select Case PARAM
       Case PARA_TYPE.SPECIES
         GET_PARA_NAMEVal = "SPECIES"
       Case PARA_TYPE.DIRECTION
@@ -417,7 +415,7 @@ Partial Public Class SysDBB
     End If
   End Function
 
-  Public Function GET_BOOLEAN_PARA(ByVal PARM As PARA_TYPE, ByVal inNAME As String, ByVal inBorTYPE As PARA_TYPE_BOOLEAN) As Boolean
+  Public Function GET_BOOLEAN_PARA(ByVal PARM As PARA_TYPE, ByVal inNAME As String, ByVal inBoolType As PARA_TYPE_BOOLEAN) As Boolean
     Dim RST As New ADODB.Recordset
     Dim PARAM_NAME As String
     Dim returnVal As Boolean
@@ -428,7 +426,7 @@ Partial Public Class SysDBB
       ' An unknown name returns False without a message.
       If RST.RecordCount Then
         RST.MoveFirst()
-        Select Case inBorTYPE
+        Select Case inBoolType
           Case PARA_TYPE_BOOLEAN.SEND_ACOUSTICS
             returnVal = RST.Fields("SEND_ACOUSTICS").Value
           Case PARA_TYPE_BOOLEAN.SEND_CHAT
@@ -455,18 +453,16 @@ Partial Public Class SysDBB
     End If
   End Function
 
-  Public Function SET_BOOLEAN_PARA(ByVal PARM As PARA_TYPE, ByVal inNAME As String, ByVal inBorTYPE As PARA_TYPE_BOOLEAN, ByVal VALUE As Boolean)
+  Public Function SET_BOOLEAN_PARA(ByVal PARM As PARA_TYPE, ByVal inNAME As String, ByVal inBoolType As PARA_TYPE_BOOLEAN, ByVal VALUE As Boolean)
     Dim RST As New ADODB.Recordset
     Dim PARAM_NAME As String
-    Dim returnVal As Boolean
-    returnVal = False
     PARAM_NAME = GET_PARA_NAME(PARM)
     If PARAM_NAME <> "" Then
       RST.Open(("SELECT ALL * FROM PARAMETERSS WHERE CATEGORY = '" & PARAM_NAME & "' And NAME = '" & SQL_TEXT(inNAME) & "'"), SysDB, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
       ' An unknown name writes nothing and shows no message.
       If RST.RecordCount Then
         RST.MoveFirst()
-        Select Case inBorTYPE
+        Select Case inBoolType
           Case PARA_TYPE_BOOLEAN.SEND_ACOUSTICS
             RST.Fields("SEND_ACOUSTICS").Value = VALUE
           Case PARA_TYPE_BOOLEAN.SEND_CHAT
